@@ -1,0 +1,53 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents mnuHelpActualizar As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuHelpRegistroNornedor As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuHelpBar2 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents mnuHelpConsultarAuto As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuHelp As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuHelpContents As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents mnuHelpBar1 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents mnuHelpBar3 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents mnuHelpAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbNuevo As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ofdAbrir As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents tsbAbrir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuDALRODEX As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDALRODEX_ComprobarIntegridadPresupuesto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDALRODEX_ComprobarIntegridadBase As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBaseEditar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbBase As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents mnuBaseEnviarSeleccion As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBaseEnviarTodo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBaseVisualizar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBaseConfigurar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBase2EnviarSeleccion As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBase2Editar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBase2EnviarTodo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBase2Configurar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuBase2Visualizar As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents txtInfo As System.Windows.Forms.Label
+    Friend WithEvents tbBusqueda As System.Windows.Forms.TextBox
+    Friend WithEvents tsBotones As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbCortar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbCopiar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbPegar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbDeshacer As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbRehacer As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbSubir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbBajar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbAnterior As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbSiguiente As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbInsertarFila As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbVerPlanTiempos As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsbBase2 As System.Windows.Forms.ToolStripSplitButton
+End Class

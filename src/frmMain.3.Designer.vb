@@ -1,0 +1,55 @@
+Partial Class frmMain
+	Inherits System.Windows.Forms.Form
+
+	Friend WithEvents tsbAyuda As System.Windows.Forms.ToolStripButton
+	Friend WithEvents tStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+	Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+	Friend WithEvents ssBarraEstado As System.Windows.Forms.StatusStrip
+	Friend WithEvents sfdGuardar As System.Windows.Forms.SaveFileDialog
+	Public WithEvents mnuFileExit As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileBar4 As System.Windows.Forms.ToolStripSeparator
+	Public WithEvents mnuEdit As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditUndo As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditRedo As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditBar1 As System.Windows.Forms.ToolStripSeparator
+	Public WithEvents mnuEditInsert As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditCopyUp As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditBar2 As System.Windows.Forms.ToolStripSeparator
+	Public WithEvents mnuEditCut As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditCopy As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditPaste As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditSpecialPaste As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditBar3 As System.Windows.Forms.ToolStripSeparator
+	Public WithEvents mnuEditSearch As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditGoTo As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditGoToInicio As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuEditGoToCodigo As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileBar3 As System.Windows.Forms.ToolStripSeparator
+	Public WithEvents mnuFileExpCert As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileOpen As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileAuto As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileClose As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileBar1 As System.Windows.Forms.ToolStripSeparator
+	Public WithEvents tmrProgress As System.Windows.Forms.Timer
+	Public WithEvents msMainMenu As System.Windows.Forms.MenuStrip
+	Public WithEvents mnuFile As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileNew As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileSaveAs As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileImportarBC3 As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileImportarExcel As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileBar2 As System.Windows.Forms.ToolStripSeparator
+	Public WithEvents mnuFileConfigGeneral As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents mnuFileConfigPresupuesto As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFilePrint As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileGenerarBC3 As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuFileExpMedReal As System.Windows.Forms.ToolStripMenuItem
+	Friend WithEvents mnuFileExpMedTipo As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuView As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuViewBar1 As System.Windows.Forms.ToolStripSeparator
+	Public WithEvents mnuTools As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuToolsAjustarPresupuesto As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuToolsAplicarBF As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuToolsBar1 As System.Windows.Forms.ToolStripSeparator
+	Public WithEvents mnuToolsMultiplicarFactor As System.Windows.Forms.ToolStripMenuItem
+	Public WithEvents mnuToolsTransform As System.Windows.Forms.ToolStripMenuItem
+End Class

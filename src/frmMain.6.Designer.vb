@@ -1,0 +1,51 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuViewColsReal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewColsCert As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewOtros As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewBaseFuente As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewTL As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewNotes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewPlanTiempos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewSearch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDALRODEX_RecuperarAA As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecentFiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecent0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecent1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecent2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecent3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecent4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecent5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecent6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecent7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecent8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileRecent9 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewBar2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuViewOpcionesAuto As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDALRODEX_IndiceProductos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDALRODEX_CrearMiniaturas As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents mnuDALRODEX_RecuperarVinculos As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToolsDeletePrecios As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblCodigoCatalogo As System.Windows.Forms.Label
+    Friend WithEvents mnuDALRODEX_CatalogarDirectorio As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDALRODEX_SincronizarDirectorio As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btVerPruebas As System.Windows.Forms.Button
+    Friend WithEvents mnuDALRODEX_GenerarURLs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFileGenerarADs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents NotifyIcon2 As System.Windows.Forms.NotifyIcon
+    Friend WithEvents NotifyIcon3 As System.Windows.Forms.NotifyIcon
+    Friend WithEvents mnuDALRODEX_MoverIzq As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDALRODEX_MoverDer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewColsTA As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewBar4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileSave As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsbGuardar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnuDALRODEX_RevisarCondiciones As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents panelAA As System.Windows.Forms.Panel
+    Friend WithEvents btShowHideAdds As System.Windows.Forms.Button
+    Friend WithEvents mnuDALRODEX_CorregirPosicionesAA As System.Windows.Forms.ToolStripMenuItem
+End Class

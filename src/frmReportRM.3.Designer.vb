@@ -1,0 +1,56 @@
+Partial Class frmReportRM
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblIVA As System.Windows.Forms.Label
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents tbGG As System.Windows.Forms.TextBox
+    Friend WithEvents cbImporteLetra As System.Windows.Forms.CheckBox
+    Friend WithEvents btCancelar As System.Windows.Forms.Button
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents GroupBox8 As System.Windows.Forms.GroupBox
+    Friend WithEvents cbHasta As System.Windows.Forms.ComboBox
+    Friend WithEvents cbDesde As System.Windows.Forms.ComboBox
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents rbCapitulos As System.Windows.Forms.RadioButton
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents rbSeleccion As System.Windows.Forms.RadioButton
+    Friend WithEvents rbTodos As System.Windows.Forms.RadioButton
+    Friend WithEvents cbSubcap As System.Windows.Forms.CheckBox
+    Friend WithEvents cbPorcentajes As System.Windows.Forms.CheckBox
+    Friend WithEvents cbTituloContrata As System.Windows.Forms.ComboBox
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents lbTituloContrata As System.Windows.Forms.Label
+    Friend WithEvents cbCab3 As System.Windows.Forms.ComboBox
+    Friend WithEvents GroupBox9 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents tbNuevoDescuento1 As System.Windows.Forms.TextBox
+    Friend WithEvents tbNuevoPorcentaje1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+    Friend WithEvents tbND1 As System.Windows.Forms.TextBox
+    Friend WithEvents tbNP1 As System.Windows.Forms.TextBox
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents lblBaja As System.Windows.Forms.Label
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents tbBaja As System.Windows.Forms.TextBox
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents tbImporteBaja As System.Windows.Forms.TextBox
+    Friend WithEvents lbNDC As System.Windows.Forms.Label
+    Friend WithEvents tbImporteNDC As System.Windows.Forms.TextBox
+    Friend WithEvents lbNPC As System.Windows.Forms.Label
+    Friend WithEvents tbImporteNPC As System.Windows.Forms.TextBox
+    Friend WithEvents btResumenPP As System.Windows.Forms.Button
+    Friend WithEvents btVolver As System.Windows.Forms.Button
+    Friend WithEvents cbANP1 As System.Windows.Forms.ComboBox
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents tbNuevoDescuento2 As System.Windows.Forms.TextBox
+    Friend WithEvents tbND2 As System.Windows.Forms.TextBox
+    Friend WithEvents cbANP2 As System.Windows.Forms.ComboBox
+    Friend WithEvents tbNuevoPorcentaje2 As System.Windows.Forms.TextBox
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents tbNP2 As System.Windows.Forms.TextBox
+    Friend WithEvents cbAND2 As System.Windows.Forms.ComboBox
+    Friend WithEvents cbAND1 As System.Windows.Forms.ComboBox
+    Friend WithEvents lbNDE As System.Windows.Forms.Label
+    Friend WithEvents tbImporteNDE As System.Windows.Forms.TextBox
+End Class

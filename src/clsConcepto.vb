@@ -28,6 +28,13 @@ Public Class clsConcepto
     ' con una transacción única y orientada
     ' a objetos (con la herencia de Undo y Redo)
     '
+    ''' <summary>
+    ''' Conceptos.uso in a price base: 1 is the concept's own place in the base tree.
+    ''' </summary>
+    Public Enum Uso
+        baseprecios = 1
+    End Enum
+
     Public Structure datosConcepto
         ''' <summary>
         ''' The fields map to columns as written by SetDatos: es_capitulo to esCap,
@@ -2148,7 +2155,7 @@ Public Class clsConcepto
                     descarga = filter.Item(i).Item("url")
                     If descarga <> "" Then
                         If Not ExisteArchivo(carpeta) Then
-                            DescargarArchivoURL(descarga, carpeta)
+                            DescargarArchivo(descarga, carpeta)
                             ' Re-adding an existing file with the same name and MD5 is a no-op
                             ' in AñadirArchivoAdjunto.
                             AñadirArchivoAdjunto(id_referencia, carpeta, 0, titulo, "")

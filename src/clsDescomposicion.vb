@@ -1304,7 +1304,7 @@ Public Class clsDescomposicion
         registro.Item("idx") = ultimo_idx
         registro.Item("tabla") = "Descomposiciones"
         registro.Item("id") = numUndo
-        registro.Item("operacion") = operación.Decrementar_posiciones
+        registro.Item("operacion") = dhDECREMENTAR_POSICIONES
         registro.Item("subId") = numDH_subId
         registro.Item("campos") = cambios
         registro.EndEdit()
@@ -1341,7 +1341,7 @@ Public Class clsDescomposicion
         registro.Item("idx") = ultimo_idx
         registro.Item("tabla") = "Descomposiciones"
         registro.Item("id") = numUndo
-        registro.Item("operacion") = operación.Incrementar_posiciones
+        registro.Item("operacion") = dhINCREMENTAR_POSICIONES
         registro.Item("subId") = numDH_subId
         registro.Item("campos") = cambios
         registro.EndEdit()

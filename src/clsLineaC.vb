@@ -240,7 +240,7 @@ Public Class clsLineaC
             .Item("idx") = id
             .Item("id") = numUndo
             .Item("tabla") = "LineasCertificacion"
-            .Item("operacion") = clsPMTv8.EInstOp.Modificar
+            .Item("operacion") = dhMODIFICAR
             .Item("campos") = campos
             .Item("subId") = numDH_subId
             .EndEdit()
@@ -293,7 +293,7 @@ Public Class clsLineaC
             .Item("idx") = id
             .Item("id") = numUndo
             .Item("tabla") = "LineasCertificacion"
-            .Item("operacion") = clsPMTv8.EInstOp.Actualizar
+            .Item("operacion") = dhACTUALIZAR
             .Item("campos") = campos
             .Item("subId") = numDH_subId
             .EndEdit()
@@ -336,7 +336,7 @@ Public Class clsLineaC
             .Item("idx") = id
             .Item("tabla") = "LineasCertificacion"
             .Item("id") = numUndo
-            .Item("operacion") = clsPMTv8.EInstOp.Eliminar
+            .Item("operacion") = dhELIMINAR
             .Item("subId") = numDH_subId
             .Item("campos") = campos
             .EndEdit()

@@ -220,7 +220,7 @@ Public Class clsLineaM
             .Item("idx") = id
             .Item("id") = numUndo
             .Item("tabla") = "LineasMedicion"
-            .Item("operacion") = clsPMTv8.EInstOp.Modificar
+            .Item("operacion") = dhMODIFICAR
             .Item("campos") = campos
             .Item("subId") = numDH_subId
             .EndEdit()
@@ -273,7 +273,7 @@ Public Class clsLineaM
             .Item("idx") = id
             .Item("id") = numUndo
             .Item("tabla") = "LineasMedicion"
-            .Item("operacion") = clsPMTv8.EInstOp.Actualizar
+            .Item("operacion") = dhACTUALIZAR
             .Item("campos") = campos
             .Item("subId") = numDH_subId
             .EndEdit()
@@ -315,7 +315,7 @@ Public Class clsLineaM
             .Item("idx") = id
             .Item("tabla") = "LineasMedicion"
             .Item("id") = numUndo
-            .Item("operacion") = clsPMTv8.EInstOp.Eliminar
+            .Item("operacion") = dhELIMINAR
             .Item("subId") = numDH_subId
             .Item("campos") = campos
             .EndEdit()

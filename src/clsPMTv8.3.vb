@@ -216,7 +216,7 @@ Partial Public Class clsPMTv8
         Return CDate(st)
     End Function
 
-    Public Function GetOtrosDatos(ByVal campo As String, ByVal valor_por_defecto As String) As String
+    Public Function GetOtrosDatos(ByVal campo As String, Optional ByVal valor_por_defecto As String = "") As String
         Dim fila() As DataRow = dataset.Tables("OtrosDatos").Select("[campo]='" & campo & "'")
         ' The default is used only when the key has no row. A stored empty value comes back as "".
         If fila.Length = 0 Then Return valor_por_defecto

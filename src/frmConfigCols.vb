@@ -74,7 +74,7 @@ Partial Public Class frmConfigCols
     ''' when no value has been stored under that key yet, so changing a default here has no effect
     ''' for users who have already saved.
     ''' </summary>
-    Private Sub frmConfigCols_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmConfigCols_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' frmMain is the default instance of the main window, so this form opens as one of its MDI
         ' children.
         Me.MdiParent = frmMain
@@ -157,7 +157,7 @@ Partial Public Class frmConfigCols
     ''' Only the boxes change here; nothing is written until btAceptar_Click. Pressing Cancel after
     ''' this leaves the stored widths as they were.
     ''' </summary>
-    Private Sub btRestaurar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btRestaurar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btRestaurar.Click
         ' These literals are kept separately from the GetSetting fallbacks in Load. Compare the
         ' two lists when changing either one.
         tbPC.Text = "76"
@@ -232,7 +232,7 @@ Partial Public Class frmConfigCols
     ''' must be saved before the grids are refreshed, because the grids take the new widths from the
     ''' settings.
     ''' </summary>
-    Private Sub btAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAceptar.Click
         ' Each value is stored as the exact text in its box.
         SaveSetting("NORNEDOR", "Settings", "config_PC", tbPC.Text)
         SaveSetting("NORNEDOR", "Settings", "config_PU", tbPU.Text)
@@ -355,7 +355,7 @@ Partial Public Class frmConfigCols
     ''' Closes without writing anything. Any edits made in the boxes are lost, and the stored values
     ''' stay as they were.
     ''' </summary>
-    Private Sub btCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCancelar.Click
         Me.Close()
     End Sub
 End Class

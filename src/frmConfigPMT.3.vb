@@ -649,7 +649,7 @@ Partial Public Class frmConfigPMT
         End Try
     End Sub
 
-    Private Sub btEliminarDatosControl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btEliminarDatosControl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btEliminarDatosControl.Click
         Try
             Dim result As DialogResult = MessageBox.Show("Va a eliminar todas los datos de control del presupuesto, ¿desea continuar?", "NORNEDOR", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If result = Windows.Forms.DialogResult.No Then
@@ -730,5 +730,81 @@ Partial Public Class frmConfigPMT
         gbCIxPEM.Visible = False
         CambiarCI("%CI4", "4.00")
     End Sub
+
+    ''' <summary>Fills the dialog with the budget's settings that btAceptar_Click stores.</summary>
+    Private Sub frmConfigPMT_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Try
+            ' DesactivarEntorno is undone by ActivarEntorno in FormClosed.
+            MdiParent = frmMain
+            DesactivarEntorno()
+
+            cbCab1.Text = pmt.GetOtrosDatos("cab1", "")
+            cbCab2.Text = pmt.GetOtrosDatos("cab2", "")
+            tbFecha.Text = pmt.GetOtrosDatos("fecha", "")
+            ckCodCap.Checked = (pmt.GetOtrosDatos("con_indicesCap", "NO") = "SI")
+            ckMostrarNulos.Checked = (pmt.GetOtrosDatos("con_conceptosNulos", "NO") = "SI")
+            tbGG.Text = pmt.GetOtrosDatos("GG", "0")
+            tbBI.Text = pmt.GetOtrosDatos("BI", "0")
+            tbIC.Text = pmt.GetOtrosDatos("IVA", "0")
+            tbHP.Text = pmt.GetOtrosDatos("HP", "0")
+            tbHDO.Text = pmt.GetOtrosDatos("HDO", "0")
+            tbHDEO.Text = pmt.GetOtrosDatos("HDEO", "0")
+            tbIH.Text = pmt.GetOtrosDatos("IVAH", "0")
+            tbBaja.Text = pmt.GetOtrosDatos("BAJA", "0")
+            tbRetencion.Text = pmt.GetOtrosDatos("RET", "0")
+            ckBasePrecios.Checked = pmt.esBasePrecios
+            ckPermitirMezclar.Checked = (pmt.GetOtrosDatos("permitirMezclar", "NO") = "SI")
+            cbEnviarAA.Checked = (pmt.GetOtrosDatos("confEnviarAA", "SI") = "SI")
+            tbNumCert.Text = pmt.GetOtrosDatos("numCert", "0")
+            tbMascaraUnitarios.Text = pmt.GetOtrosDatos("mascara_unitarios", "")
+            tbNotaInferior0.Text = pmt.GetOtrosDatos("nota_inferior0", "")
+
+            cbCC1.Checked = (pmt.GetOtrosDatos("confCC1", "NO") = "SI")
+            cbCC2.Checked = (pmt.GetOtrosDatos("confCC2", "NO") = "SI")
+            cbCC3.Checked = (pmt.GetOtrosDatos("confCC3", "NO") = "SI")
+            cbCC4.Checked = (pmt.GetOtrosDatos("confCC4", "NO") = "SI")
+            tbCC1.Text = pmt.GetOtrosDatos("conf_tituloCC1", "CC1")
+            tbCC2.Text = pmt.GetOtrosDatos("conf_tituloCC2", "CC2")
+            tbCC3.Text = pmt.GetOtrosDatos("conf_tituloCC3", "CC3")
+            tbCC4.Text = pmt.GetOtrosDatos("conf_tituloCC4", "CC4")
+            tbLeyendaCC.Text = pmt.GetOtrosDatos("conf_leyendaCC", "")
+
+            ' The same defaults btAceptar_Click compares against.
+            tbDC.Text = pmt.GetOtrosDatos("DC", "2")
+            tbDUO.Text = pmt.GetOtrosDatos("DUO", "2")
+            tbDS.Text = pmt.GetOtrosDatos("DS", "2")
+            tbDN.Text = pmt.GetOtrosDatos("DN", "2")
+            tbDD.Text = pmt.GetOtrosDatos("DD", "2")
+            tbDRS.Text = pmt.GetOtrosDatos("DRS", "3")
+            tbDES.Text = pmt.GetOtrosDatos("DES", "2")
+            tbDEC.Text = pmt.GetOtrosDatos("DEC", "2")
+            tbDI.Text = pmt.GetOtrosDatos("DI", "2")
+
+            ActualizarComboCI()
+        Catch ex As Exception
+            AddLog("frmConfigPMT.Load: " & ex.Message)
+        End Try
+    End Sub
+
+    Private Sub frmConfigPMT_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        ActivarEntorno()
+        If isOpen("frmGrid1") Then frmGrid1.Focus()
+    End Sub
+
+    Private Sub btVisual_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btVisual.Click
+        frmConfigVisual.Show()
+    End Sub
+
+    Private Sub btEditarColumnas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btEditarColumnas.Click
+        frmConfigCols.Show()
+    End Sub
+
+    Private Sub btDefecto_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btDefecto.Click
+        ' The defaults of frmConfigGral: row height 18, Tahoma, size 8.
+        Me.tbAltoFila.Text = "18"
+        Me.cbFontFamily.Text = "Tahoma"
+        Me.tbFontSize.Text = "8"
+    End Sub
+
 
 End Class

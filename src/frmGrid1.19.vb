@@ -315,7 +315,7 @@ Partial Public Class frmGrid1
                 Exit Sub
             End If
             D = ConceptoPadre.Descomposicion()
-            Call NuevoCambio()
+            Call NuevoCambio("frmGrid1")
 
             ' The scan stops at the first child that is not a chapter. The question is only asked
             ' if such a child exists.
@@ -395,7 +395,7 @@ Partial Public Class frmGrid1
                 Exit Sub
             End If
             D = ConceptoPadre.Descomposicion()
-            Call NuevoCambio()
+            Call NuevoCambio("frmGrid1")
 
             If D.numeroHijos() > 0 Then
                 pregunta = False

@@ -22,7 +22,7 @@ Partial Public Class frmGrid1
     ''' </summary>
     '''--------------------------------------------------------------------------------
     Public Sub ActualizarVista(ByVal fila As Integer, _
-                                ByVal columna As Integer)
+                                Optional ByVal columna As Integer = 0)
 
 
         'Actualizamos los dataset anclados a memoria

@@ -148,4 +148,71 @@ Partial Public Class frmGrid1
         InitializeComponent()
     End Sub
 
+    ''' <summary>
+    ''' Opens the budget view at its root: menus on, go-to and undo history back from the file.
+    ''' </summary>
+    Private Sub frmGrid1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Try
+            Me.MdiParent = frmMain
+            ruta_grid1 = "/"
+            ruta_pos1 = "/"
+            InicializarFormatoRejilla()
+            ActivarMenusBotones()
+            RecuperarHistoricoGoto()
+            RecuperarDeshacerHistorico()
+            isOpening = False
+            ActualizarVista(2, 0)
+            ColocarGrids()
+        Catch ex As Exception
+            isOpening = False
+            AddLog("frmGrid1.Load: " & ex.Message)
+        End Try
+    End Sub
+
+    Private Sub frmGrid1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+        If Not isOpening Then ConfigurarAnchoColumnas()
+    End Sub
+
+    ''' <summary>
+    ''' Working on a copy (guardarLive "NO"), unsaved changes are offered for saving; then the
+    ''' histories and the recent-files list are kept and the budget's other windows closed.
+    ''' </summary>
+    Private Sub frmGrid1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        Try
+            guardar_cambios = DialogResult.No
+            If pmt.rutaPresupuesto <> pmt.rutaOriginal And presupuesto_modificado Then
+                guardar_cambios = MessageBox.Show("¿Desea guardar los cambios realizados en " & pmt.titulo & "?", "NORNEDOR", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
+                If guardar_cambios = DialogResult.Cancel Then
+                    e.Cancel = True
+                    Exit Sub
+                End If
+            End If
+            UpdateDataSetPMT()
+            GuardarHistoricoGoto()
+            GuardarHistoricoDeshacer()
+            If guardar_cambios = DialogResult.Yes Then frmMain.mnuFileSave.PerformClick()
+            ActualizarArchivosRecientes()
+            For Each nombre As String In New String() {"frmGrid2", "frmGridM", "frmGridC", "frmSpecialView", "frmTimePlanning"}
+                If isOpen(nombre) Then Application.OpenForms(nombre).Close()
+            Next
+        Catch ex As Exception
+            AddLog("frmGrid1.FormClosing: " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>Menus off, the budget file closed and its .cap lock released.</summary>
+    Private Sub frmGrid1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        Try
+            DesactivarMenusBotones()
+            Dim ruta_cap As String = pmt.rutaOriginal & ".cap"
+            pmt.Cerrar()
+            If pmtfs IsNot Nothing Then pmtfs.Close()
+            pmtfs = Nothing
+            EliminarArchivo(ruta_cap)
+        Catch ex As Exception
+            AddLog("frmGrid1.FormClosed: " & ex.Message)
+        End Try
+    End Sub
+
+
 End Class

@@ -13,7 +13,7 @@ Imports ADODB.Recordset
 Partial Public Class frmGrid2
     Inherits System.Windows.Forms.Form
 
-    Private Sub FlexGrid_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FlexGrid_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles FlexGrid.KeyDown
         Dim col As Integer
         Dim lastrow As Integer
 

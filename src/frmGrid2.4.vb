@@ -21,7 +21,7 @@ Partial Public Class frmGrid2
 #End Region
 
 #Region "eventos rejilla"
-    Private Sub FlexGrid_KeyDownEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.KeyEditEventArgs)
+    Private Sub FlexGrid_KeyDownEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.KeyEditEventArgs) Handles FlexGrid.KeyDownEdit
         Try
             With lbPredict
                 If Panel1.Visible Then
@@ -97,7 +97,7 @@ Partial Public Class frmGrid2
         End Try
     End Sub
 
-    Private Sub FlexGrid_KeyUpEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.KeyEditEventArgs)
+    Private Sub FlexGrid_KeyUpEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.KeyEditEventArgs) Handles FlexGrid.KeyUpEdit
         Try
             ' KeyUp runs after the comma is already in the editor, so a backspace removes it and a
             ' dot is typed in its place. The code column never keeps a comma.
@@ -116,7 +116,7 @@ Partial Public Class frmGrid2
         End Try
     End Sub
 
-    Private Sub FlexGrid_LeaveEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub FlexGrid_LeaveEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles FlexGrid.LeaveEdit
         If col_actual > Me.FlexGrid.Cols("textocorto").Index Then
             If Not IsNothing(FlexGrid.Editor) Then
                 If Not FlexGrid.Editor.Text = "" Then
@@ -141,7 +141,7 @@ Partial Public Class frmGrid2
         Panel1.Visible = False
     End Sub
 
-    Private Sub FlexGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseDown
         Try
             If e.Button = System.Windows.Forms.MouseButtons.Left Then 'BOTON IZQUIERDO
                 If Not My.Computer.Keyboard.CtrlKeyDown Then
@@ -353,7 +353,7 @@ Partial Public Class frmGrid2
         End Try
     End Sub
 
-    Private Sub FlexGrid_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseMove
         If seleccionando_filas Then
             fila_add = FlexGrid.MouseRow
             If fila_add = -1 Then Exit Sub
@@ -378,14 +378,14 @@ Partial Public Class frmGrid2
         End If
     End Sub
 
-    Private Sub FlexGrid_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseUp
         seleccionando_filas = False
         If Not frmMain.ActiveMdiChild.Name = "frmGrid2" Then
             Me.Focus()
         End If
     End Sub
 
-    Private Sub FlexGrid_RowColChange(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FlexGrid_RowColChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles FlexGrid.RowColChange
         ' Row and column changes made by code during loading or blank-row insertion must not move
         ' the cursor or start the edit timer.
         If cargando_datos Or insertando_fila_vacia Then Exit Sub
@@ -411,7 +411,7 @@ Partial Public Class frmGrid2
         tmrEditOpen.Enabled = True
     End Sub
 
-    Private Sub FlexGrid_StartEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub FlexGrid_StartEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles FlexGrid.StartEdit
         editando_celda = True
         frmMain.mnuEditCut.Enabled = False
         frmMain.mnuEditCopy.Enabled = False

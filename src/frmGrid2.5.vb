@@ -98,7 +98,7 @@ Partial Public Class frmGrid2
     End Sub
 
 
-    Private Sub mnuOpcionesRejillaInsertar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaInsertar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaInsertar.Click
         Dim padre As Long
         Dim f As Integer
         Try
@@ -122,7 +122,7 @@ Partial Public Class frmGrid2
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaSuma_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaSuma_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaSuma.Click
         Dim i As Integer
         Dim valor As String
         Dim idx As Long
@@ -152,12 +152,12 @@ Partial Public Class frmGrid2
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEliminar.Click
         ' Sends a Delete keystroke instead of deleting directly.
         SendKeys.Send("{Delete}")
     End Sub
 
-    Private Sub mnuOpcionesRejillaCortar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaCortar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaCortar.Click
         Try
             Cortar()
         Catch ex As Exception
@@ -166,7 +166,7 @@ Partial Public Class frmGrid2
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaCopiar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaCopiar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaCopiar.Click
         Try
             Copiar()
         Catch ex As Exception
@@ -175,7 +175,7 @@ Partial Public Class frmGrid2
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaPegar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaPegar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaPegar.Click
         Try
             Pegar()
         Catch ex As Exception
@@ -184,26 +184,26 @@ Partial Public Class frmGrid2
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaEnviar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaEnviar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEnviar.Click
         frmMain.mnuBaseEnviarSeleccion.PerformClick()
         If version_super_usuario Then
             Panel1.Visible = False
         End If
     End Sub
 
-    Private Sub mnuNaturaleza0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuNaturaleza0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNaturaleza0.Click
         CambiarNaturaleza("0")
     End Sub
 
-    Private Sub mnuNaturaleza1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuNaturaleza1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNaturaleza1.Click
         CambiarNaturaleza("1")
     End Sub
 
-    Private Sub mnuNaturaleza2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuNaturaleza2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNaturaleza2.Click
         CambiarNaturaleza("2")
     End Sub
 
-    Private Sub mnuNaturaleza3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuNaturaleza3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNaturaleza3.Click
         CambiarNaturaleza("3")
     End Sub
 
@@ -324,8 +324,8 @@ Partial Public Class frmGrid2
             End With
         Else
             'copiado de partidas de presupuesto:
-            SaveSetting("NORNEDOR", "CopyPaste", "pmt_origen", pmt.rutaPresupuesto())
-            SaveSetting("NORNEDOR", "CopyPaste", "pmt_origen_adjuntos", pmt.rutaAdjuntos())
+            SaveSetting("NORNEDOR", "CopyPaste", "pmt_origen", pmt.rutaPresupuesto)
+            SaveSetting("NORNEDOR", "CopyPaste", "pmt_origen_adjuntos", pmt.rutaAdjuntos)
 
             ' Builds a slash-delimited list of idx values, e.g. rows with idx 12 and 40 give
             ' "/12/40/". A bare "/" means nothing was copied.
@@ -484,13 +484,13 @@ Partial Public Class frmGrid2
         End If
     End Sub
 
-    Private Sub tmrDoubleClick_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tmrDoubleClick_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrDoubleClick.Tick
         ' One-shot timer: it disables itself on the first tick.
         tmrDoubleClick.Enabled = False
         FlexGrid.Focus()
     End Sub
 
-    Private Sub tmrEditOpen_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tmrEditOpen_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tmrEditOpen.Tick
         tmrEditOpen.Enabled = False
         ' Ends the click_out window that was opened when the timer started.
         click_out = False
@@ -517,7 +517,7 @@ Partial Public Class frmGrid2
         Next
     End Sub
 
-    Private Sub tsbMaximizar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbMaximizar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMaximizar.Click
         Dim w As Integer
         Dim h As Integer
         w = Screen.GetWorkingArea(frmMain).Width - 4
@@ -537,7 +537,7 @@ Partial Public Class frmGrid2
         My.Application.DoEvents()
     End Sub
 
-    Private Sub tsbRestaurar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbRestaurar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbRestaurar.Click
         tsbMaximizar.Visible = True
         tsbRestaurar.Visible = False
         ' Restoring hands the window layout back to ColocarGrids.

@@ -7,7 +7,7 @@ Partial Public Class frmGrid2
 
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
 
-    Private Sub tsbSubir_Click(sender As Object, e As EventArgs)
+    Private Sub tsbSubir_Click(sender As Object, e As EventArgs) Handles tsbSubir.Click
         Dim hayPorcentaje As Boolean
         Dim col As Integer
         Dim conceptoActual, conceptoAnterior, conceptoPadre As clsConcepto
@@ -185,7 +185,7 @@ Partial Public Class frmGrid2
         End Try
     End Sub
 
-    Private Sub tsbBajar_Click(sender As Object, e As EventArgs)
+    Private Sub tsbBajar_Click(sender As Object, e As EventArgs) Handles tsbBajar.Click
         Dim hayPorcentaje As Boolean
         Dim col As Integer
         Dim conceptoActual, conceptoAnterior, conceptoPadre As clsConcepto
@@ -345,11 +345,11 @@ Partial Public Class frmGrid2
         End Try
     End Sub
 
-    Private Sub tsbCerrar_Click(sender As Object, e As EventArgs)
+    Private Sub tsbCerrar_Click(sender As Object, e As EventArgs) Handles tsbCerrar.Click
         Close()
     End Sub
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs)
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         ' The timer fires once per start because it disables itself.
         Timer1.Enabled = False
         ' Only exactly Vertical matches. When both scroll bars are visible, the later branches
@@ -365,15 +365,15 @@ Partial Public Class frmGrid2
         End If
     End Sub
 
-    Private Sub frmGrid2_ResizeBegin(sender As Object, e As EventArgs)
+    Private Sub frmGrid2_ResizeBegin(sender As Object, e As EventArgs) Handles Me.ResizeBegin
         Me.Focus()
     End Sub
 
-    Private Sub lbPredict_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub lbPredict_MouseDown(sender As Object, e As MouseEventArgs) Handles lbPredict.MouseDown
         seleccionando_codigo = True
     End Sub
 
-    Private Sub lbPredict_MouseMove(sender As Object, e As MouseEventArgs)
+    Private Sub lbPredict_MouseMove(sender As Object, e As MouseEventArgs) Handles lbPredict.MouseMove
         Try
             lbPredict.BackColor = Color.Beige
             ' Items are taken as 16 pixels high, and CInt rounds to the nearest value. Example: at

@@ -25,7 +25,7 @@ Partial Public Class frmGrid2
 
 
     ' inserta un concepto en una celda cuando se pulsa intro sobre un desplegable
-    Private Sub tmrPredict_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tmrPredict_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrPredict.Tick
         Try
             Dim txtInput As String
             Dim item As String

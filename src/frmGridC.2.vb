@@ -213,10 +213,10 @@ Partial Public Class frmGridC
                                 l.SetDataDecimal("altura", 0)
                             End If
                         End If
-                        l.SetDataInteger("tipo", TipoLineaC.FORMULA_EXCEL)
+                        l.SetDataInteger("tipo", ETipoLinea.Formula)
                         CambiarEstiloFila(row_actual, "CustomStyle1")
                     Else
-                        l.SetDataInteger("tipo", TipoLineaC.LINEA_NORMAL)
+                        l.SetDataInteger("tipo", ETipoLinea.Normal)
                         CambiarEstiloFila(row_actual, "Normal")
                     End If
 
@@ -420,7 +420,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub FlexGrid_AfterEdit(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub FlexGrid_AfterEdit(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles FlexGrid.AfterEdit
         Try
             Dim val As String = FlexGrid.GetDataDisplay(row_actual, col_actual)
 
@@ -442,7 +442,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub FlexGrid_BeforeEdit(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub FlexGrid_BeforeEdit(ByVal sender As System.Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles FlexGrid.BeforeEdit
         Try
             ' Editing the last row inserts a blank row in its place, so an empty row always stays
             ' at the bottom of the grid.
@@ -454,7 +454,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub FlexGrid_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FlexGrid_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FlexGrid.Click
         Try
             ' While tmrEditOpen is enabled (it is switched on in FlexGrid_GotFocus), a click does
             ' not open the editor.
@@ -475,7 +475,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub FlexGrid_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FlexGrid_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles FlexGrid.DoubleClick
         Try
             If editando_celda Then
                 ' The earlier text is put back before editing ends, so the double-click does not
@@ -488,7 +488,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub FlexGrid_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FlexGrid_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles FlexGrid.GotFocus
         Try
             ' Rows 0 and 1 are headers. Without a data row under the cursor, id -1 marks "no
             ' line", unlike 0, which marks a new line.

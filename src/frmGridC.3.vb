@@ -8,7 +8,7 @@ Partial Public Class frmGridC
     ''' Data rows start at row 2. The Shift and Ctrl branches change whole-row selection around
     ''' row_actual, and the plain branch moves the cell cursor.
     ''' </summary>
-    Private Sub FlexGrid_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub FlexGrid_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles FlexGrid.KeyDown
         Try
             If My.Computer.Keyboard.ShiftKeyDown Then
                 If e.KeyCode = Keys.Tab Then
@@ -329,7 +329,7 @@ Partial Public Class frmGridC
     ''' This applies the same Tab and Enter rules as FlexGrid_KeyDown to keys pressed inside the
     ''' cell editor.
     ''' </summary>
-    Private Sub FlexGrid_KeyDownEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.KeyEditEventArgs)
+    Private Sub FlexGrid_KeyDownEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.KeyEditEventArgs) Handles FlexGrid.KeyDownEdit
         Try
             If e.KeyCode = Keys.Tab Then
                 If FlexGrid.Col = FlexGrid.Cols("altura").Index Then
@@ -348,7 +348,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub FlexGrid_LeaveEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub FlexGrid_LeaveEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles FlexGrid.LeaveEdit
         Try
             ' Columns to the right of descripcion are rewritten through TDec when editing ends.
             ' Empty text is left empty, so the cell can still be cleared. The column is read from

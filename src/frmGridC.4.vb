@@ -12,7 +12,7 @@ Partial Public Class frmGridC
 #End Region
 
 #Region "FlexGrid"
-    Private Sub FlexGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseDown
         Try
             Dim i As Integer
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
@@ -113,7 +113,7 @@ Partial Public Class frmGridC
             Call AddLogReload("frmGridC", "FlexGrid_MouseDown", ex.Message)
         End Try
     End Sub
-    Private Sub FlexGrid_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseMove
         Try
             If seleccionando_filas Then
                 fila_add = FlexGrid.MouseRow
@@ -141,7 +141,7 @@ Partial Public Class frmGridC
             Call AddLogReload("frmGridC", "FlexGrid_MouseMove", ex.Message)
         End Try
     End Sub
-    Private Sub FlexGrid_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseUp
         Try
             seleccionando_filas = False
             ' This gives focus back to the form when frmMain's active MDI child is a different
@@ -152,7 +152,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub FlexGrid_RowColChange(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FlexGrid_RowColChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles FlexGrid.RowColChange
         Try
             If cargando_datos Or insertando_fila_vacia Then Exit Sub
             If row_actual < 2 Then Exit Sub
@@ -176,7 +176,7 @@ Partial Public Class frmGridC
             Call AddLogReload("frmGridC", "FlexGrid_RowColChange", ex.Message)
         End Try
     End Sub
-    Private Sub FlexGrid_StartEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub FlexGrid_StartEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles FlexGrid.StartEdit
         Try
             ' While a cell editor is open, the main Cut, Copy and Paste commands are disabled.
             editando_celda = True : frmMain.mnuEditCut.Enabled = False : frmMain.mnuEditCopy.Enabled = False : frmMain.mnuEditPaste.Enabled = False
@@ -303,7 +303,7 @@ Partial Public Class frmGridC
 
 #Region "MenuStrip1"
 #Region "Menú Rejilla"
-    Private Sub mnuOpcionesRejillaInsertar_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuOpcionesRejillaInsertar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuOpcionesRejillaInsertar.Click
         Try
             Dim row As Integer
             ' With several rows selected, insertion happens before the top-most selected row.
@@ -319,7 +319,7 @@ Partial Public Class frmGridC
             Call AddLogReload("frmGridC", "mnuOpcionesRejillaInsertar_Click", ex.Message)
         End Try
     End Sub
-    Private Sub mnuOpcionesRejillaSuma_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub mnuOpcionesRejillaSuma_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuOpcionesRejillaSuma.Click
         Try
             Dim idx As Long
             Dim suma, valor As Decimal
@@ -348,7 +348,7 @@ Partial Public Class frmGridC
             Call AddLogReload("frmGridC", "mnuOpcionesRejillaSuma_Click", ex.Message)
         End Try
     End Sub
-    Private Sub mnuOpcionesRejillaVerResumen_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaVerResumen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaVerResumen.Click
         Try
             Dim idx_partida, idx As Long
             Dim suma As Decimal
@@ -402,7 +402,7 @@ Partial Public Class frmGridC
             Call AddLogReload("frmGridC", "mnuOpcionesRejillaSuma_Click", ex.Message)
         End Try
     End Sub
-    Private Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEliminar.Click
         Try
             ' This sends a Delete keystroke to the focused control rather than calling
             ' EliminarSeleccion directly.
@@ -411,7 +411,7 @@ Partial Public Class frmGridC
             Call AddLogReload("frmGridC", "mnuOpcionesRejillaEliminar_Click", ex.Message)
         End Try
     End Sub
-    Private Sub mnuOpcionesRejillaCortar_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaCortar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaCortar.Click
         Try
             Cortar()
         Catch ex As Exception
@@ -419,7 +419,7 @@ Partial Public Class frmGridC
             MessageBox.Show("No se pudo completar la operación. Consulte al servicio técnico.")
         End Try
     End Sub
-    Private Sub mnuOpcionesRejillaCopiar_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaCopiar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaCopiar.Click
         Try
             Copiar()
         Catch ex As Exception
@@ -427,7 +427,7 @@ Partial Public Class frmGridC
             MessageBox.Show("No se pudo completar la operación. Consulte al servicio técnico.")
         End Try
     End Sub
-    Private Sub mnuOpcionesRejillaPegar_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaPegar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaPegar.Click
         Try
             Pegar()
         Catch ex As Exception

@@ -11,7 +11,7 @@ Partial Public Class frmGridC
 
     '############################################################################# Eventos
 
-    Private Sub mnuOpcionesRejillaTipo0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaTipo0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaTipo0.Click
         Try
             If id_linea_actual = 0 Then Exit Sub
             Dim linea As clsLineaC = pmt.LineaC(id_linea_actual)
@@ -32,7 +32,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaTipo3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaTipo3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaTipo3.Click
         Try
             If id_linea_actual = 0 Then Exit Sub
             Dim linea As clsLineaC = pmt.LineaC(id_linea_actual)
@@ -317,7 +317,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub tmrEditOpen_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tmrEditOpen_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrEditOpen.Tick
         Try
             Me.tmrEditOpen.Enabled = False
             ' This is a one-shot timer: it disables itself and clears click_out.
@@ -370,7 +370,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub tsbMaximizar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbMaximizar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMaximizar.Click
         Try
             Dim _width As Integer = Screen.GetWorkingArea(frmMain).Width - 4
             Dim _height As Integer
@@ -395,7 +395,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub tsbRestaurar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbRestaurar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbRestaurar.Click
         Try
             'modificamos iconos
             tsbMaximizar.Visible = True

@@ -9,7 +9,7 @@ Partial Public Class frmGridC
 
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
 
-    Private Sub tsbSubir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbSubir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSubir.Click
         Dim i As Integer
         Dim j As Integer
         Dim values(25) As Object
@@ -119,7 +119,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub tsbBajar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbBajar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbBajar.Click
         Dim i As Integer
         Dim j As Integer
         Dim values(25) As Object
@@ -213,11 +213,11 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub tsbCerrar_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub tsbCerrar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsbCerrar.Click
         Me.Close()
     End Sub
 
-    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Try
             ' Turns itself off first, so each time the timer is enabled the width is fitted only
             ' once.
@@ -241,7 +241,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub frmGridC_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmGridC_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
         Me.Focus()
     End Sub
 

@@ -299,7 +299,7 @@ Partial Public Class frmGridC
         End Try
     End Sub
 
-    Private Sub btSubir_Click(sender As System.Object, e As System.EventArgs)
+    Private Sub btSubir_Click(sender As System.Object, e As System.EventArgs) Handles btSubir.Click
         SubirNivel()
     End Sub
 

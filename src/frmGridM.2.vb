@@ -183,9 +183,9 @@ Partial Public Class frmGridM
                             If Not codigo_formula.Contains("c") Then linea_actual.SetDataDecimal("anchura", 0)
                             If Not codigo_formula.Contains("d") Then linea_actual.SetDataDecimal("altura", 0)
                         End If
-                        linea_actual.SetDataInteger("tipo", TIPO_CONCEPTO.FORMULA)
+                        linea_actual.SetDataInteger("tipo", ETipoLinea.Formula)
                     Else
-                        linea_actual.SetDataInteger("tipo", TIPO_CONCEPTO.TEXTO_LIBRE)
+                        linea_actual.SetDataInteger("tipo", ETipoLinea.Normal)
                     End If
 
                     ' Each rejected input above leaves through Exit Select. It still reaches

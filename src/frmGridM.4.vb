@@ -9,7 +9,7 @@ Partial Public Class frmGridM
 
     Private fila_sel, fila_add As Integer
 
-    Private Sub FlexGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseDown
         Try
             If e.Button = System.Windows.Forms.MouseButtons.Left Then
                 ' With Ctrl held, the existing selection is kept and extended.
@@ -141,7 +141,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub FlexGrid_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseMove
         Try
             If seleccionando_filas Then
                 fila_add = FlexGrid.MouseRow
@@ -173,7 +173,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub FlexGrid_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseUp
         Try
             seleccionando_filas = False
             ' Return focus to this form when it is not the active MDI child.
@@ -185,7 +185,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub FlexGrid_RowColChange(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FlexGrid_RowColChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles FlexGrid.RowColChange
         Try
             ' No realizar cuando se recargan datos.
             If cargando_datos Or insertando_fila_vacia Then
@@ -221,7 +221,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub FlexGrid_StartEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub FlexGrid_StartEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles FlexGrid.StartEdit
         Try
             editando_celda = True
             ' Cut, copy and paste are turned off in the main menu while a cell editor is open.
@@ -362,7 +362,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaInsertar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaInsertar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaInsertar.Click
         Dim i As Integer
         Try
             If FlexGrid.Rows.Selected.Count > 1 Then
@@ -385,7 +385,7 @@ Partial Public Class frmGridM
     ''' <summary>
     ''' Calcular suma de las lineas seleccionadas.
     ''' </summary>
-    Private Sub mnuOpcionesRejillaSuma_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaSuma_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaSuma.Click
         Dim result As Decimal
         Dim i_row As Integer
         Dim ud As String
@@ -417,7 +417,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEliminar.Click
         Try
             ' The menu reuses the Delete key path. SendKeys posts the keystroke to whichever
             ' control has focus.
@@ -427,7 +427,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaCortar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaCortar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaCortar.Click
         Try
             Cortar()
         Catch ex As Exception
@@ -436,7 +436,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaCopiar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaCopiar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaCopiar.Click
         Try
             Copiar()
         Catch ex As Exception
@@ -445,7 +445,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaPegar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaPegar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaPegar.Click
         Try
             Pegar()
         Catch ex As Exception
@@ -457,7 +457,7 @@ Partial Public Class frmGridM
     ''' <summary>
     ''' Canvia el tipo a normal a les linies.
     ''' </summary>
-    Private Sub mnuOpcionesRejillaTipo0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaTipo0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaTipo0.Click
         Dim texto As String
         Try
             If id_linea_actual = 0 Then Exit Sub
@@ -481,7 +481,7 @@ Partial Public Class frmGridM
     ''' <summary>
     ''' Canvia el tipo d'informe a les linies.
     ''' </summary>
-    Private Sub mnuOpcionesRejillaTipo3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuOpcionesRejillaTipo3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaTipo3.Click
         Dim texto As String
         Try
             If id_linea_actual = 0 Then Exit Sub

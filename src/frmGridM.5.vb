@@ -244,7 +244,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub tmrEditOpen_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tmrEditOpen_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tmrEditOpen.Tick
         Try
 
             ' The timer fires only once. Disabling it first makes the reset of click_out happen a
@@ -311,7 +311,7 @@ Partial Public Class frmGridM
 
 #Region "Botones para subir y bajar los renglones"
 
-    Private Sub tsbMaximizar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbMaximizar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbMaximizar.Click
         Try
 
             ' The window fills the working area of the screen showing frmMain, less fixed margins.
@@ -339,7 +339,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub tsbRestaurar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbRestaurar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbRestaurar.Click
         Try
 
             Me.tsbMaximizar.Visible = True
@@ -354,7 +354,7 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub tsbSubir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbSubir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbSubir.Click
         Try
 
             ' datos_aux holds columns by grid index, so the grid must not have more than 26

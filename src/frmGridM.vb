@@ -297,7 +297,7 @@ Partial Public Class frmGridM
             AddLogReload("frmGridM", "ConfigurarAnchoColumnas", ex.Message)
         End Try
     End Sub
-    Private Sub btSubir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btSubir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSubir.Click
         SubirNivel()
     End Sub
     Public Sub SubirNivel()

@@ -38,7 +38,7 @@ Public Class frmLogo
             Me.btDefinirLogo.Visible = False
             logotipo_definido = True
             Me.pbLogo.Visible = True
-            Me.pbLogo.Image = Image.FromFile(Me.imagen)
+            Me.pbLogo.Image = Image.FromFile(RutaLocal(Me.imagen))
         Else
             Me.btEliminarLogo.Visible = False
             Me.btDefinirLogo.Visible = True
@@ -131,7 +131,7 @@ Public Class frmLogo
                 imagen_nueva = pmt.rutaAdjuntos & "\0\" & frmMain.ofdAbrir.SafeFileName
                 CopiarArchivo(frmMain.ofdAbrir.FileName, imagen_nueva)
                 Me.imagen = imagen_nueva
-                Me.pbLogo.Image = Image.FromFile(Me.imagen)
+                Me.pbLogo.Image = Image.FromFile(RutaLocal(Me.imagen))
                 Me.logotipo_definido = True
                 Me.btEliminarLogo.Visible = True
                 Me.pbLogo.Visible = True
@@ -157,7 +157,7 @@ Public Class frmLogo
 
     Private Sub pbLogo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles pbLogo.Click
         'MOSTRAMOS LA IMAGEN EN GRANDE
-        If modFileManager.ExisteArchivo(Me.imagen) Then Shell("rundll32.exe C:\WINDOWS\system32\shimgvw.dll,ImageView_Fullscreen " & Me.imagen, AppWinStyle.MinimizedFocus)
+        If modFileManager.ExisteArchivo(Me.imagen) Then EjecutarArchivo(Me.imagen)
 
     End Sub
 

@@ -4,9 +4,6 @@ Imports C1.Win.C1FlexGrid
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents mnuATAYO_GenerarAA As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnuATAYO_DescargarAA As System.Windows.Forms.ToolStripMenuItem
-
     ''' <summary>
     ''' Dropped local files or web links are imported, opened, started in a new instance or attached
     ''' depending on their extension and on whether a budget is open.

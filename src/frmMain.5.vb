@@ -189,7 +189,7 @@ Partial Public Class frmMain
             ' The guide is downloaded only when it is missing locally. A failed download ends in
             ' the catch, and the file is not opened.
             If Not ExisteArchivo(My.Application.Info.DirectoryPath & "\Ayuda\Guía del Usuario NORNEDOR 2017v10.0.pdf") Then
-                DescargarArchivoURL("http://www.pelvoro.es/pub/guia_usuario2017.pdf", My.Application.Info.DirectoryPath & "\Ayuda\Guía del Usuario NORNEDOR 2017v10.0.pdf")
+                DescargarArchivo("http://www.pelvoro.es/pub/guia_usuario2017.pdf", My.Application.Info.DirectoryPath & "\Ayuda\Guía del Usuario NORNEDOR 2017v10.0.pdf")
             End If
             EjecutarArchivo(My.Application.Info.DirectoryPath & "\Ayuda\Guía del Usuario NORNEDOR 2017v10.0.pdf")
         Catch ex As Exception

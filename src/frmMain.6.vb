@@ -517,7 +517,7 @@ siguiente:
                 ' Made visible here but disabled further down, so it stays unusable until
                 ' something enables it again.
                 Me.mnuEditSpecialPaste.Visible = True
-                Me.mnuATAYO.Visible = True
+                Me.mnuDALRODEX.Visible = True
                 lblVersion.Visible = True
                 lblVersion.Text = "Versión PREMIUM"
                 lblVersion.Top = 5
@@ -526,7 +526,7 @@ siguiente:
             Else
                 Me.mnuEditSpecialPaste.Visible = False
                 Me.mnuViewColsTA.Visible = False
-                Me.mnuATAYO.Visible = False
+                Me.mnuDALRODEX.Visible = False
             End If
 
             If version_desarrolladores Then
@@ -534,7 +534,7 @@ siguiente:
                 lblVersion.Text = "Versión Desarrolladores"
                 lblVersion.Top = 5
                 lblVersion.Left = Me.Width - 160
-                Me.mnuATAYO.Visible = True
+                Me.mnuDALRODEX.Visible = True
             End If
             If version_estudiantes Then
                 lblVersion.Visible = True
@@ -612,11 +612,11 @@ siguiente:
 
             mnuHelpRecover.Enabled = False
 
-            mnuATAYO_ComprobarIntegridadPresupuesto.Enabled = False
-            mnuATAYO_ProbarPresupuesto.Enabled = False
-            mnuATAYO_VerPartidas.Enabled = False
-            mnuATAYO_CrearIndices.Enabled = False
-            mnuATAYO_ExportarListados.Enabled = False
+            mnuDALRODEX_ComprobarIntegridadPresupuesto.Enabled = False
+            mnuDALRODEX_ProbarPresupuesto.Enabled = False
+            mnuDALRODEX_VerPartidas.Enabled = False
+            mnuDALRODEX_CrearIndices.Enabled = False
+            mnuDALRODEX_ExportarListados.Enabled = False
 
             tsbImprimir.Enabled = False
             tsbCortar.Enabled = False

@@ -429,6 +429,22 @@ Partial Public Class frmMain
         Call CrearIndiceConceptos()
     End Sub
 
+    Private Sub mnuDALRODEX_CrearMiniaturas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDALRODEX_CrearMiniaturas.Click
+        ' Every image attached to the open budget or base that has no "name.thumb.jpg" beside it gets one.
+        Try
+            Me.Cursor = Cursors.WaitCursor
+            For Each archivo As String In IO.Directory.GetFiles(RutaLocal(pmt.rutaAdjuntos), "*", IO.SearchOption.AllDirectories)
+                Dim extension As String = IO.Path.GetExtension(archivo).ToLower
+                If (extension = ".jpg" Or extension = ".gif" Or extension = ".bmp" Or extension = ".png" Or extension = ".tif" Or extension = ".jpeg") _
+                    And Not archivo.EndsWith(".thumb.jpg") And Not ExisteArchivo(archivo & ".thumb.jpg") Then CrearMiniatura(archivo)
+                Application.DoEvents()
+            Next
+        Catch ex As Exception
+            AddLog("frmMain.mnuDALRODEX_CrearMiniaturas_Click: " & ex.Message)
+        End Try
+        Me.Cursor = Cursors.Default
+    End Sub
+
     Private Sub mnuDALRODEX_CatalogarDirectorio_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDALRODEX_CatalogarDirectorio.Click
         ' With a grid open the current catalogue is used, so True is passed.
         If isOpen("frmGrid1") Then
@@ -694,7 +710,7 @@ Partial Public Class frmMain
         Call CorregirPosicionesAdjuntos()
     End Sub
 
-    Private Sub mnuDALRODEX_DescargarAA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDALRODEX_DescargarAA.Click
+    Private Sub mnuDALRODEX_DescargarAA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDALRODEX_DescargarAA.Click, mnuFileGenerarADs.Click
         Try
             pmt.GenerarAA()
         Catch ex As Exception

@@ -37,7 +37,7 @@ Public Class frmOptionsAuto
         EliminarArchivo(My.Application.Info.DirectoryPath + "\Temp\opciones_" + base_tipo + ".xml")
         ' conectar con el servidor y ver si está disponible el archivo xml:
         If Not ExisteArchivo(My.Application.Info.DirectoryPath + "\Temp\opciones_" + base_tipo + ".xml") Then
-            DescargarArchivoURL("http://www.presupuestos.example/v9/2017/" + codigo_indice + "/" + base_tipo + ".xml", My.Application.Info.DirectoryPath + "\Temp\opciones_" + base_tipo + ".xml")
+            DescargarArchivo("http://www.presupuestos.example/v9/2017/" + codigo_indice + "/" + base_tipo + ".xml", My.Application.Info.DirectoryPath + "\Temp\opciones_" + base_tipo + ".xml")
         End If
         ' cargar tabla de opciones:
         CargarTablaOpciones()

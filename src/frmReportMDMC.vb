@@ -245,7 +245,7 @@ Public Class frmReportMDMC
 
             ' The default text has the form "<day> de <Month> de <year>". MonthName follows the
             ' current culture, and ProperCase capitalises the month name.
-            Me.tbFecha.Text = pmt.GetOtrosDatos("fecha", Day(Now()) & " de " & StrConv(MonthName(Month(Now())), VbStrConv.ProperCase) & " de " & Year(Now()))
+            Me.tbFecha.Text = pmt.GetOtrosDatos("fecha", DateAndTime.Day(Now()) & " de " & StrConv(MonthName(Month(Now())), VbStrConv.ProperCase) & " de " & Year(Now()))
 
             ' pagina_listado keeps the last start page of this listing slot. A value of 0 or less
             ' shows 1.

@@ -32,7 +32,7 @@ Partial Public Class frmSpecialView
 
 #Region "Eventos"
 
-    Private Sub FlexGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseDown
 
         ' Reset on every press, so MouseUp only restores the position after a header click.
         click_on_title = False
@@ -310,7 +310,7 @@ Partial Public Class frmSpecialView
 
     End Sub
 
-    Private Sub FlexGrid_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseMove
 
         If seleccionando_filas Then
 
@@ -346,7 +346,7 @@ Partial Public Class frmSpecialView
 
     End Sub
 
-    Private Sub FlexGrid_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub FlexGrid_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FlexGrid.MouseUp
 
         seleccionando_filas = False
 
@@ -374,7 +374,7 @@ Partial Public Class frmSpecialView
 
     End Sub
 
-    Private Sub FlexGrid_RowColChange(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub FlexGrid_RowColChange(ByVal sender As Object, ByVal e As System.EventArgs) Handles FlexGrid.RowColChange
 
         ' Changes raised while the window is opening are ignored.
         If isOpening Then Exit Sub
@@ -428,7 +428,7 @@ Partial Public Class frmSpecialView
 
     End Sub
 
-    Private Sub FlexGrid_StartEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs)
+    Private Sub FlexGrid_StartEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.RowColEventArgs) Handles FlexGrid.StartEdit
 
         editando_celda = True
 

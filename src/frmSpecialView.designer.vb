@@ -1,3 +1,4 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class frmSpecialView
     Inherits System.Windows.Forms.Form
 
@@ -1094,4 +1095,82 @@ Partial Class frmSpecialView
         Me.PerformLayout()
 
     End Sub
+    Friend WithEvents flpBotones As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents tsBotones As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbCerrar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMaximizar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbRestaurar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbMinimizar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents flpHerramientas As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents tsHerramientas As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbLocalizar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbOperar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbCopiar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbReemplazar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsbImprimir As System.Windows.Forms.ToolStripButton
+    Friend WithEvents gbFiltroConceptos As System.Windows.Forms.GroupBox
+    Friend WithEvents flpCambios As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents tsCambios As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbDesmarcar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents rbPorcentajes As System.Windows.Forms.RadioButton
+    Friend WithEvents rbTodos As System.Windows.Forms.RadioButton
+    Friend WithEvents rbCapitulos As System.Windows.Forms.RadioButton
+    Friend WithEvents rbDescompuestos As System.Windows.Forms.RadioButton
+    Friend WithEvents rbAuxiliares As System.Windows.Forms.RadioButton
+    Friend WithEvents rbUnitarios As System.Windows.Forms.RadioButton
+    Friend WithEvents gbFiltro As System.Windows.Forms.GroupBox
+    Friend WithEvents tbTexto As System.Windows.Forms.TextBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents cbNaturaleza As System.Windows.Forms.ComboBox
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents cbPadre As System.Windows.Forms.ComboBox
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents flpFiltro As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents tsFiltro As System.Windows.Forms.ToolStrip
+    Friend WithEvents btAsignarFechaFiltro As System.Windows.Forms.Button
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents cbOperadorPrecio As System.Windows.Forms.ComboBox
+    Friend WithEvents tbPrecio As System.Windows.Forms.TextBox
+    Friend WithEvents tbDescripcion As System.Windows.Forms.TextBox
+    Friend WithEvents tbUnidades As System.Windows.Forms.TextBox
+    Friend WithEvents tbCodigo As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents tbFecha As System.Windows.Forms.TextBox
+    Friend WithEvents dtpFechaFiltro As System.Windows.Forms.DateTimePicker
+    Friend WithEvents gbHerramientas As System.Windows.Forms.GroupBox
+    Friend WithEvents lblTotalConceptos As System.Windows.Forms.Label
+    Friend WithEvents gbReemplazar As System.Windows.Forms.GroupBox
+    Friend WithEvents flpBotonesReemplazar As System.Windows.Forms.FlowLayoutPanel
+    Friend WithEvents tsBotonesReemplazar As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsbCerrarReemplazar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents cbPalabrasCompletas As System.Windows.Forms.CheckBox
+    Friend WithEvents cbbAmbito As System.Windows.Forms.ComboBox
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents btReemplazar As System.Windows.Forms.Button
+    Friend WithEvents tbReemplazar As System.Windows.Forms.TextBox
+    Friend WithEvents tbBuscar As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents gbOperar As System.Windows.Forms.GroupBox
+    Friend WithEvents btCerrar As System.Windows.Forms.Button
+    Friend WithEvents cbActuar As System.Windows.Forms.CheckBox
+    Friend WithEvents btAplicar As System.Windows.Forms.Button
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents tbRestar As System.Windows.Forms.TextBox
+    Friend WithEvents tbSumar As System.Windows.Forms.TextBox
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents tbDividir As System.Windows.Forms.TextBox
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents tbMultiplicar As System.Windows.Forms.TextBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents gbOrden As System.Windows.Forms.GroupBox
 End Class

@@ -429,7 +429,7 @@ Partial Public Class frmTimePlanning
         gbConfigEstim.Visible = True
     End Sub
 
-    Private Sub tsbCerrarConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub tsbCerrarConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbCerrarConfig.Click
         gbConfigEstim.Visible = False
     End Sub
 
@@ -561,5 +561,407 @@ Partial Public Class frmTimePlanning
             AddLog("frmTimePlanning.SetFechaInicioObra: " & ex.Message)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Working days per unit shown: stored durations are working days (5 a week, 21.726 a month).
+    ''' </summary>
+    Private Function FactorUnidad() As Decimal
+        If rbMeses.Checked Then Return 21.7261904761905D
+        If rbSemanas.Checked Then Return 5
+        Return 1
+    End Function
+
+    ''' <summary>End of a chapter from the stored data, as GetFechaFinalCapitulo shows it.</summary>
+    Private Function FechaFinalCapitulo(ByVal idx As Long) As Date
+        Dim fch As Date = pmt.GetPlanTiemposDate(idx, "fecha_reanudacion")
+        Dim dur As Decimal = pmt.GetPlanTiemposDecimal(idx, "duracion_reanudacion")
+        If fch = Nothing Then
+            fch = pmt.GetPlanTiemposDate(idx, "fecha_inicio")
+            dur = pmt.GetPlanTiemposDecimal(idx, "duracion_inicio")
+            If fch = Nothing Then Return Nothing
+        End If
+        Return fch.AddDays(CType((dur / 5) * 7, Double))
+    End Function
+
+    Private Sub frmTimePlanning_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Try
+            Me.MdiParent = frmMain
+            cbRelacionTipo.Items.AddRange(New Object() {"Obra de reforma", "Vivienda unifamiliar", "Unifamiliares adosadas/pareadas", "Bloque de viviendas", "Bloque de viviendas grande (o edificio singular)"})
+            Dim estimacion As String = pmt.GetOtrosDatos("estimacionTiempos", "")
+            If estimacion = "" Or estimacion = "Por descomposiciones" Then
+                rbUtilizarDescomposiciones.Checked = True
+                cbRelacionTipo.Enabled = False
+            Else
+                cbRelacionTipo.Text = estimacion
+            End If
+            If tipo_listado <> "TIPO" Then tipo_listado = "REAL"
+            rbReal.Checked = (tipo_listado = "REAL")
+            rbTipo.Checked = Not rbReal.Checked
+            rbSemanas.Checked = True
+
+            LeerTiempos()
+            RecalcularTiemposEstimados()
+            GetFechaInicioObra()
+            SetFechaFinalObra()
+            If FlexGrid.Rows.Count > 1 Then FlexGrid.Row = 1
+        Catch ex As Exception
+            AddLog("frmTimePlanning.Load: " & ex.Message)
+        End Try
+        isOpening = False
+        FlexGrid_RowColChange(FlexGrid, EventArgs.Empty)
+    End Sub
+
+    Private Sub frmTimePlanning_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        Try
+            If isOpen("frmHitos") Then frmHitos.Close()
+            If isOpen("frmDate") Then frmDate.Close()
+            pmt.UpdateDataSet("PlanTiempos")
+        Catch ex As Exception
+            AddLog("frmTimePlanning.FormClosing: " & ex.Message)
+        End Try
+    End Sub
+
+    Private Sub btSalir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btSalir.Click
+        Me.Close()
+    End Sub
+
+    ''' <summary>One row per chapter of the budget tree, subchapters under their chapter.</summary>
+    Private Sub LeerTiempos()
+        Try
+            FlexGrid.Rows.Count = 1
+            LeerCapitulosTiempos(0, "")
+            For f As Integer = 1 To FlexGrid.Rows.Count - 1
+                MostrarTiempoEstimado(f)
+            Next
+            tiemposHTML = Nothing
+        Catch ex As Exception
+            AddLog("frmTimePlanning.LeerTiempos: " & ex.Message)
+        End Try
+    End Sub
+
+    Private Sub LeerCapitulosTiempos(ByVal id_padre As Long, ByVal sangria As String)
+        Dim descomposicion As clsDescomposicion = pmt.Concepto(id_padre).Descomposicion
+        For i As Integer = 0 To descomposicion.numeroHijos - 1
+            Dim hijo_id As Long = CLng(descomposicion.data_view.Item(i).Item("hijo"))
+            Dim c As clsConcepto = pmt.Concepto(hijo_id)
+            Dim f As Integer = FlexGrid.Rows.Count
+            FlexGrid.Rows.Count = f + 1
+            FlexGrid.SetData(f, "idx", hijo_id)
+            FlexGrid.SetData(f, "codigo", c.GetDataCodigo)
+            FlexGrid.SetData(f, "textocorto", sangria & c.GetDataTextoCorto)
+            If c.contieneSubcapitulos Then LeerCapitulosTiempos(hijo_id, sangria & "   ")
+        Next
+    End Sub
+
+    Private Sub MostrarTiempoEstimado(ByVal fila As Integer)
+        Dim campo As String = If(tipo_listado = "TIPO", "duracionP_tipo", "duracionP_real")
+        FlexGrid.SetData(fila, "tiempoNORNEDOR", RoundDec(pmt.GetPlanTiemposDecimal(FlexGrid.GetData(fila, "idx"), campo) / FactorUnidad(), 2))
+    End Sub
+
+    ''' <summary>
+    ''' Estimates every chapter for both the real and the type budget (clsConcepto.EstimarDuracionCapitulo,
+    ''' in days) and keeps them in PlanTiempos duracionP_real / duracionP_tipo.
+    ''' </summary>
+    Private Sub RecalcularTiemposEstimados()
+        Dim tipo_actual As String = tipo_listado
+        Try
+            frmMain.Cursor = Cursors.WaitCursor
+            For f As Integer = 1 To FlexGrid.Rows.Count - 1
+                Dim idx As Long = FlexGrid.GetData(f, "idx")
+                tipo_listado = "REAL"
+                pmt.SetPlanTiempos(idx, "duracionP_real", RoundDec(pmt.Concepto(idx).EstimarDuracionCapitulo, 2))
+                tipo_listado = "TIPO"
+                pmt.SetPlanTiempos(idx, "duracionP_tipo", RoundDec(pmt.Concepto(idx).EstimarDuracionCapitulo, 2))
+                tipo_listado = tipo_actual
+                MostrarTiempoEstimado(f)
+            Next
+            tiemposHTML = Nothing
+        Catch ex As Exception
+            AddLog("frmTimePlanning.RecalcularTiemposEstimados: " & ex.Message)
+        End Try
+        tipo_listado = tipo_actual
+        frmMain.Cursor = Cursors.Default
+    End Sub
+
+    Private Sub rbUnidad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbDias.Click, rbSemanas.Click, rbMeses.Click
+        If isOpening Then Exit Sub
+        Dim unidad As String = If(rbDias.Checked, "días", If(rbSemanas.Checked, "semanas", "meses"))
+        lbUnidadInicio.Text = unidad
+        lbUnidadReanudacion.Text = unidad
+        lbUnidadTiempo.Text = "(en " & unidad & ")"
+        For f As Integer = 1 To FlexGrid.Rows.Count - 1
+            MostrarTiempoEstimado(f)
+        Next
+        id_capitulo_actual = 0
+        FlexGrid_RowColChange(FlexGrid, EventArgs.Empty)
+    End Sub
+
+    Private Sub tbDuracion_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbDuracionInicioCapitulo.Enter, tbDuracionReanudacionCapitulo.Enter
+        CType(sender, TextBox).SelectAll()
+    End Sub
+
+    Private Sub tbDuracion_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbDuracionInicioCapitulo.KeyPress, tbDuracionReanudacionCapitulo.KeyPress
+        ' Both '.' and ',' turn into simbolo_decimal; only digits and editing keys pass otherwise.
+        If e.KeyChar = "." Or e.KeyChar = "," Then
+            If CType(sender, TextBox).Text.Contains(simbolo_decimal) Then
+                e.Handled = True
+            Else
+                e.KeyChar = CChar(simbolo_decimal)
+            End If
+        ElseIf Not Char.IsDigit(e.KeyChar) And Not Char.IsControl(e.KeyChar) Then
+            e.Handled = True
+        End If
+    End Sub
+
+    ''' <summary>Stores the typed duration, in working days, for the current chapter.</summary>
+    Private Sub tbDuracion_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbDuracionInicioCapitulo.TextChanged, tbDuracionReanudacionCapitulo.TextChanged
+        Try
+            If isOpening Or readingFechas Or FlexGrid.Row < 1 Then Exit Sub
+            Dim campo As String = If(sender Is tbDuracionInicioCapitulo, "duracion_inicio", "duracion_reanudacion")
+            pmt.SetPlanTiempos(FlexGrid.GetData(FlexGrid.Row, "idx"), campo, RoundDec(TDec(CType(sender, TextBox).Text) * FactorUnidad(), 2))
+            GetFechaFinalCapitulo()
+            SetFechaFinalObra()
+            VistaPreliminar()
+        Catch ex As Exception
+            AddLog("frmTimePlanning.tbDuracion_TextChanged: " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>Start the chapter on the works start (first row) or where the chapter above ends.</summary>
+    Private Sub btFechaFinalAnterior_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btFechaFinalAnterior.Click
+        Try
+            Dim fch As Date = Nothing
+            If FlexGrid.Row = 1 Then
+                If dtpInicioObra.Visible Then fch = dtpInicioObra.Value
+            Else
+                For f As Integer = FlexGrid.Row - 1 To 1 Step -1
+                    fch = FechaFinalCapitulo(FlexGrid.GetData(f, "idx"))
+                    If fch <> Nothing Then Exit For
+                Next
+            End If
+            If fch = Nothing Then Exit Sub
+            fila_actual = FlexGrid.Row
+            fecha_seleccionada = fch
+            dtpInicioCapitulo.Value = fch
+            tbInicioCapitulo.Text = DateToString(fch)
+            dtpInicioCapitulo.Visible = True
+            tbInicioCapitulo.Visible = True
+            btAsignarInicioCapitulo.Text = "Modificar"
+            btAsignarInicioCapitulo.Left = 107
+            SetFechaInicioCapitulo(False)
+        Catch ex As Exception
+            AddLog("frmTimePlanning.btFechaFinalAnterior_Click: " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>Moves both dates of every chapter from row desde on by dias days.</summary>
+    Private Sub DesplazarFechas(ByVal desde As Integer, ByVal dias As Integer)
+        For f As Integer = desde To FlexGrid.Rows.Count - 1
+            Dim idx As Long = FlexGrid.GetData(f, "idx")
+            For Each campo As String In New String() {"fecha_inicio", "fecha_reanudacion"}
+                Dim fch As Date = pmt.GetPlanTiemposDate(idx, campo)
+                If fch <> Nothing Then pmt.SetPlanTiempos(idx, campo, DateToString(fch.AddDays(dias)))
+            Next
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Stores fecha_seleccionada as the start of the chapter at fila_actual; modificar_posteriores
+    ''' moves its resumption and the later chapters by the same number of days.
+    ''' </summary>
+    Public Sub SetFechaInicioCapitulo(ByVal modificar_posteriores As Boolean)
+        Try
+            Dim idx As Long = FlexGrid.GetData(fila_actual, "idx")
+            Dim anterior As Date = pmt.GetPlanTiemposDate(idx, "fecha_inicio")
+            pmt.SetPlanTiempos(idx, "fecha_inicio", DateToString(fecha_seleccionada))
+            If modificar_posteriores And anterior <> Nothing Then
+                Dim dias As Integer = fecha_seleccionada.Date.Subtract(anterior.Date).Days
+                Dim reanudacion As Date = pmt.GetPlanTiemposDate(idx, "fecha_reanudacion")
+                If reanudacion <> Nothing Then pmt.SetPlanTiempos(idx, "fecha_reanudacion", DateToString(reanudacion.AddDays(dias)))
+                DesplazarFechas(fila_actual + 1, dias)
+            End If
+            gbReanudacionCapitulo.Enabled = True
+            gbFinalizacionCapitulo.Enabled = True
+            GetFechaFinalCapitulo()
+            GetFechaInicioObra()
+            SetFechaFinalObra()
+            VistaPreliminar()
+        Catch ex As Exception
+            AddLog("frmTimePlanning.SetFechaInicioCapitulo: " & ex.Message)
+        End Try
+    End Sub
+
+    Public Sub SetFechaReanudacionCapitulo()
+        Try
+            Dim idx As Long = FlexGrid.GetData(fila_actual, "idx")
+            Dim anterior As Date = pmt.GetPlanTiemposDate(idx, "fecha_reanudacion")
+            pmt.SetPlanTiempos(idx, "fecha_reanudacion", DateToString(fecha_seleccionada))
+            If frmDate.cbModificarPosteriores.Checked And anterior <> Nothing Then
+                DesplazarFechas(fila_actual + 1, fecha_seleccionada.Date.Subtract(anterior.Date).Days)
+            End If
+            GetFechaFinalCapitulo()
+            SetFechaFinalObra()
+            VistaPreliminar()
+        Catch ex As Exception
+            AddLog("frmTimePlanning.SetFechaReanudacionCapitulo: " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The chosen end date becomes the duration (working days) of the chapter's last phase.
+    ''' </summary>
+    Public Sub SetFechaFinalCapitulo()
+        Try
+            Dim idx As Long = FlexGrid.GetData(fila_actual, "idx")
+            Dim tb As TextBox = tbDuracionReanudacionCapitulo
+            Dim fch As Date = pmt.GetPlanTiemposDate(idx, "fecha_reanudacion")
+            If fch = Nothing Then
+                tb = tbDuracionInicioCapitulo
+                fch = pmt.GetPlanTiemposDate(idx, "fecha_inicio")
+                If fch = Nothing Then Exit Sub
+            End If
+            Dim dias As Decimal = RoundDec(CDec(fecha_seleccionada.Date.Subtract(fch.Date).TotalDays) * 5 / 7, 2)
+            pmt.SetPlanTiempos(idx, If(tb Is tbDuracionInicioCapitulo, "duracion_inicio", "duracion_reanudacion"), dias)
+            readingFechas = True
+            tb.Text = RoundDec(dias / FactorUnidad(), 2).ToString
+            readingFechas = False
+            SetFechaFinalObra()
+            VistaPreliminar()
+        Catch ex As Exception
+            readingFechas = False
+            AddLog("frmTimePlanning.SetFechaFinalCapitulo: " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A new works start moves every chapter by the same number of days; the first time, it
+    ''' becomes the start of the first chapter without subchapters.
+    ''' </summary>
+    Public Sub SetFechaInicioObra()
+        Try
+            Dim anterior As String = pmt.GetOtrosDatos("fechaInicioObra", "")
+            If anterior <> "" Then
+                DesplazarFechas(1, fecha_seleccionada.Date.Subtract(CDate(anterior).Date).Days)
+            Else
+                For f As Integer = 1 To FlexGrid.Rows.Count - 1
+                    Dim idx As Long = FlexGrid.GetData(f, "idx")
+                    If Not pmt.Concepto(idx).contieneSubcapitulos Then
+                        pmt.SetPlanTiempos(idx, "fecha_inicio", DateToString(fecha_seleccionada))
+                        Exit For
+                    End If
+                Next
+            End If
+            GetFechaInicioObra()
+            SetFechaFinalObra()
+            id_capitulo_actual = 0
+            FlexGrid_RowColChange(FlexGrid, EventArgs.Empty)
+            VistaPreliminar()
+        Catch ex As Exception
+            AddLog("frmTimePlanning.SetFechaInicioObra: " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>The works end is the latest chapter end; it is kept in OtrosDatos fechaFinObra.</summary>
+    Private Sub SetFechaFinalObra()
+        Try
+            Dim fchFin As Date = Nothing
+            For f As Integer = 1 To FlexGrid.Rows.Count - 1
+                Dim fch As Date = FechaFinalCapitulo(FlexGrid.GetData(f, "idx"))
+                If fch <> Nothing And (fchFin = Nothing OrElse fch > fchFin) Then fchFin = fch
+            Next
+            If fchFin = Nothing Then
+                dtpFinalObra.Visible = False
+                tbFinalObra.Visible = False
+                pmt.UpdateOtrosDatos("fechaFinObra", "")
+            Else
+                dtpFinalObra.Visible = True
+                tbFinalObra.Visible = True
+                dtpFinalObra.Value = fchFin
+                tbFinalObra.Text = DateToString(fchFin)
+                pmt.UpdateOtrosDatos("fechaFinObra", tbFinalObra.Text)
+            End If
+            GetDuracionEjecucionObra()
+            tiemposHTML = Nothing
+        Catch ex As Exception
+            AddLog("frmTimePlanning.SetFechaFinalObra: " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Builds tiemposHTML, one table row per chapter with its phases drawn as bars between the
+    ''' works start and end, when it is Nothing, and shows it.
+    ''' </summary>
+    Public Sub VistaPreliminar()
+        Try
+            If Not cbVistaPrevia.Checked Then Exit Sub
+            If tiemposHTML Is Nothing Then
+                Dim inicio As Date = If(dtpInicioObra.Visible, dtpInicioObra.Value.Date, Today)
+                Dim total As Double = 1
+                If dtpFinalObra.Visible Then total = Math.Max(1, dtpFinalObra.Value.Date.Subtract(inicio).TotalDays)
+                Dim filas(FlexGrid.Rows.Count - 1) As String
+                For f As Integer = 1 To FlexGrid.Rows.Count - 1
+                    Dim idx As Long = FlexGrid.GetData(f, "idx")
+                    Dim barras As String = ""
+                    For Each fase As String In New String() {"inicio", "reanudacion"}
+                        Dim fch As Date = pmt.GetPlanTiemposDate(idx, "fecha_" & fase)
+                        If fch = Nothing Then Continue For
+                        Dim dias As Double = CDbl(pmt.GetPlanTiemposDecimal(idx, "duracion_" & fase)) / 5 * 7
+                        Dim izq As Double = Math.Max(0, fch.Subtract(inicio).TotalDays) / total * 100
+                        barras &= "<div style='position:absolute;top:2px;height:10px;background:#3060A0;left:" & CInt(izq) & "%;width:" & CInt(Math.Min(100 - izq, dias / total * 100)) & "%'></div>"
+                    Next
+                    Dim fin As Date = FechaFinalCapitulo(idx)
+                    filas(f) = "<td>" & Net.WebUtility.HtmlEncode(FlexGrid.GetDataDisplay(f, "codigo")) & "</td><td>" & _
+                        Net.WebUtility.HtmlEncode(FlexGrid.GetDataDisplay(f, "textocorto")) & "</td><td>" & _
+                        DateToString(pmt.GetPlanTiemposDate(idx, "fecha_inicio")) & "</td><td>" & DateToString(fin) & _
+                        "</td><td><div style='position:relative;height:14px'>" & barras & "</div></td>"
+                Next
+                tiemposHTML = filas
+            End If
+            RecargarVistaPreliminar()
+        Catch ex As Exception
+            AddLog("frmTimePlanning.VistaPreliminar: " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>Shows tiemposHTML with the current chapter marked.</summary>
+    Private Sub RecargarVistaPreliminar()
+        Try
+            If Not cbVistaPrevia.Checked Then Exit Sub
+            If tiemposHTML Is Nothing Then
+                VistaPreliminar()
+                Exit Sub
+            End If
+            Dim html As New System.Text.StringBuilder("<html><body style='font-family:Tahoma;font-size:8pt;margin:2px'><table width='100%' cellspacing='0'>")
+            html.Append("<tr><th>Código</th><th>Capítulo</th><th>Inicio</th><th>Final</th><th width='50%'>" & tbInicioObra.Text & " - " & tbFinalObra.Text & "</th></tr>")
+            For f As Integer = 1 To tiemposHTML.Length - 1
+                html.Append(If(f = FlexGrid.Row, "<tr style='background:#FFFFC0'>", "<tr>") & tiemposHTML(f) & "</tr>")
+            Next
+            html.Append("</table></body></html>")
+            WebBrowser1.DocumentText = html.ToString
+        Catch ex As Exception
+            AddLog("frmTimePlanning.RecargarVistaPreliminar: " & ex.Message)
+        End Try
+    End Sub
+
+    Private Sub cbVistaPrevia_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbVistaPrevia.CheckedChanged
+        If Not cbVistaPrevia.Checked Then WebBrowser1.DocumentText = ""
+        VistaPreliminar()
+    End Sub
+
+    Private Sub btMaximizarVistaPrevia_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btMaximizarVistaPrevia.Click
+        WebBrowser1.SetBounds(0, 0, Me.ClientSize.Width, Me.ClientSize.Height)
+        WebBrowser1.BringToFront()
+        btMaximizarVistaPrevia.Visible = False
+        btRestaurarVistaPrevia.Visible = True
+        btRestaurarVistaPrevia.BringToFront()
+    End Sub
+
+    Private Sub btRestaurarVistaPrevia_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btRestaurarVistaPrevia.Click
+        WebBrowser1.SetBounds(12, 407, 832, 122)
+        btRestaurarVistaPrevia.Visible = False
+        btMaximizarVistaPrevia.Visible = True
+        btMaximizarVistaPrevia.BringToFront()
+    End Sub
+
 
 End Class

@@ -7,7 +7,7 @@ Partial Class frmViewBase
     Friend WithEvents mnuOpcionesBaseEnviarDP As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnuOpcionesBaseEnviarAdjuntos As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents tsPrecios As System.Windows.Forms.ToolStrip
-    Friend WithEvents btWebPREOC As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btWebPELVORO As System.Windows.Forms.ToolStripButton
     Friend WithEvents btInsertar1 As System.Windows.Forms.ToolStripButton
     Friend WithEvents btWebNORNEDOR As System.Windows.Forms.ToolStripButton
     Friend WithEvents tbspBusqueda As System.Windows.Forms.ToolStripTextBox

@@ -732,7 +732,7 @@ Module modBC3_Export
                     If Not ExisteArchivo(ruta_orig) Then
                         url = dv.Item(conta).Item("url").ToString
                         If url <> "" Then
-                            modWeb.DescargarArchivoURL(url, ruta_orig)
+                            modTDB.DescargarArchivo(url, ruta_orig)
                         End If
                     End If
 

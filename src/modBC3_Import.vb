@@ -2264,9 +2264,9 @@ Module modBC3_Import
 
                 ' Obtener el tipo
                 If cadena_aux = "3" Then
-                    tipo_linea = BC3_Mediciones_tipo.Formula
+                    tipo_linea = ETipoLinea.Formula
                 Else
-                    tipo_linea = BC3_Mediciones_tipo.Lineal
+                    tipo_linea = ETipoLinea.Normal
                 End If
                 linea_M.SetDataInteger("tipo", tipo_linea)
 
@@ -2275,7 +2275,7 @@ Module modBC3_Import
                 descripcion = GetSubcampo(campos).Replace("'", ".")
                 If juego_caracteres = "850" Then descripcion = ANSI_850(descripcion)
 
-                If tipo_linea = BC3_Mediciones_tipo.Formula Then
+                If tipo_linea = ETipoLinea.Formula Then
                     ' Detecta si hay cambio de fórmula
                     If descripcion <> "" Then
                         formula_medicion = descripcion
@@ -2323,7 +2323,7 @@ Module modBC3_Import
                 campos = GetRestoSubcampos(campos)
 
                 ' Creación de la formula en Presto
-                If tipo_linea = BC3_Mediciones_tipo.Formula And origen_bc3 = "Presto" Then
+                If tipo_linea = ETipoLinea.Formula And origen_bc3 = "Presto" Then
                     If Not (descripcion.Contains("a") Or descripcion.Contains("b") Or descripcion.Contains("c") Or descripcion.Contains("d")) Then
                         If linea_M.GetDataDecimal("ud") <> 0 Then descripcion &= " * a"
                         If linea_M.GetDataDecimal("longitud") <> 0 Then descripcion &= " * b"
@@ -2400,7 +2400,7 @@ Module modBC3_Import
         cantidad_c = linea_medicion.GetDataDecimal("altura")
 
         ' Decodificar posibles fórmulas aritméticas
-        If tipo_actual = BC3_Mediciones_tipo.Formula Then
+        If tipo_actual = ETipoLinea.Formula Then
             ' Sustituir las variables de la fórmula
             cadena_formula = cadena_nueva.Substring(1)
             cadena_formula = cadena_formula.Replace("a", " " & cantidad_d.ToString & " ")
@@ -2690,7 +2690,7 @@ Module modBC3_Import
         ActivarEntorno()
         frmMain.Cursor = Cursors.Default
         If isOpen("frmGrid1") Then
-            frmGrid1.ActualizarVista(Grid1_Nivel.Capitulos, 0)
+            frmGrid1.ActualizarVista(2, 0)
             If agregando_bc3 Then
                 MessageBox.Show("El archivo se ha añadido correctamente.", "NORNEDOR")
             Else

@@ -359,4 +359,43 @@ Partial Module modExpressions
 
     End Function
 
+    ''' <summary>
+    ''' Token of a parametric formula (LeerTokensParametricos): tipo and subtipo as described there.
+    ''' </summary>
+    Public Structure Token
+        Public tipo As Integer
+        Public subtipo As Integer
+        Public codigo As String
+        Public valor_decimal As Decimal
+        Public valor_string As String
+    End Structure
+
+    ''' <summary>
+    ''' Token of an arithmetic formula (LeerTokensExpresionAlgebraica).
+    ''' </summary>
+    Public Structure TokenDecimal
+        Public tipo As Integer
+        Public subtipo As Integer
+        Public codigo As String
+        Public valor As Decimal
+    End Structure
+
+    ''' <summary>
+    ''' Token of a condition (LeerTokensBooleanos).
+    ''' </summary>
+    Public Structure TokenBool
+        Public tipo As Integer
+        Public subtipo As Integer
+        Public codigo As String
+        Public valor As Boolean
+    End Structure
+
+    ''' <summary>
+    ''' Token.tipo of a variable: 5 still to be resolved, 6 resolved to a value.
+    ''' </summary>
+    Public Enum ENUM_TOKENS
+        Variable_de_Texto = 5
+        Variable_Escalar = 6
+    End Enum
+
 End Module

@@ -345,7 +345,7 @@ Public Class clsLineasCertificacion
             dr("idx") = idx
             dr("tabla") = "LineasCertificacion"
             dr("id") = numUndo
-            dr("operacion") = iDHOperacion.TRUNCAR
+            dr("operacion") = dhTRUNCAR
             dr("subId") = numDH_subId
             dr("campos") = campos
             dr.EndEdit()
@@ -376,7 +376,7 @@ Public Class clsLineasCertificacion
             dr("idx") = idx
             dr("tabla") = "LineasCertificacion"
             dr("id") = numUndo
-            dr("operacion") = iDHOperacion.DESPLAZAR_LINEAS_DEC
+            dr("operacion") = dhDECREMENTAR_POSICIONES
             dr("subId") = numDH_subId
             dr("campos") = campos
             dr.EndEdit()
@@ -404,7 +404,7 @@ Public Class clsLineasCertificacion
             dr("idx") = idx
             dr("tabla") = "LineasCertificacion"
             dr("id") = numUndo
-            dr("operacion") = iDHOperacion.DESPLAZAR_LINEAS_INC
+            dr("operacion") = dhINCREMENTAR_POSICIONES
             dr("subId") = numDH_subId
             dr("campos") = campos
             dr.EndEdit()
@@ -700,7 +700,7 @@ Public Class clsLineasMedicion
             dr("idx") = idx
             dr("tabla") = "LineasMedicion"
             dr("id") = numUndo
-            dr("operacion") = iDHOperacion.TRUNCAR
+            dr("operacion") = dhTRUNCAR
             dr("subId") = numDH_subId
             dr("campos") = campos
             dr.EndEdit()
@@ -728,7 +728,7 @@ Public Class clsLineasMedicion
             dr("idx") = idx
             dr("tabla") = "LineasMedicion"
             dr("id") = numUndo
-            dr("operacion") = iDHOperacion.DESPLAZAR_LINEAS_DEC
+            dr("operacion") = dhDECREMENTAR_POSICIONES
             dr("subId") = numDH_subId
             dr("campos") = campos
             dr.EndEdit()
@@ -756,7 +756,7 @@ Public Class clsLineasMedicion
             dr("idx") = idx
             dr("tabla") = "LineasMedicion"
             dr("id") = numUndo
-            dr("operacion") = iDHOperacion.DESPLAZAR_LINEAS_INC
+            dr("operacion") = dhINCREMENTAR_POSICIONES
             dr("subId") = numDH_subId
             dr("campos") = campos
             dr.EndEdit()

@@ -26,7 +26,7 @@ Module modKernel
             Try
                 ' Only the first character of the version string is compared. A version starting
                 ' with "6.2" sets windows8 and also windows_vista.
-                If CInt(My.Computer.Info.OSVersion.Substring(0, 1)) > 5 Then
+                If Environment.OSVersion.Platform <> PlatformID.Win32NT OrElse CInt(My.Computer.Info.OSVersion.Substring(0, 1)) > 5 Then
                     If My.Computer.Info.OSVersion.Substring(0, 3) = "6.2" Then
                         windows8 = True
                     End If
@@ -2022,6 +2022,23 @@ Module modKernel
             End If
         Catch ex As Exception
             AddLog("modKernel.AbrirPlantillaXLS_PMT: " & ex.Message)
+        End Try
+    End Sub
+    ''' <summary>
+    ''' Before an Excel export or template: the listings folder must exist, the Excel template must
+    ''' be in Plantillas and a program must be registered for .xls files; otherwise the user is told.
+    ''' </summary>
+    Public Sub ComprobarRequisitosExcel()
+        Try
+            CrearCarpeta(My.Application.Info.DirectoryPath & "\Temp\listados")
+            If Not ExisteArchivo(My.Application.Info.DirectoryPath & "\Plantillas\" & PLANTILLA_EXCEL) Then
+                MessageBox.Show("No se encuentra la plantilla " & PLANTILLA_EXCEL & " en la carpeta Plantillas." & vbCrLf & _
+                                "Reinstale el programa o consulte al servicio técnico.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            ElseIf Registry.ClassesRoot.OpenSubKey(".xls") Is Nothing Then
+                MessageBox.Show("Para esta opción es necesario tener instalado Microsoft Excel.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            End If
+        Catch ex As Exception
+            AddLog("modKernel.ComprobarRequisitosExcel: " & ex.Message)
         End Try
     End Sub
     Public Sub AbrirPlantillaEXCEL()

@@ -412,6 +412,167 @@ Partial Module modReports
 	
 	
 	''' <summary>
+	''' Listing CP: the budget open (A) against the budgets B and C chosen in frmReportCPCT, chapter
+	''' by chapter, each with the amounts of its measure type (tipoA/B/C: REAL, TIPO or CERT). The
+	''' chapters are A's as selected; with TODO, chapters found only in B or C follow them.
+	''' </summary>
+	Public Sub CargarListado_ComparativaPresupuestos()
+		Try
+			frmMain.ActivarBarraProgreso()
+			frmMain.Cursor = Cursors.WaitCursor
+		
+			rutaB = GetSetting("NORNEDOR", "Variables", "rutaB", "")
+			rutaC = GetSetting("NORNEDOR", "Variables", "rutaC", "")
+			tipoA = GetSetting("NORNEDOR", "Variables", "tipoA", "REAL")
+			tipoB = GetSetting("NORNEDOR", "Variables", "tipoB", "REAL")
+			tipoC = GetSetting("NORNEDOR", "Variables", "tipoC", "REAL")
+			pmtB = New clsPMTv8(rutaB, rutaB)
+			If rutaC <> "" Then pmtC = New clsPMTv8(rutaC, rutaC)
+		
+			cabecera1 = TLeft(pmt.GetOtrosDatos("cab1", ""), 100)
+			cabecera2 = TLeft(pmt.GetOtrosDatos("cab2", ""), 100)
+			fecha = pmt.GetOtrosDatos("fecha", "")
+			numero_pagina = CInt(pmt.GetOtrosDatos("pagina", "1"))
+			indices_por_codigo = pmt.GetOtrosDatos("con_indicesCap", "NO") = "SI"
+			con_logo = GetSetting("NORNEDOR", "Variables", "con_logo13", "SI") = "SI"
+			partidas_seleccionadas = ""
+		
+			CrearInformeBase_ComparativaPresupuestos()
+		
+			' Same logo lookup as the other listings.
+			ruta_logo = ""
+			If con_logo Then
+				If GetSetting("NORNEDOR", "Variables", "imgLogoAll", "NO") = "SI" Then ruta_logo = GetSetting("NORNEDOR", "Variables", "imagenLogo", "") Else ruta_logo = pmt.GetOtrosDatos("imagenLogo", "")
+				If Not ExisteArchivo(ruta_logo) Then ruta_logo = pmt.rutaAdjuntos & "\0\" & pmt.GetOtrosDatos("nombreImagenLogo", "")
+				If Not ExisteArchivo(ruta_logo) Then ruta_logo = ""
+			End If
+			If ruta_logo = "" Then EliminarArchivo("C:\DALRODEX\NORNEDOR\Temp\logo.jpg") Else CopiarArchivo(ruta_logo, "C:\DALRODEX\NORNEDOR\Temp\logo.jpg")
+		
+			Dim cmd As New OleDb.OleDbCommand("INSERT INTO otrosDatos(numListado, nombrePresupuesto, cab1, tituloA, cab2, fecha, pagina, tituloB, tituloC) VALUES(13, ?, ?, ?, ?, ?, ?, ?, ?)", informe_cnn)
+			cmd.Parameters.AddWithValue("@nombrePresupuesto", TLeft(pmt.GetOtrosDatos("NombreCabecera", pmt.titulo), 100))
+			cmd.Parameters.AddWithValue("@cab1", cabecera1)
+			cmd.Parameters.AddWithValue("@tituloA", TLeft(GetSetting("NORNEDOR", "Variables", "tituloA", ""), 100))
+			cmd.Parameters.AddWithValue("@cab2", cabecera2)
+			cmd.Parameters.AddWithValue("@fecha", fecha)
+			cmd.Parameters.AddWithValue("@pagina", numero_pagina)
+			cmd.Parameters.AddWithValue("@tituloB", TLeft(GetSetting("NORNEDOR", "Variables", "tituloB", ""), 100))
+			cmd.Parameters.AddWithValue("@tituloC", TLeft(GetSetting("NORNEDOR", "Variables", "tituloC", ""), 100))
+			cmd.ExecuteNonQuery()
+		
+			' The chapters of A as selected in the dialog, as CargarListado_ComparativaTextos does.
+			Dim sql As String = "SELECT idx FROM Descomposiciones WHERE [padre]=0 ORDER BY posicion"
+			If tipo_seleccion = "INTERVALO" Then
+				sql = "SELECT idx FROM Descomposiciones WHERE [padre]=0 AND [posicion]>=" & capitulo_inicial & " AND [posicion]<=" & capitulo_final & " ORDER BY posicion"
+			ElseIf tipo_seleccion.StartsWith("SELECCION") Then
+				sql = "SELECT idx FROM Descomposiciones WHERE (False"
+				For fila As Integer = 2 To frmGrid1.FlexGrid.Rows.Count - 2
+					If CLng(frmGrid1.FlexGrid.GetData(fila, "idx")) > 0 And frmGrid1.FlexGrid.Rows(fila).Selected Then sql &= " OR ([idx]=" & CLng(frmGrid1.FlexGrid.GetData(fila, "idx")) & ")"
+				Next
+				sql &= ") ORDER BY posicion"
+			End If
+			Dim ds As New DataSet
+			Dim da As New OleDb.OleDbDataAdapter(New OleDb.OleDbCommand(sql, pmt.cnn))
+			da.Fill(ds, "Capitulos")
+			Dim capitulos As New List(Of String)
+			For Each fila As DataRow In ds.Tables("Capitulos").Rows
+				capitulos.Add(pmt.Concepto(pmt.Partida(CLng(fila("idx"))).GetDataLong("hijo")).GetDataCodigo)
+			Next
+			If tipo_seleccion = "TODO" Then
+				For Each otro As clsPMTv8 In If(rutaC <> "", New clsPMTv8() {pmtB, pmtC}, New clsPMTv8() {pmtB})
+					For Each cap As String In CodigosCapitulos_ComparativaPresupuestos(otro)
+						If Not capitulos.Contains(cap) Then capitulos.Add(cap)
+					Next
+				Next
+			End If
+		
+			frmMain.IniciarBarraProgreso(capitulos.Count)
+			For i As Integer = 0 To capitulos.Count - 1
+				frmMain.AsignarPorcentajeProgreso(i)
+				Dim codigo As String = capitulos(i)
+				Dim nombre As String = ""
+				For Each p As clsPMTv8 In New clsPMTv8() {pmt, pmtB, pmtC}
+					If nombre = "" AndAlso p IsNot Nothing AndAlso (p Is pmt OrElse p Is pmtB OrElse rutaC <> "") AndAlso p.ExisteConcepto(codigo) Then nombre = p.Concepto(codigo).GetDataTextoCorto
+				Next
+				cmd = New OleDb.OleDbCommand("INSERT INTO Capitulos(codigo, nombre, importeA, importeB, importeC, id) VALUES(?, ?, ?, ?, ?, ?)", informe_cnn)
+				cmd.Parameters.AddWithValue("@codigo", codigo)
+				cmd.Parameters.AddWithValue("@nombre", TLeft(nombre, 100))
+				cmd.Parameters.AddWithValue("@importeA", ImporteCapitulo_ComparativaPresupuestos(pmt, codigo, tipoA))
+				cmd.Parameters.AddWithValue("@importeB", ImporteCapitulo_ComparativaPresupuestos(pmtB, codigo, tipoB))
+				cmd.Parameters.AddWithValue("@importeC", If(rutaC <> "", ImporteCapitulo_ComparativaPresupuestos(pmtC, codigo, tipoC), 0D))
+				cmd.Parameters.AddWithValue("@id", i + 1)
+				cmd.ExecuteNonQuery()
+			
+				' Each chapter gets its own id block, as in CargarListado_Comparativo.
+				Dim id As Long = (i + 1) * 10000 + 1
+				Dim sub_id As Integer = 1
+				CargarPartidasListado_ComparativaPresupuestos(codigo, codigo, i + 1, sub_id, 1, id)
+				System.Windows.Forms.Application.DoEvents()
+			Next
+			frmMain.txtInfo.Text = ""
+		
+			For Each tabla As String In New String() {"Preferencias", "PreferenciasSP"}
+				cmd = New OleDb.OleDbCommand("INSERT INTO " & tabla & "(con_presupuestoC, con_columna1, con_columna2, con_porcentajes, diferencia1, diferencia2, con_logo, con_numero_pagina) VALUES(?, ?, ?, ?, ?, ?, ?, ?)", informe_cnn)
+				cmd.Parameters.AddWithValue("@con_presupuestoC", rutaC <> "")
+				cmd.Parameters.AddWithValue("@con_columna1", GetSetting("NORNEDOR", "Variables", "con_columna1", "SI") = "SI")
+				cmd.Parameters.AddWithValue("@con_columna2", GetSetting("NORNEDOR", "Variables", "con_columna2", "NO") = "SI")
+				cmd.Parameters.AddWithValue("@con_porcentajes", GetSetting("NORNEDOR", "Variables", "con_porcentajes13", "SI") = "SI")
+				cmd.Parameters.AddWithValue("@diferencia1", GetSetting("NORNEDOR", "Variables", "diferencia1", "A-B"))
+				cmd.Parameters.AddWithValue("@diferencia2", GetSetting("NORNEDOR", "Variables", "diferencia2", "C-A"))
+				cmd.Parameters.AddWithValue("@con_logo", con_logo)
+				cmd.Parameters.AddWithValue("@con_numero_pagina", tabla = "Preferencias")
+				cmd.ExecuteNonQuery()
+			Next
+		
+			informe_ds = New DataSet
+			For Each tabla As String In New String() {"Capitulos", "otrosDatos", "PartidasCapitulos", "Preferencias", "PreferenciasSP"}
+				da = New OleDb.OleDbDataAdapter(New OleDb.OleDbCommand("SELECT * FROM " & tabla, informe_cnn))
+				da.Fill(informe_ds, tabla)
+			Next
+		
+			pmtB.Cerrar()
+			If rutaC <> "" Then pmtC.Cerrar()
+			frmMain.DesactivarBarraProgreso()
+			CargarVistaPrevia("CP")
+			frmMain.Cursor = Cursors.Default
+		Catch ex As Exception
+			frmMain.DesactivarBarraProgreso()
+			frmMain.Cursor = Cursors.Default
+			MessageBox.Show("Se produjo un error al cargar el listado. Consulte al servicio técnico.")
+			AddLog("modReports.CargarListado_ComparativaPresupuestos: " & ex.Message)
+		End Try
+	End Sub
+
+	''' <summary>
+	''' Codes of the top-level chapters of a budget, in order.
+	''' </summary>
+	Private Function CodigosCapitulos_ComparativaPresupuestos(ByVal p As clsPMTv8) As List(Of String)
+		Dim codigos As New List(Of String)
+		Dim ds As New DataSet
+		Dim da As New OleDb.OleDbDataAdapter(New OleDb.OleDbCommand("SELECT hijo FROM Descomposiciones WHERE [padre]=0 ORDER BY posicion", p.cnn))
+		da.Fill(ds, "Capitulos")
+		For Each fila As DataRow In ds.Tables("Capitulos").Rows
+			codigos.Add(p.Concepto(CLng(fila("hijo"))).GetDataCodigo)
+		Next
+		Return codigos
+	End Function
+
+	''' <summary>
+	''' Amount of a top-level chapter in a budget for a measure type; 0 when it lacks the chapter.
+	''' </summary>
+	Private Function ImporteCapitulo_ComparativaPresupuestos(ByVal p As clsPMTv8, ByVal codigo As String, ByVal tipo As String) As Decimal
+		If Not p.ExisteConcepto(codigo) Then Return 0
+		Dim cmd As New OleDb.OleDbCommand("SELECT idx FROM Descomposiciones WHERE [padre]=0 AND [hijo]=?", p.cnn)
+		cmd.Parameters.AddWithValue("@hijo", p.Concepto(codigo).GetDataLong("idx"))
+		Dim idx_partida As Long = TLng(If(cmd.ExecuteScalar, "").ToString)
+		If idx_partida <= 0 Then Return 0
+		Select Case tipo
+			Case "TIPO" : Return p.Partida(idx_partida).GetDataDecimal("imp_tipo")
+			Case "CERT" : Return p.Partida(idx_partida).GetDataDecimal("imp_cert")
+			Case Else : Return p.Partida(idx_partida).GetDataDecimal("imp_real")
+		End Select
+	End Function
+
+	''' <summary>
 	''' Opens informe_cnn on the Jet file at ruta_informe_base, where it stays open for all later
 	''' inserts, and creates the report tables. CREATE TABLE raises an error if a table already
 	''' exists, so the file must not contain these tables yet.

@@ -130,7 +130,7 @@ Module modTDB
                 Application.DoEvents()
             Next
             Using f As IO.Stream = File.Create(ruta_destino)
-                f.Write(BitsDescargados, 0, BitsDescargados.Length)
+                f.Write(BitsDescargados, 0, Tamano)
             End Using
             Return True
         Catch ex As System.Exception
@@ -827,4 +827,65 @@ Module modTDB
         End If
         Return dtTime
     End Function
+    ''' <summary>
+    ''' Text the server returns for a POST of the serial number to url; "<ERROR>" without connection.
+    ''' </summary>
+    Private Function ConsultarServidor(ByVal url As String) As String
+        Try
+            Dim peticion As HttpWebRequest = CType(WebRequest.Create(url), HttpWebRequest)
+            Dim cuerpo() As Byte = System.Text.Encoding.UTF8.GetBytes("num_serie=" & Uri.EscapeDataString(GetSetting("NORNEDOR", "CfgUser", "v9Key", "")))
+            peticion.Method = "POST"
+            peticion.ContentType = "application/x-www-form-urlencoded"
+            peticion.Timeout = 15000
+            Using flujo As Stream = peticion.GetRequestStream()
+                flujo.Write(cuerpo, 0, cuerpo.Length)
+            End Using
+            Using respuesta As WebResponse = peticion.GetResponse(), lector As New StreamReader(respuesta.GetResponseStream())
+                Return lector.ReadToEnd.Trim
+            End Using
+        Catch ex As Exception
+            AddLog("modTDB.ConsultarServidor(" & url & "): " & ex.Message)
+            Return "<ERROR>"
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' "<2017>" while the automatic budgets of this version are served, "<ERROR>" without connection.
+    ''' </summary>
+    Public Function GetVersionAutomaticos() As String
+        Return ConsultarServidor("http://www.vendor.example/app/web/ver_auto")
+    End Function
+
+    ''' <summary>
+    ''' The server's notice, HTML-encoded XML with the text in <MSG>.
+    ''' </summary>
+    Public Function GetMensajeAutomaticos() As String
+        Return ConsultarServidor("http://www.vendor.example/app/web/msg_auto")
+    End Function
+
+    ''' <summary>
+    ''' Asks the server for the latest version ("major.minor.build", as versionActual in modKernel)
+    ''' and offers its download page when it is newer. silencioso shows nothing unless there is one.
+    ''' </summary>
+    Public Sub ComprobarActualizacionesPendientes(ByVal silencioso As Boolean)
+        Try
+            Dim versionActual As String = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
+            Dim versionServidor As String = ConsultarServidor("http://www.downloads.example/v9/2017/version")
+            If versionServidor = "<ERROR>" Or versionServidor.Split("."c).Length < 3 Then
+                If Not silencioso Then MessageBox.Show("Error de conexión con el servidor. Inténtelo de nuevo más tarde.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            End If
+            pendiente_actualizacion = ValorVersion(versionServidor) > ValorVersion(versionActual)
+            If pendiente_actualizacion Then
+                If MessageBox.Show("Está disponible la versión " & versionServidor & " (tiene instalada la " & versionActual & ")." & vbCrLf & _
+                                   "¿Desea descargarla ahora?", "NORNEDOR", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
+                    Run_Explorer("http://www.downloads.example/v9/2017/", "", "")
+                End If
+            ElseIf Not silencioso Then
+                MessageBox.Show("Su versión " & versionActual & " está actualizada.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            End If
+        Catch ex As Exception
+            AddLog("modTDB.ComprobarActualizacionesPendientes: " & ex.Message)
+        End Try
+    End Sub
 End Module

@@ -465,9 +465,25 @@ Module modTools
     End Function
 
     Public Sub Run_Explorer(ByRef strFilePath As String, Optional ByRef strParms As String = "", Optional ByRef strDir As String = "")
-        ' Opens the file with its associated program; 5 is SW_SHOW.
-        ShellExecute(0, "Open", strFilePath, strParms, strDir, 5)
+        ' Opens the file with its associated program (xdg-open outside Windows).
+        Try
+            Process.Start(New ProcessStartInfo(strFilePath, strParms) With {.UseShellExecute = True, .WorkingDirectory = strDir})
+        Catch ex As Exception
+            AddLog("modTools.Run_Explorer: " & ex.Message)
+        End Try
     End Sub
+
+    ''' <summary>
+    ''' Interaction.Shell as the program uses it. Outside Windows a command that starts the program's
+    ''' own exe (a second instance with /w, /a, /s...) runs it under the mono that runs this one.
+    ''' </summary>
+    Public Function Shell(ByVal PathName As String, Optional ByVal Style As AppWinStyle = AppWinStyle.MinimizedFocus, Optional ByVal Wait As Boolean = False, Optional ByVal Timeout As Integer = -1) As Integer
+        Dim exe As String = Application.ExecutablePath
+        If Path.DirectorySeparatorChar = "\"c OrElse Not PathName.StartsWith(exe) Then Return Interaction.Shell(PathName, Style, Wait, Timeout)
+        Dim proceso As Process = Process.Start(Process.GetCurrentProcess.MainModule.FileName, Chr(34) & exe & Chr(34) & PathName.Substring(exe.Length))
+        If Wait Then proceso.WaitForExit(If(Timeout < 0, Integer.MaxValue, Timeout))
+        Return proceso.Id
+    End Function
 
     Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" _
     (ByVal hWnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, _
@@ -1150,7 +1166,7 @@ Module modTools
     Public Function GetMsg(ByVal id_msg As String) As XmlElement
         Try
             Dim doc As New XmlDocument
-            doc.Load(My.Application.Info.DirectoryPath & "\Ayuda\msgTT.xml")
+            doc.Load(RutaLocal(My.Application.Info.DirectoryPath & "\Ayuda\msgTT.xml"))
             Dim mensajes As XmlNodeList = doc.GetElementsByTagName("mensaje")
 
             Dim msg As XmlElement

@@ -46,6 +46,7 @@ Module modVarTypes
     Public auto_pmt As clsPMTv8
     Public catalog_pmt As clsPMTv8
     Public isTryUser As Boolean
+    Public userId As String
     '-------------------------------------------
     Public primera_ejecucion_2014 As Boolean = False
     Public insertandoF8 As Boolean = False 'para cargar un concepto con posibles F8 dentro usando LoadPartidaBase()
@@ -102,6 +103,10 @@ Module modVarTypes
     ' --------versiones--------------------------------------
     Public VER_NORNEDOR As String
     Public VER_PREOC As String
+    ''' <summary>
+    ''' Marker in the title of the bundled price base (designer text of tsbBase).
+    ''' </summary>
+    Public VER_PELVORO As String = "PREOC"
     Public version_parcial As String
     Public version_completa As String
     ' -----------------------------------------------------
@@ -268,5 +273,28 @@ Module modVarTypes
 
     Public agregando_bc3 As Boolean = False
     Public generando_auto_online As Boolean = False
+
+    ''' <summary>
+    ''' Column tipo of LineasMedicion/LineasCertificacion: 3 a formula line (as BC3 type "3"), 0 a
+    ''' normal one.
+    ''' </summary>
+    Public Enum ETipoLinea
+        Normal = 0
+        Formula = 3
+    End Enum
+
+    ''' <summary>
+    ''' Column modificado of a certification line edited while no certification is open.
+    ''' </summary>
+    Public Enum STATE
+        ACTUALIZADO = 1
+    End Enum
+
+    ''' <summary>
+    ''' Attachment position of the documents the BC3 import adds: the specifications go first.
+    ''' </summary>
+    Public Enum BC3_Ficheros_Adjuntos
+        AdPliegosCondiciones = 1
+    End Enum
 
 End Module

@@ -321,6 +321,117 @@ Partial Module modWeb
         frmMain.Cursor = Cursors.Default
     End Sub
 
+    '==================================
+    '
+    '   Generar URLs de los Adjuntos
+    '
+    '----------------------------------
+    ''' <summary>
+    ''' Points the url of every attached file at the place where GenerarAA_BaseURLs publishes it:
+    ''' web folder & code of the referenced concept & "/" & file name without "+", so that
+    ''' Descargar archivos adjuntos (pmt.GenerarAA) can fetch it again.
+    ''' </summary>
+    Sub GenerarURLsArchivosAdjuntos()
+        Try
+            Dim url_base As String = InputBox("Dirección web de la carpeta de archivos adjuntos publicada:", "NORNEDOR", _
+                                              GetSetting("NORNEDOR", "Settings", "urlAdjuntos", "http://www.fabricante.example/nornedor/web/adjuntos/"))
+            If url_base = "" Then Exit Sub
+            If Not url_base.EndsWith("/") Then url_base &= "/"
+            SaveSetting("NORNEDOR", "Settings", "urlAdjuntos", url_base)
+
+            pmt.UpdateDataSet("Adjuntos")
+            pmt.ClearDataSet("Adjuntos")
+            Dim ds As New DataSet
+            Dim adaptador As New OleDb.OleDbDataAdapter(New OleDb.OleDbCommand("SELECT idx, id_referencia, nombre_archivo FROM Adjuntos WHERE [titulo]<>'#' AND [nombre_archivo]<>''", pmt.cnn))
+            adaptador.Fill(ds, "Adjuntos")
+            Dim dvw As New DataView(ds.Tables("Adjuntos"))
+            frmMain.Cursor = Cursors.WaitCursor
+            frmMain.IniciarBarraProgreso(dvw.Count)
+            For pos As Integer = 0 To dvw.Count - 1
+                frmMain.AsignarPorcentajeProgreso(pos)
+                Dim id_referencia As Long = CLng(dvw(pos)("id_referencia"))
+                If pmt.ExisteConcepto(id_referencia) Then
+                    Dim cmd As New OleDb.OleDbCommand("UPDATE Adjuntos SET [url]=? WHERE [idx]=?", pmt.cnn)
+                    cmd.Parameters.AddWithValue("@url", url_base & pmt.Concepto(id_referencia).GetDataCodigo & "/" & dvw(pos)("nombre_archivo").ToString.Replace("+", ""))
+                    cmd.Parameters.AddWithValue("@idx", CLng(dvw(pos)("idx")))
+                    cmd.ExecuteNonQuery()
+                End If
+                Application.DoEvents()
+            Next
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+        Catch ex As Exception
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+            AddLog("modWeb.GenerarURLsArchivosAdjuntos: " & ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Number of a catalogue code, read as base 37 over "0-9A-Z" with each digit counted from 1,
+    ''' so different codes never share a number (e.g. "AAA" gives 11*37*37 + 11*37 + 11 = 15477).
+    ''' </summary>
+    Function IdentificadorCatalogo(ByVal codigo As String) As Long
+        Dim id As Long = 0
+        For Each c As Char In codigo.ToUpper
+            id = id * 37 + "0123456789ABCDEFGHIJKLMNOPQRSTUVWXYZ".IndexOf(c) + 1
+        Next
+        Return id
+    End Function
+
+    ''' <summary>
+    ''' Text to HTML for the web catalogue: the inverse of modTools.HTMLdecode ("&" first, so the
+    ''' entities added after it are not escaped again; line breaks become "<CR>").
+    ''' </summary>
+    Function THTML(ByVal texto As String) As String
+        Dim txt As String = If(texto, "")
+        txt = txt.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace(Chr(34), "&quot;")
+        txt = txt.Replace("«", "&#171;").Replace("»", "&#187;").Replace("€", "&#8364;").Replace("¿", "&#191;").Replace("·", "&#183;")
+        txt = txt.Replace("á", "&#225;").Replace("é", "&#233;").Replace("í", "&#237;").Replace("ó", "&#243;").Replace("ú", "&#250;")
+        txt = txt.Replace("Á", "&#193;").Replace("É", "&#201;").Replace("Í", "&#205;").Replace("Ó", "&#211;").Replace("Ú", "&#218;")
+        txt = txt.Replace("ç", "&#231;").Replace("Ç", "&#199;")
+        Return txt.Replace(vbCrLf, "<CR>")
+    End Function
+
+    ''' <summary>
+    ''' Product index: one HTML page "Indice productos\indice_productos.html" beside the open base,
+    ''' listing every concept that is not a chapter by code with its unit, short text and price.
+    ''' </summary>
+    Sub CrearIndiceConceptos()
+        Try
+            Dim ruta As String = pmt.rutaDirectorio & "\Indice productos\"
+            CrearCarpeta(ruta)
+            Dim ds As New DataSet
+            Dim adaptador As New OleDb.OleDbDataAdapter(New OleDb.OleDbCommand("SELECT idx FROM Conceptos WHERE [esCap]=False AND [codigo]<>'' ORDER BY [codigo]", pmt.cnn))
+            adaptador.Fill(ds, "Conceptos")
+            Dim dvw As New DataView(ds.Tables("Conceptos"))
+            Dim html As New StringBuilder
+            html.Append("<!DOCTYPE html>[=]<html>[=]<head>[=][»]<meta http-equiv=[']content-type['] content=[']text/html;charset=iso-8859-1[']>[=]")
+            html.Append("[»]<title>" & THTML(pmt.titulo) & " - Índice de productos</title>[=]</head>[=]<body style=[']font-family:arial;font-size:12px[']>[=]")
+            html.Append("[»]<table style=[']width:95%;margin-left:auto;margin-right:auto[']>[=]")
+            frmMain.Cursor = Cursors.WaitCursor
+            frmMain.IniciarBarraProgreso(dvw.Count)
+            For pos As Integer = 0 To dvw.Count - 1
+                frmMain.AsignarPorcentajeProgreso(pos)
+                Dim concepto As clsConcepto = pmt.Concepto(CLng(dvw(pos)("idx")))
+                html.Append("[»][»]<tr><td>" & THTML(concepto.GetDataCodigo) & "</td><td>" & THTML(concepto.GetDataUnidades) & "</td><td>" & _
+                            THTML(concepto.GetDataTextoCorto) & "</td><td style=[']text-align:right[']>" & Format(concepto.GetDataPrecio, "#,##0.00") & "</td></tr>[=]")
+                Application.DoEvents()
+            Next
+            html.Append("[»]</table>[=]</body></html>[=]")
+            Using sw As New StreamWriter(RutaLocal(ruta & "indice_productos.html"), False, Encoding.GetEncoding("iso-8859-1"))
+                sw.Write(html.ToString.Replace("[»]", vbTab).Replace("[']", Chr(34)).Replace("[=]", vbCrLf))
+            End Using
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+            MessageBox.Show("Índice creado en " & ruta, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Catch ex As Exception
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+            AddLog("modWeb.CrearIndiceConceptos: " & ex.Message)
+        End Try
+    End Sub
+
     '===================
     '
     '   Trocear textos

@@ -1,0 +1,136 @@
+' Stands in for System.Data.OleDb.OleDbDataAdapter and OleDbCommandBuilder of the Jet 4.0
+' provider. Fill and Update are ADO.NET's own (DbDataAdapter) over the OleDbCommand stand-in; the
+' builder writes the INSERT/UPDATE/DELETE of a single-table SELECT with '?' placeholders and
+' [bracketed] names, finding the rows by their primary key.
+Imports System.Data.Common
+
+Namespace Global.System.Data.OleDb
+
+    Public Class OleDbDataAdapter
+        Inherits DbDataAdapter
+
+        Public Event RowUpdating(ByVal sender As Object, ByVal e As RowUpdatingEventArgs)
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(ByVal selectCommand As OleDbCommand)
+            Me.SelectCommand = selectCommand
+        End Sub
+
+        Public Sub New(ByVal selectCommandText As String, ByVal selectConnection As OleDbConnection)
+            Me.SelectCommand = New OleDbCommand(selectCommandText, selectConnection)
+        End Sub
+
+        Public Shadows Property SelectCommand As OleDbCommand
+            Get
+                Return DirectCast(MyBase.SelectCommand, OleDbCommand)
+            End Get
+            Set(ByVal value As OleDbCommand)
+                MyBase.SelectCommand = value
+            End Set
+        End Property
+
+        Public Shadows Property InsertCommand As OleDbCommand
+            Get
+                Return DirectCast(MyBase.InsertCommand, OleDbCommand)
+            End Get
+            Set(ByVal value As OleDbCommand)
+                MyBase.InsertCommand = value
+            End Set
+        End Property
+
+        Public Shadows Property UpdateCommand As OleDbCommand
+            Get
+                Return DirectCast(MyBase.UpdateCommand, OleDbCommand)
+            End Get
+            Set(ByVal value As OleDbCommand)
+                MyBase.UpdateCommand = value
+            End Set
+        End Property
+
+        Public Shadows Property DeleteCommand As OleDbCommand
+            Get
+                Return DirectCast(MyBase.DeleteCommand, OleDbCommand)
+            End Get
+            Set(ByVal value As OleDbCommand)
+                MyBase.DeleteCommand = value
+            End Set
+        End Property
+
+        Protected Overrides Sub OnRowUpdating(ByVal value As RowUpdatingEventArgs)
+            RaiseEvent RowUpdating(Me, value)
+        End Sub
+    End Class
+
+    Public Class OleDbCommandBuilder
+        Inherits DbCommandBuilder
+
+        Public Sub New()
+            QuotePrefix = "["
+            QuoteSuffix = "]"
+            ' The rows are found by their key alone: the stored REAL/date texts of SQLite need not
+            ' compare equal to the values read back.
+            ConflictOption = ConflictOption.OverwriteChanges
+        End Sub
+
+        Public Sub New(ByVal adapter As OleDbDataAdapter)
+            Me.New()
+            DataAdapter = adapter
+        End Sub
+
+        Public Shadows Property DataAdapter As OleDbDataAdapter
+            Get
+                Return DirectCast(MyBase.DataAdapter, OleDbDataAdapter)
+            End Get
+            Set(ByVal value As OleDbDataAdapter)
+                MyBase.DataAdapter = value
+            End Set
+        End Property
+
+        Public Shadows Function GetInsertCommand() As OleDbCommand
+            Return DirectCast(MyBase.GetInsertCommand(), OleDbCommand)
+        End Function
+
+        Public Shadows Function GetUpdateCommand() As OleDbCommand
+            Return DirectCast(MyBase.GetUpdateCommand(), OleDbCommand)
+        End Function
+
+        Public Shadows Function GetDeleteCommand() As OleDbCommand
+            Return DirectCast(MyBase.GetDeleteCommand(), OleDbCommand)
+        End Function
+
+        Public Overrides Function QuoteIdentifier(ByVal unquotedIdentifier As String) As String
+            Return "[" & unquotedIdentifier & "]"
+        End Function
+
+        Protected Overrides Sub ApplyParameterInfo(ByVal parameter As DbParameter, ByVal row As DataRow, ByVal statementType As StatementType, ByVal whereClause As Boolean)
+        End Sub
+
+        Protected Overrides Function GetParameterName(ByVal parameterOrdinal As Integer) As String
+            Return "p" & parameterOrdinal
+        End Function
+
+        Protected Overrides Function GetParameterName(ByVal parameterName As String) As String
+            Return parameterName
+        End Function
+
+        Protected Overrides Function GetParameterPlaceholder(ByVal parameterOrdinal As Integer) As String
+            Return "?"
+        End Function
+
+        Protected Overrides Sub SetRowUpdatingHandler(ByVal adapter As DbDataAdapter)
+            Dim da As OleDbDataAdapter = DirectCast(adapter, OleDbDataAdapter)
+            If adapter Is MyBase.DataAdapter Then
+                RemoveHandler da.RowUpdating, AddressOf AlActualizarFila
+            Else
+                AddHandler da.RowUpdating, AddressOf AlActualizarFila
+            End If
+        End Sub
+
+        Private Sub AlActualizarFila(ByVal sender As Object, ByVal e As RowUpdatingEventArgs)
+            RowUpdatingHandler(e)
+        End Sub
+    End Class
+
+End Namespace

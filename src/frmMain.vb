@@ -46,9 +46,9 @@ Partial Public Class frmMain
     Friend WithEvents mnuListadoLC As ToolStripMenuItem
 
     ''' <summary>
-    ''' Private, so only code in frmMain's partial parts can read or set isOpening. It starts False.
+    ''' Private, so only code in frmMain's partial parts can read or set isOpening. It starts True, until the end of Load.
     ''' </summary>
-    Private isOpening As Boolean
+    Private isOpening As Boolean = True
     ''' <summary>
     ''' Public, unlike isOpening, so any code holding a reference to this form can read or change
     ''' it. Whatever it guards therefore depends on callers outside this class as well. It starts

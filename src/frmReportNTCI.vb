@@ -666,4 +666,20 @@ Public Class frmReportNTCI
 
         Me.Show()
     End Sub
+    ''' <summary>Removes the shown client from the stored client list and clears its details.</summary>
+    Private Sub btBorrarCliente_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btBorrarCliente.Click
+        Dim cliente As String = cbCliente.Text
+        If cliente = "" Then Exit Sub
+        cbCliente.Items.Remove(cliente)
+        Dim clientes As New List(Of String)
+        For Each c As Object In cbCliente.Items
+            clientes.Add(c.ToString)
+        Next
+        SaveSetting("NORNEDOR", "NTCI", "ntci.base_clientes", String.Join("|", clientes))
+        SaveSetting("NORNEDOR", "NTCI", cliente, "")
+        cbCliente.Text = ""
+        tbDatosCliente.Text = ""
+    End Sub
+
+
 End Class

@@ -1,0 +1,128 @@
+Imports System.IO
+Imports System.Threading
+Imports Xunit
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' What the tests share: one UI thread for every form (the program's default instances live on
+''' the thread that made them), the start of the program past the licence check, and the answer
+''' to the message boxes the program's code shows on its way.
+''' </summary>
+Public Module Entorno
+    Private hilo As Thread
+    Private ReadOnly cola As New System.Collections.Concurrent.BlockingCollection(Of Action)
+    Private iniciado As Boolean
+    Private WithEvents reloj As System.Windows.Forms.Timer
+
+    ''' <summary>The program's default form instances (frmMain, frmGrid1...) of the UI thread.</summary>
+    Friend ReadOnly Property Formas As BrateTo.My.MyProject.MyForms
+        Get
+            Return BrateTo.My.MyProject.Forms
+        End Get
+    End Property
+
+    ''' <summary>Answer given to each message box the program shows while a test runs.</summary>
+    Public Respuesta As DialogResult = DialogResult.OK
+    ''' <summary>Texts of the message boxes answered, in order.</summary>
+    Public ReadOnly Mensajes As New List(Of String)
+
+    ''' <summary>Runs accion on the UI thread and rethrows what it throws.</summary>
+    Public Sub EnUI(ByVal accion As Action)
+        If hilo Is Nothing Then
+            hilo = New Thread(AddressOf Bucle)
+            hilo.IsBackground = True
+            hilo.SetApartmentState(ApartmentState.STA)
+            hilo.Start()
+        End If
+        Dim fallo As Exception = Nothing
+        Using hecho As New ManualResetEventSlim(False)
+            cola.Add(Sub()
+                         Try
+                             accion()
+                         Catch ex As Exception
+                             fallo = ex
+                         Finally
+                             hecho.Set()
+                         End Try
+                     End Sub)
+            hecho.Wait()
+        End Using
+        If fallo IsNot Nothing Then Throw New Exception(fallo.Message, fallo)
+    End Sub
+
+    Private Sub Bucle()
+        reloj = New System.Windows.Forms.Timer With {.Interval = 200, .Enabled = True}
+        Do
+            Dim accion As Action = Nothing
+            If cola.TryTake(accion, 20) Then accion()
+            Application.DoEvents()
+        Loop
+    End Sub
+
+    ''' <summary>Lets the UI thread run its pending events for a while (timers, layout).</summary>
+    Public Sub Esperar(ByVal milisegundos As Integer)
+        EnUI(Sub()
+                 Dim fin As Date = Now.AddMilliseconds(milisegundos)
+                 Do While Now < fin
+                     Application.DoEvents()
+                     Thread.Sleep(10)
+                 Loop
+             End Sub)
+    End Sub
+
+    ' Message boxes run their own modal loop; this timer ticks inside it and answers them.
+    Private Sub reloj_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles reloj.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList
+            If f.GetType.Name = "MessageBoxForm" Then
+                Dim texto As String = String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text))
+                Dim campo = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                If campo IsNot Nothing Then texto = CStr(campo.GetValue(f))
+                Mensajes.Add(texto)
+                f.DialogResult = Respuesta
+                f.Close()
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The program's start past the licence check: IniciarPrograma runs its first steps (folders),
+    ''' stops at frmSerial without a key, and the steps after the check are taken here as
+    ''' IniciarPrograma takes them. Then EvaluarArgumentos(argumento).
+    ''' </summary>
+    Public Sub IniciarTrasLicencia(Optional ByVal argumento As String = "/z")
+        EnUI(Sub()
+                 If Not iniciado Then
+                     VER_NORNEDOR = "NORNEDOR 2017 v10.0"
+                     VER_PREOC = "PREOC 2017"
+                     version_parcial = "NORNEDOR 2017"
+                     version_completa = "NORNEDOR 2017 v10.0"
+                     Dim clave As String = GetSetting("NORNEDOR", "CfgUser", "v9Key", "")
+                     SaveSetting("NORNEDOR", "CfgUser", "v9Key", "")
+                     Try
+                         IniciarPrograma()
+                     Finally
+                         SaveSetting("NORNEDOR", "CfgUser", "v9Key", clave)
+                     End Try
+                     Formas.frmSerial.Hide()
+                     Dim dir As String = My.Application.Info.DirectoryPath
+                     xp_pmt = New clsPMTv8(dir & "\Temp\xp.pm7", dir & "\Temp\xp.pm7")
+                     null_pmt = New clsPMTv8(dir & "\Temp\db_null.pm7", dir & "\Temp\db_null.pm7")
+                     null_pmt.SetBasePrecios(True)
+                     simbolo_decimal = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+                     separador_miles = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberGroupSeparator
+                     GetType(clsPMTv8).Assembly.GetType("BrateTo.modKernel").GetMethod("CargarConfiguracionGeneral", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, Nothing)
+                     iniciado = True
+                 End If
+                 EvaluarArgumentos(argumento)
+             End Sub)
+        Esperar(300)
+    End Sub
+
+    ''' <summary>A new folder for one test's files, under the system's temporary folder.</summary>
+    Public Function CarpetaTemporal() As String
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "brateto_" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(dir)
+        Return dir
+    End Function
+End Module

@@ -56,7 +56,7 @@ Public Module Entorno
         Do
             Dim accion As Action = Nothing
             If cola.TryTake(accion, 20) Then accion()
-            Application.DoEvents()
+            Eventos()
         Loop
     End Sub
 
@@ -65,10 +65,20 @@ Public Module Entorno
         EnUI(Sub()
                  Dim fin As Date = Now.AddMilliseconds(milisegundos)
                  Do While Now < fin
-                     Application.DoEvents()
+                     Eventos()
                      Thread.Sleep(10)
                  Loop
              End Sub)
+    End Sub
+
+    ' An event that fails inside the window system's own code (Mono's MDI) is noted, not fatal.
+    Public ReadOnly ErroresEventos As New List(Of Exception)
+    Private Sub Eventos()
+        Try
+            Application.DoEvents()
+        Catch ex As Exception
+            ErroresEventos.Add(ex)
+        End Try
     End Sub
 
     ' Message boxes run their own modal loop; this timer ticks inside it and answers them.

@@ -24,6 +24,11 @@ Public Module Entorno
 
     ''' <summary>Answer given to each message box the program shows while a test runs.</summary>
     Public Respuesta As DialogResult = DialogResult.OK
+    ''' <summary>
+    ''' File name typed into the next open/save dialog the program shows (then it is cleared); with
+    ''' Nothing the dialog is cancelled.
+    ''' </summary>
+    Public RutaDialogo As String
     ''' <summary>Texts of the message boxes answered, in order.</summary>
     Public ReadOnly Mensajes As New List(Of String)
 
@@ -91,6 +96,19 @@ Public Module Entorno
                 Mensajes.Add(texto)
                 f.DialogResult = Respuesta
                 f.Close()
+            Else
+                Dim propietario = f.GetType.GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                Dim dialogo = If(propietario Is Nothing, Nothing, TryCast(propietario.GetValue(f), FileDialog))
+                If dialogo IsNot Nothing Then
+                    Dim campos = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                    If RutaDialogo Is Nothing Then
+                        CType(GetType(FileDialog).GetField("cancelButton", campos).GetValue(dialogo), Button).PerformClick()
+                    Else
+                        CType(GetType(FileDialog).GetField("fileNameComboBox", campos).GetValue(dialogo), ComboBox).Text = RutaDialogo
+                        RutaDialogo = Nothing
+                        CType(GetType(FileDialog).GetField("openSaveButton", campos).GetValue(dialogo), Button).PerformClick()
+                    End If
+                End If
             End If
         Next
     End Sub

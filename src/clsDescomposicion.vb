@@ -410,16 +410,19 @@ Public Class clsDescomposicion
     ''' round. '/' with a zero factor throws DivideByZeroException. Any other operacion leaves the
     ''' price unchanged but still stores it and flags esNuevo.
     ''' </summary>
-    Public Sub Operar(ByVal operacion As String, ByVal factor As Decimal)
+    Public Sub Operar(ByVal operacion As String, ByVal factor As Decimal, Optional ByVal hechos As List(Of Long) = Nothing)
         Dim id_hijo As Long
         Dim concepto As clsConcepto
         Dim precio As Decimal
+        ' An item used in several chapters has one price: it is operated on once.
+        If hechos Is Nothing Then hechos = New List(Of Long)
         For i = 0 To numeroHijos() - 1
             id_hijo = data_view.Item(i).Item("hijo")
             concepto = pmt_padre.Concepto(id_hijo)
             If concepto.esCapitulo Then
-                concepto.Descomposicion.Operar(operacion, factor)
-            Else
+                concepto.Descomposicion.Operar(operacion, factor, hechos)
+            ElseIf Not hechos.Contains(id_hijo) Then
+                hechos.Add(id_hijo)
                 precio = concepto.GetDataPrecio()
                 Select Case operacion
                     Case "*"

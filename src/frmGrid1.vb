@@ -146,6 +146,7 @@ Partial Public Class frmGrid1
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
     End Sub
 
     ''' <summary>

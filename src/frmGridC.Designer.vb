@@ -16,6 +16,7 @@ Partial Class frmGridC
 
     Public Sub New()
         InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
     End Sub
 
     'NOTA: el Diseñador de Windows Forms necesita el siguiente procedimiento

@@ -9,6 +9,12 @@ Imports System.IO
 ''' </summary>
 Public Class frmReportViewer
 
+    Public Sub New()
+        InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
+    End Sub
+
+
     ''' <summary>
     ''' Page margins in twips for the current listing. Only ConfigurarMargenes sets them, and the
     ''' logo and image positioning read them.

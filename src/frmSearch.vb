@@ -6,6 +6,12 @@ Imports BrateTo.clsConcepto
 Imports System.Data.OleDb
 
 Public Class frmSearch
+
+    Public Sub New()
+        InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
+    End Sub
+
     Dim ocultar_rutas_repetidas As Boolean
     Dim solo_palabras_completas As Boolean
     Dim coincidir_mayusculas_minusculas As Boolean

@@ -1,5 +1,12 @@
 Partial Public Class frmSpecialView
+
     Inherits System.Windows.Forms.Form
+
+    Public Sub New()
+        InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
+    End Sub
+
 
 #Region "Variables"
 

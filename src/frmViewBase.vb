@@ -58,6 +58,7 @@ Partial Public Class frmViewBase
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
     End Sub
 
     'Form overrides dispose to clean up the component list.

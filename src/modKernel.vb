@@ -47,6 +47,8 @@ Module modKernel
             id_session = Now.Year * 365 + Now.DayOfYear + Now.Second
             Dim carpeta As String = My.Application.Info.DirectoryPath & "\Presupuestos"
             If ExisteCarpeta(carpeta) = False Then CrearCarpeta(carpeta)
+            carpeta = My.Application.Info.DirectoryPath & "\Bases"
+            If ExisteCarpeta(carpeta) = False Then CrearCarpeta(carpeta)
             carpeta = My.Application.Info.DirectoryPath & "\Temp"
             If ExisteCarpeta(carpeta) = False Then CrearCarpeta(carpeta)
             carpeta = My.Application.Info.DirectoryPath & "\Temp\copias_seguridad"

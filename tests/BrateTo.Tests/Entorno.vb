@@ -57,6 +57,9 @@ Public Module Entorno
     End Sub
 
     Private Sub Bucle()
+        ' The program is written for Spanish settings (dates dd/MM/yyyy, decimal comma), as the README's start.
+        Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+        Thread.CurrentThread.CurrentUICulture = Thread.CurrentThread.CurrentCulture
         reloj = New System.Windows.Forms.Timer With {.Interval = 200, .Enabled = True}
         Do
             Dim accion As Action = Nothing

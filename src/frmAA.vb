@@ -13,7 +13,6 @@ Public Class frmAA
 
     Private Sub frmAA_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Me.MdiParent = frmMain
             ActualizarAdjuntos("")
         Catch ex As Exception
             AddLog("frmAA.Load: " & ex.Message)

@@ -8,12 +8,11 @@ Public Class frmAdjust
 
     Private Sub frmAdjust_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Me.MdiParent = frmMain
             lblImporteActual.Text = Format(pmt.totalReal, "#,##0.00")
             tbImporte.Text = ""
         Catch ex As Exception
             AddLog("frmAdjust.Load: " & ex.Message)
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
         End Try
     End Sub
 

@@ -9,7 +9,6 @@ Public Class frmApplyBase
 
     Private Sub frmApplyBase_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Me.MdiParent = frmMain
             cbSeleccion.Enabled = isOpen("frmGrid1") AndAlso frmGrid1.FlexGrid.Rows.Selected.Count > 0
             cbSeleccion.Checked = cbSeleccion.Enabled
         Catch ex As Exception

@@ -7,7 +7,6 @@ Imports System.Data.OleDb
 Public Class frmBaseCheck
 
     Private Sub frmBaseCheck_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.MdiParent = frmMain
         MostrarResumen()
     End Sub
 

@@ -8,7 +8,6 @@ Public Class frmConfigBase
 
     Private Sub frmConfigBase_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Me.MdiParent = frmMain
             If pmt IsNot Nothing AndAlso pmt.esBasePrecios AndAlso isOpen("frmGrid1") Then
                 base = pmt
             Else
@@ -16,7 +15,7 @@ Public Class frmConfigBase
             End If
             If base Is Nothing OrElse (base Is db_pmt AndAlso db_pmt.rutaOriginal = null_pmt.rutaOriginal) Then
                 MessageBox.Show("No hay ninguna base de precios cargada.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Me.Close()
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
             lblTitulo.Text = base.titulo
@@ -27,7 +26,7 @@ Public Class frmConfigBase
             tbDRS.Text = base.GetOtrosDatos("DRS", "3")
         Catch ex As Exception
             AddLog("frmConfigBase.Load: " & ex.Message)
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
         End Try
     End Sub
 

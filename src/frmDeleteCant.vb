@@ -4,10 +4,6 @@
 ''' </summary>
 Public Class frmDeleteCant
 
-    Private Sub frmDeleteCant_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.MdiParent = frmMain
-    End Sub
-
     Private Sub btCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCancelar.Click
         Me.Close()
     End Sub

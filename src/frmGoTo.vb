@@ -6,7 +6,6 @@ Public Class frmGoTo
 
     Private Sub frmGoTo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Me.MdiParent = frmMain
             cbCodigo.Items.Clear()
             For i As Integer = 0 To frmMain.mnuEditGoToHistory.DropDownItems.Count - 1
                 If frmMain.mnuEditGoToHistory.DropDownItems(i).Text <> "" Then

@@ -11,7 +11,6 @@ Public Class frmLongText
 
     Private Sub frmLongText_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Me.MdiParent = frmMain
             CargarTexto()
         Catch ex As Exception
             AddLog("frmLongText.Load: " & ex.Message)

@@ -5,7 +5,6 @@
 Public Class frmMultiply
 
     Private Sub frmMultiply_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.MdiParent = frmMain
         tbFactor.Text = "1"
         tbFactor.SelectAll()
     End Sub

@@ -17,6 +17,11 @@ Partial Class frmNotes
     'Requerido por el Diseñador de Windows Forms
     Private components As System.ComponentModel.IContainer
 
+    Public Sub New()
+        InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
+    End Sub
+
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
         Me.tbTexto = New System.Windows.Forms.TextBox()

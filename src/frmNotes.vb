@@ -8,7 +8,6 @@ Public Class frmNotes
 
     Private Sub frmNotes_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Me.MdiParent = frmMain
             CargarTexto()
         Catch ex As Exception
             AddLog("frmNotes.Load: " & ex.Message)

@@ -7,10 +7,6 @@ Imports System.Data.OleDb
 Public Class frmPropsAA
     Private id_adjunto As Long
 
-    Private Sub frmPropsAA_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.MdiParent = frmMain
-    End Sub
-
     Public Sub CargarAdjunto(ByVal idx As Long)
         Try
             id_adjunto = idx

@@ -10,7 +10,6 @@ Public Class frmReplace
     Private Const SEPARADORES As String = " .,\@/¿?()<>[]-*:¡!&+;"""
 
     Private Sub frmReplace_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.MdiParent = frmMain
         cbbAmbito.Items.Clear()
         cbbAmbito.Items.Add("Resumen")
         cbbAmbito.Items.Add("Texto largo")

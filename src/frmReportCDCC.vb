@@ -15,6 +15,7 @@ Public Class frmReportCDCC
 
 
     Private Sub frmReportCDCC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form is kept hidden while it is filled and only shown at the end of Load.
             Me.Visible = False

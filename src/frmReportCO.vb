@@ -5,6 +5,7 @@ Public Class frmReportCO
     ''' </summary>
     Dim isOpening As Boolean = True
     Private Sub frmReportCO_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form stays hidden until chapters and percentages are loaded, then Show makes it
             ' visible.

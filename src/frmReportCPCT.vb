@@ -17,6 +17,7 @@ Public Class frmReportCPCT
     ''' Carga el formulario y actualiza los controles.
     ''' </summary>
     Private Sub frmReportCPCT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form stays hidden while its controls are filled and is shown only at the end of
             ' a successful load.

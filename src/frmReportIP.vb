@@ -1,6 +1,7 @@
 Public Class frmReportIP
 
     Private Sub frmReportIP_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' Hidden until the checks pass, as in the other listing dialogs.
             Me.Visible = False

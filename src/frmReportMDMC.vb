@@ -20,6 +20,7 @@ Public Class frmReportMDMC
     End Sub
 
     Private Sub frmReportMDMC_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' Hidden while the options are filled in and shown at the end of Load. When Load
             ' returns early for an empty budget the form stays hidden.

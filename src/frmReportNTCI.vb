@@ -619,6 +619,7 @@ Public Class frmReportNTCI
     End Sub
 
     Private Sub frmReportNTCI_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
 
         ' The form stays hidden while it loads data and is shown at 917.
         Me.Visible = False

@@ -11,6 +11,7 @@ Public Class frmReportPC
     Dim isOpening As Boolean = True
 
     Private Sub frmReportPC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form stays hidden until the checks below pass; an empty budget or a zero real
             ' total returns before Me.Show.

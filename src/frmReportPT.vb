@@ -16,6 +16,7 @@ Public Class frmReportPT
     Private duracion_meses As Integer
 
     Private Sub frmReportPT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         'Seleccion del MDI parent, donde se visualizara el Informe
         Try
             ' The form stays hidden until every control is filled, then Show displays it.

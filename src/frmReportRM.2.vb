@@ -16,6 +16,7 @@ Partial Public Class frmReportRM
     ''' showing the form. Any exception closes the form and logs the message.
     ''' </summary>
     Private Sub frmReportRM_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
 
             Me.Visible = False

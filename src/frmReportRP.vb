@@ -21,6 +21,7 @@ Public Class frmReportRP
     Private pieDerBot As String
 
     Private Sub frmReportRP_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
 
         Try
             ' The form stays hidden while it is filled and is shown only at the end of Load.

@@ -28,6 +28,7 @@ Public Class frmReportRY
     End Sub
 
     Private Sub frmReportRY_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form stays hidden until every setting is loaded. A failure on the way closes it
             ' before it is ever shown.

@@ -6,6 +6,7 @@ Public Class frmReportUC
     Private isOpening As Boolean = True
 
     Private Sub frmReportUC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form stays hidden until the budget checks pass; it is shown only at the end of
             ' Load.

@@ -2631,7 +2631,7 @@ Module modBC3_Import
             ruta_pmt = pmt.rutaOriginal
         Else
             ruta_pmt = ruta_presupuesto.Substring(0, ruta_presupuesto.Length - 4) & ".pm7"
-            CopiarArchivo(My.Application.Info.DirectoryPath & "\Temp\fiebdc.ico", ruta_pmt & ".chk")
+            Try : IO.File.Create(ruta_pmt & ".chk").Close() : Catch ex As Exception : End Try   ' write probe (Temp\fiebdc.ico is not installed)
             If Not ExisteArchivo(ruta_pmt & ".chk") Then
                 ruta_pmt = My.Application.Info.DirectoryPath & "\Presupuestos\" & nombre_presupuesto & ".pm7"
             Else

@@ -1449,6 +1449,10 @@ Module modKernel
                 frmMain.tsbBase2.ToolTipText = "Visualizar la base " & frmMain.tsbBase2.Text
             End If
             frmMain.mnuBase3.Text = db_pmt.titulo
+            ' A base found again undoes the disabling done when none could be found.
+            frmMain.tsbBase.Enabled = True
+            frmMain.tsbBase2.Enabled = True
+            frmMain.mnuViewBaseFuente.Enabled = True
             ' The price tree is reloaded only if it was already loaded.
             If arbol_precios_cargado Then
                 frmViewBase.CargarBasePrecios()

@@ -570,6 +570,8 @@ Namespace Global.C1.Win.C1FlexGrid
             Dim r As New Row(_grid)
             lista.Insert(index, r)
             _grid.CambioFilas()
+            ' The cursor stays on its row, which moves down (RowColChange follows).
+            If _grid.Row >= index Then _grid.Row = _grid.Row + 1
             Return r
         End Function
 

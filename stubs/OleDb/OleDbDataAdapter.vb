@@ -104,6 +104,32 @@ Namespace Global.System.Data.OleDb
             Return "[" & unquotedIdentifier & "]"
         End Function
 
+        ' Jet hands a UNIQUE column as key information (the listings' Capitulos([codigo] UNIQUE));
+        ' SQLite's schema gives none, so a table without a primary key is keyed by a one-column unique index.
+        Protected Overrides Function GetSchemaTable(ByVal sourceCommand As DbCommand) As DataTable
+            Dim t As DataTable = MyBase.GetSchemaTable(sourceCommand)
+            If t.Rows.Count = 0 OrElse t.Select("IsKey = True").Length > 0 Then Return t
+            Dim cnn As Mono.Data.Sqlite.SqliteConnection = DirectCast(sourceCommand.Connection, OleDbConnection).sqlite
+            Dim indices As New DataTable, columnas As New DataTable
+            Using da As New Mono.Data.Sqlite.SqliteDataAdapter("PRAGMA index_list([" & t.Rows(0)("BaseTableName").ToString & "])", cnn)
+                da.Fill(indices)
+            End Using
+            For Each indice As DataRow In indices.Select("unique = 1")
+                columnas.Clear()
+                Using da As New Mono.Data.Sqlite.SqliteDataAdapter("PRAGMA index_info([" & indice("name").ToString & "])", cnn)
+                    da.Fill(columnas)
+                End Using
+                If columnas.Rows.Count = 1 Then
+                    For Each fila As DataRow In t.Select("BaseColumnName = '" & columnas.Rows(0)("name").ToString & "'")
+                        fila("IsKey") = True
+                        fila("IsUnique") = True
+                    Next
+                    Exit For
+                End If
+            Next
+            Return t
+        End Function
+
         Protected Overrides Sub ApplyParameterInfo(ByVal parameter As DbParameter, ByVal row As DataRow, ByVal statementType As StatementType, ByVal whereClause As Boolean)
         End Sub
 

@@ -336,7 +336,7 @@ Partial Public Class frmGrid1
 
             ' At the top level there is no parent concept to flag or recalculate.
             If ruta_grid1 <> "/" Then
-                pmt.Concepto(GetLastNode(ruta_grid1)).SetDataBoolean("esNuevo", True)
+                pmt.Concepto(CLng(GetLastNode(ruta_grid1))).SetDataBoolean("esNuevo", True)
                 pmt.ActualizarPresupuesto()
             End If
 

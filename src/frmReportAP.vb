@@ -1,18 +1,16 @@
 Public Class frmReportAP
 
     Private Sub frmReportAP_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' Hidden until the checks pass, as in the other listing dialogs.
             Me.Visible = False
             modKernel.UpdateDataSetPMT()
             numero_listado = 14
-            Me.MdiParent = frmMain
 
             ' The listing is built from the grid row selected in frmGrid1.
             If Not isOpen("frmGrid1") OrElse frmGrid1.FlexGrid.Row < 2 Then
                 MessageBox.Show("Seleccione primero una partida del presupuesto.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Me.Close()
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
             modTools.DesactivarEntorno()
@@ -38,7 +36,7 @@ Public Class frmReportAP
             frmReports.CargarLogo(cbLogotipo)
             Me.Show()
         Catch ex As Exception
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportAP.Load: " & ex.Message)
         End Try
     End Sub

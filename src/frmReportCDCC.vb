@@ -15,14 +15,12 @@ Public Class frmReportCDCC
 
 
     Private Sub frmReportCDCC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form is kept hidden while it is filled and only shown at the end of Load.
             Me.Visible = False
             UpdateDataSetPMT()
 
             numero_listado = 2
-            Me.MdiParent = frmMain
             ' With no chapters the range combos would be empty, and setting SelectedIndex = 0 in
             ' CargarCapitulos would throw. Loading stops before that.
             If pmt.numeroCapitulos = 0 Then
@@ -197,7 +195,7 @@ Public Class frmReportCDCC
             isOpening = False
 
         Catch ex As Exception
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportCDCC.Load: " & ex.Message)
         End Try
     End Sub

@@ -5,7 +5,6 @@ Public Class frmReportCO
     ''' </summary>
     Dim isOpening As Boolean = True
     Private Sub frmReportCO_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form stays hidden until chapters and percentages are loaded, then Show makes it
             ' visible.
@@ -13,7 +12,6 @@ Public Class frmReportCO
             Call modKernel.UpdateDataSetPMT()
             pmt.UpdateDataSet("PMT")
             numero_listado = 18
-            MdiParent = frmMain
             If pmt.numeroCapitulos() = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
@@ -31,7 +29,7 @@ Public Class frmReportCO
             Me.Show()
         Catch ex As Exception
             ' The form is closed before the error is logged.
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportCO.Load: " + ex.Message)
         End Try
     End Sub

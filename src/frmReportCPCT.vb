@@ -10,6 +10,7 @@ Public Class frmReportCPCT
         MyBase.New()
         isOpening = True
         InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
     End Sub
 
 
@@ -17,7 +18,6 @@ Public Class frmReportCPCT
     ''' Carga el formulario y actualiza los controles.
     ''' </summary>
     Private Sub frmReportCPCT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form stays hidden while its controls are filled and is shown only at the end of
             ' a successful load.
@@ -26,7 +26,6 @@ Public Class frmReportCPCT
             ' 13 is the index into pagina_listado and matches the "13" suffix of the
             ' con_porcentajes13 and con_logo13 settings.
             numero_listado = 13
-            Me.MdiParent = frmMain
 
             ' Must run before CargarCapitulos, which sets cbDesde.SelectedIndex = 0 and would
             ' throw on an empty list. Leaving here skips DesactivarEntorno, while FormClosed still
@@ -173,7 +172,7 @@ Public Class frmReportCPCT
 
         Catch ex As Exception
             ' Any failure while loading closes the form and logs the message.
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportCPCT.Load: " & ex.Message)
         End Try
     End Sub

@@ -1,16 +1,14 @@
 Public Class frmReportCT
 
     Private Sub frmReportCT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' Hidden until the checks pass, as in the other listing dialogs.
             Me.Visible = False
             modKernel.UpdateDataSetPMT()
-            Me.MdiParent = frmMain
 
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Me.Close()
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
             modTools.DesactivarEntorno()
@@ -18,7 +16,7 @@ Public Class frmReportCT
             tbRutaB.Text = GetSetting("NORNEDOR", "Variables", "rutaB", "")
             Me.Show()
         Catch ex As Exception
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportCT.Load: " & ex.Message)
         End Try
     End Sub

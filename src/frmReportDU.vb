@@ -1,23 +1,21 @@
 Public Class frmReportDU
 
     Private Sub frmReportDU_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' Hidden until the checks pass, as in the other listing dialogs.
             Me.Visible = False
             modKernel.UpdateDataSetPMT()
             numero_listado = 6
-            Me.MdiParent = frmMain
 
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Me.Close()
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
             ' The chapters of this listing are the unit-price chapters of the price base.
             If db_pmt Is Nothing Then
                 MessageBox.Show("No hay ninguna base de precios abierta.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Me.Close()
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
             modTools.DesactivarEntorno()
@@ -31,7 +29,7 @@ Public Class frmReportDU
             frmReports.CargarLogo(cbLogotipo)
             Me.Show()
         Catch ex As Exception
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportDU.Load: " & ex.Message)
         End Try
     End Sub

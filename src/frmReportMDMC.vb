@@ -16,11 +16,11 @@ Public Class frmReportMDMC
 
         ' Esta llamada es exigida por el diseñador
         InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
 
     End Sub
 
     Private Sub frmReportMDMC_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' Hidden while the options are filled in and shown at the end of Load. When Load
             ' returns early for an empty budget the form stays hidden.
@@ -32,7 +32,6 @@ Public Class frmReportMDMC
             ' Slot 0 of pagina_listado belongs to this listing. It is read when the form opens and
             ' written in GuardarOpciones.
             numero_listado = 0
-            Me.MdiParent = frmMain
 
 
             'si el presupuesto está vacío
@@ -268,7 +267,7 @@ Public Class frmReportMDMC
         Catch ex As Exception
             ' Any failure while loading closes the form and only logs the message; the user sees
             ' no dialog. Closing runs FormClosed, which calls ActivarEntorno.
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportMDMC.Load: " & ex.Message)
         End Try
         '

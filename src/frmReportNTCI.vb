@@ -619,7 +619,6 @@ Public Class frmReportNTCI
     End Sub
 
     Private Sub frmReportNTCI_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
 
         ' The form stays hidden while it loads data and is shown at 917.
         Me.Visible = False
@@ -627,7 +626,6 @@ Public Class frmReportNTCI
 
         numero_listado = 0
 
-        Me.MdiParent = frmMain
 
         tbNumeroPresupuesto.Text = pmt.GetOtrosDatos("ntci.numeroPresupuesto", pmt.titulo)
         ' The default date has an unpadded day and a two-digit month. Day 5 of month 3 gives

@@ -11,7 +11,6 @@ Public Class frmReportPC
     Dim isOpening As Boolean = True
 
     Private Sub frmReportPC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form stays hidden until the checks below pass; an empty budget or a zero real
             ' total returns before Me.Show.
@@ -19,7 +18,6 @@ Public Class frmReportPC
 
             UpdateDataSetPMT()
             numero_listado = 4
-            Me.MdiParent = frmMain
 
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -70,7 +68,7 @@ Public Class frmReportPC
             Me.Show()
             isOpening = False
         Catch er As Exception
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportPC.Load: " & er.Message)
         End Try
 

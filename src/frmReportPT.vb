@@ -16,7 +16,6 @@ Public Class frmReportPT
     Private duracion_meses As Integer
 
     Private Sub frmReportPT_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         'Seleccion del MDI parent, donde se visualizara el Informe
         Try
             ' The form stays hidden until every control is filled, then Show displays it.
@@ -26,7 +25,6 @@ Public Class frmReportPT
             ' This index selects this report's slot in pagina_listado. The user-setting keys
             ' ending in "9" belong to the same report.
             numero_listado = 9
-            MdiParent = frmMain
 
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -7,7 +7,6 @@ Partial Public Class frmReportRC
     Inherits System.Windows.Forms.Form
 
     Private Sub frmReportRC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form stays hidden while it fills and only appears through Show at the end of a
             ' load that succeeds. The empty-budget exit and the error path never show it.
@@ -15,7 +14,6 @@ Partial Public Class frmReportRC
             UpdateDataSetPMT()
             numero_listado = 3
 
-            MdiParent = frmMain
 
             ' Nothing is printed for a budget with no chapters. This exit comes before
             ' DesactivarEntorno and before Show.

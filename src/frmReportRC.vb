@@ -104,6 +104,7 @@ Partial Public Class frmReportRC
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
     End Sub
 
     'Form reemplaza a Dispose para limpiar la lista de componentes.

@@ -16,7 +16,6 @@ Partial Public Class frmReportRM
     ''' showing the form. Any exception closes the form and logs the message.
     ''' </summary>
     Private Sub frmReportRM_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
 
             Me.Visible = False
@@ -29,7 +28,6 @@ Partial Public Class frmReportRM
             Else
                 Me.Text = "Opciones de la HOJA RESUMEN DEL PRESUPUESTO"
             End If
-            Me.MdiParent = frmMain
 
 
             ' Exits before DesactivarEntorno, so an empty budget never disables the environment.
@@ -260,7 +258,7 @@ Partial Public Class frmReportRM
         Catch ex As Exception
             ' Closing first raises FormClosed, which calls ActivarEntorno and re-enables the
             ' environment disabled at load. The log entry follows.
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportRM.Load: " & ex.Message)
         End Try
     End Sub

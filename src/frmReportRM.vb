@@ -122,6 +122,7 @@ Partial Public Class frmReportRM
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
     End Sub
 
 End Class

@@ -10,7 +10,6 @@ Public Class frmReportRMni
     End Sub
 
     Private Sub frmReportRMni_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.MdiParent = frmMain
 
         frmReportRM.Enabled = False
         tbNotaInferior.Text = frmReportRM.tbNotaInferior.Text

@@ -10,7 +10,6 @@ Public Class frmReportRMns
     End Sub
 
     Private Sub frmReportRMns_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Me.MdiParent = frmMain
 
         frmReportRM.Enabled = False
         tbNotaSuperior.Text = frmReportRM.tbNotaSuperior.Text

@@ -22,8 +22,6 @@ Public Class frmReportRMoc
     End Sub
 
     Private Sub frmReportRMoc_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
-        Me.MdiParent = frmMain
         Me.Visible = False
         ' The report window stays disabled while this form is open; FormClosed turns it back on.
         frmReportRM.Enabled = False

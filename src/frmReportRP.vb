@@ -21,7 +21,6 @@ Public Class frmReportRP
     Private pieDerBot As String
 
     Private Sub frmReportRP_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
 
         Try
             ' The form stays hidden while it is filled and is shown only at the end of Load.
@@ -34,7 +33,6 @@ Public Class frmReportRP
             numero_listado = 5
 
             'Mostramos la ventana en el centro del MDI
-            Me.MdiParent = frmMain
 
             ' An empty budget ends the load here. The form is still hidden, and DesactivarEntorno
             ' has not run yet.
@@ -185,7 +183,7 @@ Public Class frmReportRP
         Catch ex As Exception
             ' Any load failure closes the form. This still raises FormClosed, so ActivarEntorno
             ' runs.
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportRP.Load: " & ex.Message)
         End Try
 

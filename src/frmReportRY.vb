@@ -28,14 +28,12 @@ Public Class frmReportRY
     End Sub
 
     Private Sub frmReportRY_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form stays hidden until every setting is loaded. A failure on the way closes it
             ' before it is ever shown.
             Me.Visible = False
             UpdateDataSetPMT()
             numero_listado = 18
-            Me.MdiParent = frmMain
             cbOrden.Items.Add("A-Z")
             cbOrden.Items.Add("Por fecha")
             cbOrden.Items.Add("Por importe")
@@ -69,7 +67,7 @@ Public Class frmReportRY
             tbTitulo.Text = pmt.GetOtrosDatos("titulo_proyecto", "")
             Me.Show()
         Catch ex As Exception
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportRM.Load: " & ex.Message)
         End Try
     End Sub

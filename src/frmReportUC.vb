@@ -6,7 +6,6 @@ Public Class frmReportUC
     Private isOpening As Boolean = True
 
     Private Sub frmReportUC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' The form stays hidden until the budget checks pass; it is shown only at the end of
             ' Load.
@@ -18,7 +17,6 @@ Public Class frmReportUC
             ' for it.
             numero_listado = 10
 
-            Me.MdiParent = frmMain
 
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -70,7 +68,7 @@ Public Class frmReportUC
 
         Catch ex As Exception
             ' Any failure during Load closes the dialog before logging.
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             Call AddLog("frmReportUC.Load: " & ex.Message)
         End Try
     End Sub

@@ -1,18 +1,16 @@
 Public Class frmReportVC
 
     Private Sub frmReportVC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Try
             ' Hidden until the checks pass, as in the other listing dialogs.
             Me.Visible = False
             modKernel.UpdateDataSetPMT()
             numero_listado = 15
-            Me.MdiParent = frmMain
 
             ' The listing prints the rows selected in the special view.
             If Not isOpen("frmSpecialView") OrElse frmSpecialView.FlexGrid.Rows.Selected.Count = 0 Then
                 MessageBox.Show("Seleccione primero los conceptos a imprimir.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Me.Close()
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
             modTools.DesactivarEntorno()
@@ -26,7 +24,7 @@ Public Class frmReportVC
             frmReports.CargarLogo(cbLogotipo)
             Me.Show()
         Catch ex As Exception
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
             AddLog("frmReportVC.Load: " & ex.Message)
         End Try
     End Sub

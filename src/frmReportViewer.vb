@@ -43,11 +43,9 @@ Public Class frmReportViewer
     ''' window height less 95 pixels, and shown with the main menu and toolbar disabled.
     ''' </summary>
     Private Sub frmReportViewer_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-        If Me.IsMdiChild Then Exit Sub ' Mono raises Load again at the Show below, the window being made anew by MdiParent
         Me.Visible = False
         My.Application.DoEvents()
 
-        Me.MdiParent = frmMain
         frmMain.ssBarraEstado.Height = 0
 
         '

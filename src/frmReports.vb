@@ -8,7 +8,6 @@ Public Class frmReports
 
     Private Sub frmReports_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Me.MdiParent = frmMain
             lbListados.Items.Clear()
             ' Separators are skipped; only the listings the menu offers now are shown.
             For Each item As ToolStripItem In frmMain.mnuImprimir.DropDownItems

@@ -55,6 +55,7 @@
 
         ' Llamada necesaria para el diseñador.
         InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
     End Sub
 
 End Class

@@ -63,7 +63,7 @@ Public Class frmTransform
             esCapitulo = True 'para el caso en el que no haya partidas en la raíz
         Else
             ' A node counts as a chapter only when it contains subchapters.
-            esCapitulo = pmt.Concepto(GetLastNode(ruta_grid1)).contieneSubcapitulos
+            esCapitulo = pmt.Concepto(CLng(GetLastNode(ruta_grid1))).contieneSubcapitulos
         End If
 
         '--Si es capítulo, seleccionar el intervalo de capítulos completo

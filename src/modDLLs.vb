@@ -104,7 +104,11 @@ Module modDLLs
     End Function
 
     Public Sub CloseDLL()
-        FreeLibrary(ModuleHandle) 'libera la .dll de la memoria
+        Try
+            FreeLibrary(ModuleHandle) 'libera la .dll de la memoria
+        Catch ex As Exception
+            AddLog("modDLLs.CloseDLL: " & ex.Message)
+        End Try
     End Sub
 #End Region
 

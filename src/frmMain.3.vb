@@ -374,7 +374,7 @@ Partial Public Class frmMain
             If (version_desarrolladores) Then
                 MessageBox.Show("Debe cerrar primero el presupuesto actual.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             ElseIf (version_super_usuario) Then
-                Shell(Application.ExecutablePath + " ""CLAVE_SUPERUSUARIO""", AppWinStyle.MinimizedFocus)
+                Shell(Application.ExecutablePath + " ""<superuser-argument>""", AppWinStyle.MinimizedFocus)
             Else
                 Shell(Application.ExecutablePath + " /m", AppWinStyle.MinimizedFocus)
             End If
@@ -392,7 +392,7 @@ Partial Public Class frmMain
             ElseIf (version_super_usuario) Then
                 ' Unlike New, Open minimizes this window before starting the other instance.
                 Me.WindowState = FormWindowState.Minimized
-                Shell(Application.ExecutablePath + " ""CLAVE_SUPERUSUARIO""", AppWinStyle.MinimizedFocus)
+                Shell(Application.ExecutablePath + " ""<superuser-argument>""", AppWinStyle.MinimizedFocus)
             Else
                 Me.WindowState = FormWindowState.Minimized
                 Shell(Application.ExecutablePath + " /a", AppWinStyle.MinimizedFocus)

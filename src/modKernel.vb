@@ -2018,7 +2018,7 @@ Module modKernel
             extension = ".xls"
             oLlave = Registry.ClassesRoot.OpenSubKey(extension)
             tipo = oLlave.GetValue("").ToString 'Ej: Excel.Sheet.8
-            oLlave = Registry.ClassesRoot.OpenSubKey("\" & tipo & "\\shell\open\command\")
+            oLlave = Registry.ClassesRoot.OpenSubKey(tipo & "\shell\open\command")
             Pref = oLlave.GetValue("").ToString
             If Pref <> "" Then
                 Pref = Pref & " " & Chr(34) & ruta_xlt & Chr(34)

@@ -298,6 +298,7 @@ Partial Module modReports
             texto_final = texto_final & "</BODY></HTML>"
             texto_final = texto_final.Replace("[»]", vbTab).Replace("[']", Chr(34)).Replace("[=]", vbNewLine)
             texto_final = texto_final.Replace("[ ]", "&nbsp;")
+            If Not ExisteCarpeta(pmt.rutaAdjuntos) Then CrearCarpeta(pmt.rutaAdjuntos)
             path_informe = pmt.rutaAdjuntos & "\listado_imagenes.html"
             ' FileMode.Create empties or creates the file before it is reopened for writing.
             ' Without it, a shorter listing written over an older one would leave the old file's

@@ -69,7 +69,7 @@ Partial Module modReports
             cmd = New OleDbCommand(cadena_opciones, informe_cnn)
             cmd.ExecuteNonQuery()
 
-            cadena_opciones = "INSERT INTO Preferencias(con_porcentajes, con_logo, con_numero_pagina, con_puntos, con_pch) " & _
+            cadena_opciones = "INSERT INTO PreferenciasSP(con_porcentajes, con_logo, con_numero_pagina, con_puntos, con_pch) " & _
             " VALUES(" & con_porcentajes & ", " & con_logo & ", False, False, " & con_pch & ")"
             cmd = New OleDbCommand(cadena_opciones, informe_cnn)
             cmd.ExecuteNonQuery()
@@ -381,7 +381,7 @@ Partial Module modReports
             rutaB = GetSetting("NORNEDOR", "Variables", "rutaB", "REAL")
 
             contenido = "<HTML><HEAD><TITLE>Comparativa de textos</TITLE><HEAD>[=]"
-            contenido &= "<BODY style=['']background:white['']>[=]"
+            contenido &= "<BODY style=[']background:white[']>[=]"
 
             'definimos el sql que determina los capitulos (padres) a listar
             If tipo_seleccion = "TODO" Then
@@ -454,8 +454,8 @@ Partial Module modReports
 
                 'si hay elementos a listar se incluye el capitulo
                 If sql <> "" Then
-                    contenido &= "<br/><div style=['']padding:3px;background:darkblue;color:white;width:900px;text-indent:10px;['']>"
-                    contenido &= "<span style=['']font-family:tahoma;font-size:18px;font-weight:bold['']>[=]"
+                    contenido &= "<br/><div style=[']padding:3px;background:darkblue;color:white;width:900px;text-indent:10px;[']>"
+                    contenido &= "<span style=[']font-family:tahoma;font-size:18px;font-weight:bold[']>[=]"
                     contenido &= codigo & " " & texto_corto & "</span></div>[=]"
                     contenido &= sql
                 End If

@@ -52,8 +52,13 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
             datos_propios = True
         End Sub
 
+        ''' <summary>
+        ''' A layout names its tables; without one, a document given no data has one unnamed table that
+        ''' stands for them until its Location is pointed at an XML data file.
+        ''' </summary>
         Public ReadOnly Property Database As Database
             Get
+                If Not datos_propios AndAlso base_datos.Tables.Count = 0 Then base_datos.Tables.Agregar(New Table("", New DataTable))
                 Return base_datos
             End Get
         End Property
@@ -212,7 +217,22 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
         End Property
 
         Friend Sub Agregar(ByVal t As Table)
+            t.Propietario = Me
             lista.Add(t)
+        End Sub
+
+        ''' <summary>
+        ''' Fills the tables from an XML data file (DataSet.WriteXml): each table of the file fills the
+        ''' table of that name, or is added; the unnamed table of a document without layout goes.
+        ''' </summary>
+        Friend Sub LeerXml(ByVal ruta As String)
+            Dim ds As New DataSet
+            ds.ReadXml(ruta)
+            lista.RemoveAll(Function(t) t.Name = "")
+            For Each dt As DataTable In ds.Tables
+                Dim t As Table = lista.Find(Function(x) String.Compare(x.Name, dt.TableName, True) = 0)
+                If t Is Nothing Then Agregar(New Table(dt.TableName, dt)) Else t.SetDataSource(dt)
+            Next
         End Sub
     End Class
 
@@ -224,6 +244,7 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
         Friend Datos As DataTable
         Private ubicacion As String = ""
         Private campos As Fields
+        Friend Propietario As Tables
 
         Friend Sub New(ByVal nombre As String, ByVal datos As DataTable)
             Me.nombre = nombre
@@ -238,7 +259,8 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
         End Property
 
         ''' <summary>
-        ''' Where the table's data lives. Kept only: the stand-in renders the data it was given.
+        ''' Where the table's data lives. An XML data file is read into the report's tables; other
+        ''' locations are kept only.
         ''' </summary>
         Public Property Location As String
             Get
@@ -246,6 +268,7 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
             End Get
             Set(ByVal value As String)
                 ubicacion = value
+                If value.EndsWith(".xml", StringComparison.OrdinalIgnoreCase) AndAlso File.Exists(value) AndAlso Propietario IsNot Nothing Then Propietario.LeerXml(value)
             End Set
         End Property
 
@@ -256,10 +279,10 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
         End Property
 
         ''' <summary>
-        ''' Fills this table (it keeps its name) with a copy of another DataTable.
+        ''' Fills this table (it keeps its name) with a copy of another DataTable; Nothing leaves it without rows.
         ''' </summary>
         Public Sub SetDataSource(ByVal val As Object)
-            Datos = CType(val, DataTable).Copy()
+            Datos = If(val Is Nothing, Datos.Clone(), CType(val, DataTable).Copy())
             campos = New Fields(Datos)
         End Sub
     End Class

@@ -13,6 +13,8 @@
 '   ALTER TABLE t DROP [COLUMN] c        -> ALTER TABLE t DROP COLUMN c
 '   ALTER TABLE t ADD PRIMARY KEY(c)     -> the table is rebuilt with the key
 '   SELECT * INTO t FROM s ...           -> CREATE TABLE t (the columns of s, no keys) + INSERT
+'   CREATE TABLE, real/currency columns  -> + triggers storing a text such as '12,5' as the number
+'                                           it reads in the current culture (JETNUM), as Jet does
 Imports System.Text
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
@@ -28,6 +30,7 @@ Namespace Global.System.Data.OleDb
             If registradas Then Return
             registradas = True
             SqliteFunction.RegisterFunction(GetType(JetLike))
+            SqliteFunction.RegisterFunction(GetType(JetNum))
         End Sub
 
         ''' <summary>The "Data Source" of a Jet connection string, as a path SQLite can open.</summary>
@@ -103,6 +106,21 @@ Namespace Global.System.Data.OleDb
             End If
 
             res.Add(Desenmascarar(m, literales))
+            g = Regex.Match(m, "^CREATE\s+TABLE\s+\[?(\w+)\]?\s*\((.*)\)$", op)
+            If g.Success Then
+                ' Jet stores a number given as text ('12,5') in a real or currency column as the number
+                ' it reads in the current culture; SQLite would keep the text: triggers convert it.
+                Dim nums As New List(Of String)
+                For Each c As String In PartirComas(g.Groups(2).Value)
+                    Dim d As Match = Regex.Match(c.Trim(), "^\[?(\w+)\]?\s+(DOUBLE|SINGLE|FLOAT|REAL|CURRENCY|MONEY|DECIMAL|NUMERIC)\b", op)
+                    If d.Success Then nums.Add("[" & d.Groups(1).Value & "]")
+                Next
+                For Each suceso As String In If(nums.Count = 0, {}, {"INSERT", "UPDATE"})
+                    res.Add("CREATE TRIGGER [" & g.Groups(1).Value & "_jetnum_" & suceso & "] AFTER " & suceso & " ON [" & g.Groups(1).Value & "] WHEN " &
+                            String.Join(" OR ", nums.Select(Function(n) "typeof(NEW." & n & ")='text'")) & " BEGIN UPDATE [" & g.Groups(1).Value & "] SET " &
+                            String.Join(", ", nums.Select(Function(n) n & "=JETNUM(" & n & ")")) & " WHERE rowid=NEW.rowid; END")
+                Next
+            End If
             Return res
         End Function
 
@@ -223,6 +241,18 @@ Namespace Global.System.Data.OleDb
         End Function
 
     End Module
+
+    ''' <summary>A text that reads as a number in the current culture ("12,5"), as that number; else as it is.</summary>
+    <SqliteFunction(Name:="JETNUM", Arguments:=1, FuncType:=FunctionType.Scalar)>
+    Friend Class JetNum
+        Inherits SqliteFunction
+
+        Public Overrides Function Invoke(ByVal args() As Object) As Object
+            Dim d As Double
+            If TypeOf args(0) Is String AndAlso Double.TryParse(CStr(args(0)), Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands, Globalization.CultureInfo.CurrentCulture, d) Then Return d
+            Return args(0)
+        End Function
+    End Class
 
     ''' <summary>Jet's LIKE: X LIKE Y calls like(Y, X).</summary>
     <SqliteFunction(Name:="like", Arguments:=2, FuncType:=FunctionType.Scalar)>

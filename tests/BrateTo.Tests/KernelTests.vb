@@ -3,6 +3,11 @@ Imports Xunit
 
 Public Class KernelTests
 
+    ' The expression engine reads numbers with the decimal symbol the start takes from the culture.
+    Public Sub New()
+        IniciarTrasLicencia()
+    End Sub
+
     ' Measurement formulas: the arithmetic of a measurement line (modExpressions).
     <Fact>
     Public Sub Formula_de_medicion_respeta_prioridades_y_parentesis()

@@ -74,6 +74,7 @@ Partial Public Class frmConfigPMT
     ''' </summary>
     Public Sub New()
         InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
     End Sub
 
     ''' <summary>

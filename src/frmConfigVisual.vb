@@ -18,7 +18,6 @@ Public Class frmConfigVisual
     Private Sub frmConfigVisual_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim Tipo As String
 
-        Me.MdiParent = frmMain
         ' The general settings window stays disabled while this one is open, so it cannot be
         ' changed at the same time.
         frmConfigGral.Enabled = False

@@ -9,14 +9,13 @@ Public Class frmDeleteDesc
             ' The form stays hidden until it is attached to the main window and the chapters are
             ' loaded.
             Me.Visible = False
-            Me.MdiParent = frmMain
             CargarCapitulos()
             isOpening = False
 
             Me.Show()
         Catch ex As Exception
             ' Any failure while loading closes the dialog without showing it.
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
             AddLog("frmDeleteDesc.Load: " + ex.Message)
         End Try
     End Sub

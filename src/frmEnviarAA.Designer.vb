@@ -7,6 +7,7 @@ Partial Class frmEnviarAA
         MyBase.New()
         'Llamada requerida por el Diseñador de Windows Forms.
         InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
     End Sub
     'Form reemplaza a Dispose para limpiar la lista de componentes.
     <System.Diagnostics.DebuggerNonUserCode()> _

@@ -157,12 +157,18 @@ Partial Public Class frmGrid1
             Me.MdiParent = frmMain
             ruta_grid1 = "/"
             ruta_pos1 = "/"
+            ' The budget's own view options and certification number, as the View menu and frmNextCert store them.
+            con_columnas_tipo = pmt.GetOtrosDatos("con_columnas_tipo", "SI") = "SI" : con_columnas_real = pmt.GetOtrosDatos("con_columnas_real", "SI") = "SI"
+            con_columnas_cert = pmt.GetOtrosDatos("con_columnas_cert", "SI") = "SI" : con_columnas_ta = pmt.GetOtrosDatos("con_columnas_ta", "SI") = "SI"
+            num_cert = CInt(Val(pmt.GetOtrosDatos("numCert", "0")))
             InicializarFormatoRejilla()
             ActivarMenusBotones()
             RecuperarHistoricoGoto()
             RecuperarDeshacerHistorico()
+            numUndo = 0 : numRedo = 0 : grabar_deshacer = True ' undo starts empty and recording
             isOpening = False
             ActualizarVista(2, 0)
+            FlexGrid.Visible = True
             ColocarGrids()
         Catch ex As Exception
             isOpening = False

@@ -7,6 +7,7 @@ Partial Class frmLogo
     Public Sub New()
         MyBase.New()
         InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
     End Sub
     'Requerido por el Diseñador de Windows Forms
     Private components As System.ComponentModel.IContainer

@@ -1,4 +1,9 @@
 Public Class frmMoveTo
+    Public Sub New()
+        InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
+    End Sub
+
     Private Sub frmMoveTo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Cargamos la lista de capítulos
@@ -21,7 +26,6 @@ Public Class frmMoveTo
             ' Mostrar con altura reducida.
             Me.Height = 180
 
-            MdiParent = frmMain
             ' Must stay paired with ActivarEntorno in FormClosed.
             DesactivarEntorno()
             ' Generamos la lista de capítulos
@@ -70,7 +74,7 @@ Public Class frmMoveTo
             btMover.Focus()
         Catch er As Exception
             AddLog("frmMoveTo.Load: " & er.Message)
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End Try
     End Sub
 

@@ -5,8 +5,6 @@ Public Class frmNextCert
 
         Try
 
-            Me.MdiParent = frmMain
-
             UpdateDataSetPMT()
 
             DesactivarEntorno()
@@ -28,7 +26,7 @@ Public Class frmNextCert
             End If
 
         Catch ex As Exception
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
             AddLog("frmNextCert.Load: " & ex.Message)
         End Try
 
@@ -131,6 +129,7 @@ Public Class frmNextCert
             frmMain.ActivarBarraProgreso()
             pmt.ActualizarPresupuesto()
             frmGrid1.ActualizarVista(frmGrid1.FlexGrid.Row, frmGrid1.FlexGrid.Col)
+            Me.Enabled = True ' Mono doesn't close a disabled window
             Me.Close()
             grabar_deshacer = True
             frmMain.DesactivarBarraProgreso()
@@ -143,6 +142,7 @@ Public Class frmNextCert
         Catch ex As Exception
             frmMain.DesactivarBarraProgreso()
             frmMain.Cursor = Cursors.Default
+            Me.Enabled = True
             Me.Close()
             AddLog("frmNextCert.btAceptar_Click: " & ex.Message)
             MessageBox.Show("Error realizando la operación. Consulte al servicio técnico.")

@@ -53,7 +53,6 @@ Public Class frmSearch
     Private Sub frmSearch_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Visible = False
         Me.Height = 100
-        Me.MdiParent = frmMain
         Me.Show()
     End Sub
 

@@ -19,7 +19,6 @@ Public Class frmTransform
 
     Private Sub frmTransform_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Me.MdiParent = frmMain
             UpdateDataSetPMT()
             DesactivarEntorno()
             CargarCapitulos()
@@ -30,7 +29,7 @@ Public Class frmTransform
         Catch ex As Exception
             ' Close raises FormClosed, which calls ActivarEntorno, so a failed load does not leave
             ' the environment disabled.
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
             AddLog("frmTransform.Load: " & ex.Message)
         End Try
     End Sub

@@ -641,6 +641,9 @@ Module modKernel
                         Return
                     End If
                 End If
+                pmt = New clsPMTv8(.FileName, .FileName)
+                pmt.SetBasePrecios(True)
+                pmt.Cerrar()
                 AbrirPresupuesto(.FileName)
             End With
 

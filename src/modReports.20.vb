@@ -12,7 +12,7 @@ Partial Module modReports
             frmMain.Cursor = Cursors.WaitCursor
 
             Call CrearInformeBase_Documentacion()
-            d = pmt.Concepto("0").Descomposicion()
+            d = pmt.Concepto(0).Descomposicion()
             For j = 0 To d.numeroHijos() - 1
                 i = d.data_view(j)("idx")
                 p = pmt.Partida(i)

@@ -36,7 +36,7 @@ Partial Module modWeb
             frmMain.ActivarBarraProgreso()
             ' Concept "0" is the root, and its children are the sectors. The tree is walked four
             ' levels deep: sector, company type, partner type, tipoRaton.
-            ficha01 = pmt.Concepto("0").Descomposicion
+            ficha01 = pmt.Concepto(0).Descomposicion
             'sectores
             For i = 0 To ficha01.numeroHijos() - 1 Step 1
                 ' "hijo" holds the id of the child concept.

@@ -45,7 +45,7 @@ Partial Module modWeb
 
             ' Concept "0" is the root of the catalogue, and its direct children are the chapters.
             ' Each nesting level below adds one folder level.
-            descomp_10 = pmt.Concepto("0").Descomposicion
+            descomp_10 = pmt.Concepto(0).Descomposicion
 
             For j = 0 To descomp_10.numeroHijos - 1
                 IdConcepto_10 = descomp_10.data_view(j)("hijo")

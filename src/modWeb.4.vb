@@ -42,7 +42,7 @@ Partial Module modWeb
 
             ' The export starts from concept "0", and each child in its decomposition is a
             ' chapter.
-            descomposicionPadre = pmt.Concepto("0").Descomposicion
+            descomposicionPadre = pmt.Concepto(0).Descomposicion
 
             For i = 0 To descomposicionPadre.numeroHijos - 1
 

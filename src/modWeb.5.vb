@@ -70,7 +70,7 @@ Partial Module modWeb
 
             ' Concept "0" is the root. Its direct children are the chapters, and each chapter gets
             ' a folder named by its code.
-            d1 = pmt.Concepto("0").Descomposicion
+            d1 = pmt.Concepto(0).Descomposicion
             For i = 0 To d1.numeroHijos - 1
                 ' The "hijo" column holds the key of the child concept, which pmt.Concepto
                 ' resolves.

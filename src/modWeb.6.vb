@@ -38,7 +38,7 @@ Partial Module modWeb
             ' BARRA DE PROGRESO
             Dim p As Integer
             ' Concept "0" is the root. Each of its direct children becomes one chapter page.
-            Dim decomposicion_PMT As clsDescomposicion = pmt.Concepto("0").Descomposicion()
+            Dim decomposicion_PMT As clsDescomposicion = pmt.Concepto(0).Descomposicion()
             With frmMain
                 .Cursor = Cursors.WaitCursor
                 ' The progress range is the number of chapters. The bar is set to the chapter

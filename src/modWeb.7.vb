@@ -41,7 +41,7 @@ Partial Module modWeb
             fs.Close()
 
             ' The chapters are the direct children of the root concept "0".
-            Dim dsHijo As clsDescomposicion = pmt.Concepto("0").Descomposicion()
+            Dim dsHijo As clsDescomposicion = pmt.Concepto(0).Descomposicion()
             Dim codigo As String, codigo_raiz As String, codigo_capitulo As String
             Dim codigo_subcapitulo As String, texto_subcapitulo As String
             Dim codigo_concepto As String, texto_concepto As String, indice As String

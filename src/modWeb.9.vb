@@ -50,7 +50,7 @@ Partial Module modWeb
             frmMain.Cursor = Cursors.WaitCursor
             frmMain.ActivarBarraProgreso()
             'Recuperar concepto
-            dRaiz = pmt.Concepto("0").Descomposicion()
+            dRaiz = pmt.Concepto(0).Descomposicion()
 
             'Capitulos
             For i = 0 To dRaiz.numeroHijos() - 1

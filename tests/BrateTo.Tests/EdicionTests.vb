@@ -7,9 +7,10 @@ Public Class EdicionTests
     ''' A budget made through clsPMTv8 in dir: C01 (P01 m2 12.5 x 10, P02 ud 4 x 2), C02 (P03 m 3 x 5),
     ''' then opened by the program (AbrirPresupuesto) in frmGrid1 at the root. Returns its path.
     ''' </summary>
-    Private Function AbrirObra(ByVal dir As String) As String
+    Private Function AbrirObra(ByVal dir As String, Optional ByVal base As Boolean = False) As String
         Dim ruta As String = Path.Combine(dir, "Obra.pm7")
         Dim p As New clsPMTv8(ruta, ruta)
+        If base Then p.SetBasePrecios(True)
         Dim ids As New Dictionary(Of String, Long)
         Dim posiciones As New Dictionary(Of Long, Integer)
         Dim datos(,) As String = {{"C01", "Capítulo uno", "", "", "0", "0"}, {"P01", "Partida uno", "m2", "C01", "12.5", "10"},
@@ -141,7 +142,7 @@ Public Class EdicionTests
 
     ' J24: with P01 certified, "Siguiente certificación" keeps a copy of certification 1 and
     ' numCert goes to 2.
-    <Fact(Skip:="not yet run: the build lock was held past the session")>
+    <Fact>
     Public Sub Siguiente_certificacion()
         IniciarTrasLicencia("/z")
         Dim dir As String = CarpetaTemporal()
@@ -153,6 +154,7 @@ Public Class EdicionTests
                      Assert.Equal("1", pmt.GetOtrosDatos("numCert"))
                      Formas.frmMain.mnuToolsNextCert.PerformClick()
                      Formas.frmNextCert.btAceptar.PerformClick()
+                     Assert.False(isOpen("frmNextCert"))
                      Assert.True(File.Exists(pmt.rutaAdjuntos & " - Certificación [1].pm7"))
                      Assert.Equal("2", pmt.GetOtrosDatos("numCert"))
                      Assert.Equal(2, num_cert)
@@ -163,7 +165,7 @@ Public Class EdicionTests
     End Sub
 
     ' J25: P01 copied in C01 and pasted in C02 of the same budget, and in another budget.
-    <Fact(Skip:="not yet run: the build lock was held past the session")>
+    <Fact>
     Public Sub Copiar_y_pegar_partidas()
         IniciarTrasLicencia("/z")
         Dim dir As String = CarpetaTemporal()
@@ -202,7 +204,7 @@ Public Class EdicionTests
     End Sub
 
     ' J26: a price typed in the grid is undone and redone from the Edit menu.
-    <Fact(Skip:="fails: after Undo the price typed stays (RestoreUndo not yet traced)")>
+    <Fact>
     Public Sub Deshacer_y_rehacer()
         IniciarTrasLicencia("/z")
         Dim dir As String = CarpetaTemporal()
@@ -226,7 +228,7 @@ Public Class EdicionTests
     End Sub
 
     ' J27: P01 moved from C01 to C02 with "Mover a ...".
-    <Fact(Skip:="passes, but the closed frmMoveTo (MDI child shown from its own Load) crashes the test host in the next test")>
+    <Fact>
     Public Sub Mover_partida_a_otro_capitulo()
         IniciarTrasLicencia("/z")
         Dim dir As String = CarpetaTemporal()
@@ -243,6 +245,170 @@ Public Class EdicionTests
                      Dim c02 = pmt.Concepto("C02").Descomposicion
                      Assert.Equal(2, c02.numeroHijos)
                      Assert.Equal(148D, pmt.totalReal)
+                 End Sub)
+        Finally
+            Cerrar()
+        End Try
+    End Sub
+
+    Private Function Nodos(ByVal n As TreeNodeCollection) As String
+        Return String.Join(",", n.Cast(Of TreeNode).Select(Function(x) x.Text.Trim.Split(" "c)(0) & If(x.Nodes.Count > 0, "(" & Nodos(x.Nodes) & ")", "")))
+    End Function
+
+    ' J28: "tres" searched from the toolbar box lists P03 under C02; clicking it opens C02 at P03.
+    ' In a price base the same search goes through BuscarTextoBase.
+    <Fact>
+    Public Sub Buscar_en_presupuesto_y_base()
+        IniciarTrasLicencia("/z")
+        Try
+            EnUI(Sub()
+                     AbrirObra(CarpetaTemporal())
+                     Formas.frmMain.tbBusqueda.Text = "tres"
+                     Formas.frmMain.mnuEditSearch.PerformClick()
+                     Dim arbol As TreeView = Formas.frmSearch.tvBusqueda
+                     Assert.Equal("Obra.pm7(C02(P03))", Nodos(arbol.Nodes))
+                     Dim p03 As TreeNode = arbol.Nodes(0).Nodes(0).Nodes(0)
+                     GetType(TreeView).GetMethod("OnNodeMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(arbol, {New TreeNodeMouseClickEventArgs(p03, MouseButtons.Left, 1, 0, 0)})
+                     Assert.Equal({"P03"}, Filas.Keys.ToArray)
+                     Assert.Equal(Filas("P03"), Formas.frmGrid1.FlexGrid.Row)
+                     Formas.frmSearch.Close()
+                     Respuesta = DialogResult.No
+                     Formas.frmGrid1.Close()
+                     Respuesta = DialogResult.OK
+                     AbrirObra(CarpetaTemporal(), True)
+                     Assert.True(pmt.esBasePrecios)
+                     Formas.frmMain.tbBusqueda.Text = "tres"
+                     Formas.frmMain.mnuEditSearch.PerformClick()
+                     Assert.Equal("Obra.pm7(C02(P03))", Nodos(Formas.frmSearch.tvBusqueda.Nodes))
+                     Formas.frmSearch.Close()
+                 End Sub)
+        Finally
+            Esperar(500) ' the {Home} key mnuEditSearch sends to the result tree
+            Cerrar()
+        End Try
+    End Sub
+
+    ' J38: "Transformar cantidades", Real -> Certificado copied for all chapters: the certified
+    ' quantities and total equal the real ones.
+    <Fact>
+    Public Sub Transformar_cantidades()
+        IniciarTrasLicencia("/z")
+        Try
+            EnUI(Sub()
+                     AbrirObra(CarpetaTemporal())
+                     Assert.Equal(0D, pmt.totalCertificado)
+                     Formas.frmMain.mnuToolsTransform.PerformClick()
+                     With Formas.frmTransform
+                         .rbTodos.Checked = True
+                         .rbRC.Checked = True
+                         .rbCopiar.Checked = True
+                         .btTransformar.PerformClick()
+                     End With
+                     Assert.False(isOpen("frmTransform"))
+                     Assert.Equal(148D, pmt.totalCertificado)
+                 End Sub)
+        Finally
+            Cerrar()
+        End Try
+    End Sub
+
+    ' J40: "Eliminar descomposiciones", all: P01 loses its line MT1 (and MT1 goes) and keeps its price.
+    <Fact>
+    Public Sub Eliminar_descomposiciones()
+        IniciarTrasLicencia("/z")
+        Try
+            EnUI(Sub()
+                     AbrirObra(CarpetaTemporal())
+                     Dim mt1 As clsConcepto = pmt.Concepto(pmt.CrearNuevoConcepto())
+                     mt1.SetDataString("codigo", "MT1")
+                     pmt.UpdateDataSet("Conceptos")
+                     pmt.CrearNuevaPartida(CLng(pmt.Concepto("P01").GetDataString("idx")), CLng(mt1.GetDataString("idx")), 1)
+                     pmt.UpdateDataSet("Descomposiciones")
+                     Assert.Equal(1, pmt.Concepto("P01").Descomposicion.numeroHijos)
+                     Respuesta = DialogResult.Yes
+                     Formas.frmMain.mnuToolsDeleteDPs.PerformClick()
+                     Assert.True(Formas.frmDeleteDesc.rbTodos.Checked)
+                     Formas.frmDeleteDesc.btContinuar.PerformClick()
+                     Assert.Equal(0, pmt.Concepto("P01").Descomposicion.numeroHijos)
+                     Assert.False(pmt.ExisteConcepto("MT1"))
+                     Assert.Equal(12.5D, pmt.Concepto("P01").GetDataPrecio)
+                 End Sub)
+        Finally
+            Cerrar()
+        End Try
+    End Sub
+
+    ' J41: "Eliminar precios (presupuesto ciego)": every price and amount goes to 0, quantities stay.
+    <Fact>
+    Public Sub Presupuesto_ciego()
+        IniciarTrasLicencia("/z")
+        Try
+            EnUI(Sub()
+                     AbrirObra(CarpetaTemporal())
+                     Respuesta = DialogResult.Yes
+                     Formas.frmMain.mnuToolsDeletePrecios.PerformClick()
+                     Assert.Equal(0D, pmt.Concepto("P01").GetDataPrecio)
+                     Assert.Equal(0D, pmt.totalReal)
+                     EntrarEn("C01")
+                     Assert.Equal(10D, pmt.Partida(CLng(Formas.frmGrid1.FlexGrid.GetData(Filas("P01"), "idx"))).GetDataDecimal("cant_real"))
+                 End Sub)
+        Finally
+            Cerrar()
+        End Try
+    End Sub
+
+    ' J34: unticking "columnas de presupuesto real" hides cant_real/imp_real and stores NO in the
+    ' budget, which keeps it when opened again.
+    <Fact>
+    Public Sub Columnas_de_presupuesto_real()
+        IniciarTrasLicencia("/z")
+        Try
+            EnUI(Sub()
+                     Dim ruta As String = AbrirObra(CarpetaTemporal())
+                     EntrarEn("C01")
+                     Dim g = Formas.frmGrid1.FlexGrid
+                     Assert.True(Formas.frmMain.mnuViewColsReal.Checked)
+                     Assert.True(g.Cols("cant_real").Visible)
+                     Formas.frmMain.mnuViewColsReal.PerformClick()
+                     Assert.False(g.Cols("cant_real").Visible)
+                     Assert.False(g.Cols("imp_real").Visible)
+                     Assert.Equal("NO", pmt.GetOtrosDatos("con_columnas_real"))
+                     Respuesta = DialogResult.Yes
+                     Formas.frmGrid1.Close()
+                     Respuesta = DialogResult.OK
+                     AbrirPresupuesto(ruta)
+                     EntrarEn("C01")
+                     Assert.False(Formas.frmMain.mnuViewColsReal.Checked)
+                     Assert.False(Formas.frmGrid1.FlexGrid.Cols("cant_real").Visible)
+                     Assert.True(Formas.frmGrid1.FlexGrid.Cols("cant_cert").Visible)
+                 End Sub)
+        Finally
+            Cerrar()
+        End Try
+    End Sub
+
+    ' J20 rules: no price or quantity on a chapter, no unit over 3 characters, no empty code, no
+    ' code equal to its chapter's; each is refused with its message and the value kept.
+    <Fact>
+    Public Sub Reglas_de_edicion()
+        IniciarTrasLicencia("/z")
+        Try
+            EnUI(Sub()
+                     AbrirObra(CarpetaTemporal())
+                     Mensajes.Clear()
+                     Escribir(Filas("C01"), "precio", "5")
+                     Escribir(Filas("C01"), "cant_real", "2")
+                     Assert.Equal(0D, pmt.Concepto("C01").GetDataPrecio)
+                     EntrarEn("C01")
+                     Escribir(Filas("P01"), "ud", "metro")
+                     Escribir(Filas("P01"), "codigo", "")
+                     Escribir(Filas("P01"), "codigo", "C01")
+                     Assert.Equal("m2", pmt.Concepto("P01").GetDataUnidades)
+                     Assert.Equal({"P01", "P02"}, Filas.Keys.ToArray)
+                     Assert.Equal(148D, pmt.totalReal)
+                     Assert.Equal({"No puede modificar el precio de un capítulo", "No se pueden modificar las cantidades de un capítulo",
+                                   "Las unidades no pueden tener una extensión superior a 3 caracteres",
+                                   "Para eliminar un registro seleccione la fila y pulse Supr.", "Un concepto no puede contenerse a si mismo"}, Mensajes.ToArray)
                  End Sub)
         Finally
             Cerrar()

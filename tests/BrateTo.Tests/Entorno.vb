@@ -60,6 +60,7 @@ Public Module Entorno
         ' The program is written for Spanish settings (dates dd/MM/yyyy, decimal comma), as the README's start.
         Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
         Thread.CurrentThread.CurrentUICulture = Thread.CurrentThread.CurrentCulture
+        AddHandler Application.ThreadException, Sub(s, e) ErroresEventos.Add(e.Exception)
         reloj = New System.Windows.Forms.Timer With {.Interval = 200, .Enabled = True}
         Do
             Dim accion As Action = Nothing

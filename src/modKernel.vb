@@ -1545,6 +1545,7 @@ Module modKernel
                 frmMain.Cursor = Cursors.WaitCursor
                 frmMain.ActivarBarraProgreso()
                 Dim ruta_pmt As String = pmt.rutaPresupuesto
+                Dim ruta_original As String = pmt.rutaOriginal ' on a working copy (guardarLive NO) ruta_pmt is the Temp copy
                 ' The current document is backed up before it is copied.
                 BackupArchivo(pmt.titulo, ruta_pmt, False, True)
                 ruta_imagenes = pmt.rutaAdjuntos
@@ -1562,7 +1563,7 @@ Module modKernel
                     pmt.DesCorregirPorcentajes()
                     pmt.Ejecutar("DROP TABLE Entidades")
                     pmt.Cerrar()
-                    AbrirPresupuesto(ruta_pmt)
+                    AbrirPresupuesto(ruta_original)
                 Else
                     AbrirPresupuesto(.FileName)
                 End If
@@ -2059,7 +2060,7 @@ Module modKernel
             extension = ".xls"
             oLlave = Registry.ClassesRoot.OpenSubKey(extension)
             tipo = oLlave.GetValue("").ToString 'Ej: Excel.Sheet.8
-            oLlave = Registry.ClassesRoot.OpenSubKey("\" & tipo & "\\shell\open\command\")
+            oLlave = Registry.ClassesRoot.OpenSubKey(tipo & "\shell\open\command")
             Pref = oLlave.GetValue("").ToString
             If Pref <> "" Then
                 Pref = Pref & " " & Chr(34) & ruta_xlt & Chr(34)

@@ -262,7 +262,7 @@ Public Class ArchivoTests
 
     ' J07/J05: saved as .pmt the copy is a v6 budget (no Entidades) and the original stays open; opening
     ' the .pmt converts it to .pm7 keeping a .pmt.v6 copy. Saving onto an existing name is refused.
-    <Fact(Skip:="passes alone; after the other tests of the class the Save-as dialog answers with the test host's folder")>
+    <Fact>
     Public Sub Guardar_como_pmt_y_nombre_existente()
         IniciarTrasLicencia("/z")
         Try
@@ -302,7 +302,7 @@ Public Class ArchivoTests
     End Sub
 
     ' J08: File > Rename renames the file and reopens it under the new name.
-    <Fact(Skip:="passes alone; hangs now and then in frmRename (TopMost MDI child) when run after other tests")>
+    <Fact>
     Public Sub Renombrar_presupuesto()
         IniciarTrasLicencia("/z")
         Try
@@ -327,7 +327,7 @@ Public Class ArchivoTests
     End Sub
 
     ' J08: a name already taken or with a character files can't have renames nothing.
-    <Fact(Skip:="hangs in frmRename (message box / tooltip over a TopMost MDI child)")>
+    <Fact>
     Public Sub Renombrar_rechaza_nombre_existente_o_invalido()
         IniciarTrasLicencia("/z")
         Try
@@ -349,6 +349,63 @@ Public Class ArchivoTests
                      Assert.False(File.Exists(dir & "/a:b.pm7"))
                      Assert.Equal(pm7, pmt.rutaOriginal)
                  End Sub)
+        Finally
+            CerrarTodo()
+        End Try
+    End Sub
+
+    ' J14: File > General configuration: the ticked "save on a copy" box stores guardarLive=NO and, with no
+    ' budget open, shows the Save button.
+    <Fact>
+    Public Sub Configuracion_general_guarda_modo_diferido()
+        IniciarTrasLicencia("/z")
+        Dim antes As String = GetSetting("NORNEDOR", "CfgUser", "guardarLive", "SI")
+        SaveSetting("NORNEDOR", "CfgUser", "guardarLive", "SI")
+        Try
+            EnUI(Sub()
+                     Formas.frmMain.mnuFileConfigGeneral.PerformClick()
+                     Assert.True(isOpen("frmConfigGral"))
+                     Assert.False(Formas.frmConfigGral.cbGuardarLive.Checked)
+                     Formas.frmConfigGral.cbGuardarLive.Checked = True
+                     Formas.frmConfigGral.btAceptar.PerformClick()
+                 End Sub)
+            Esperar(300)
+            EnUI(Sub()
+                     Assert.False(isOpen("frmConfigGral"))
+                     Assert.Equal("NO", GetSetting("NORNEDOR", "CfgUser", "guardarLive", "SI"))
+                     Assert.True(Formas.frmMain.tsbGuardar.Visible)
+                 End Sub)
+        Finally
+            CerrarTodo()
+            SaveSetting("NORNEDOR", "CfgUser", "guardarLive", antes)
+            EnUI(Sub() Formas.frmMain.tsbGuardar.Visible = (antes = "NO"))
+        End Try
+    End Sub
+
+    ' J15: File > Budget configuration stores the overheads percentage in OtrosDatos; more than 4
+    ' decimals is refused with its message, and a non-numeric percentage leaves the stored one as it was.
+    <Fact>
+    Public Sub Configuracion_del_presupuesto_guarda_porcentajes()
+        IniciarTrasLicencia("/z")
+        Try
+            ObraImportada()
+            For Each gg As String In {"13", "seis"}
+                Mensajes.Clear()
+                EnUI(Sub()
+                         Formas.frmMain.mnuFileConfigPresupuesto.PerformClick()
+                         Assert.True(isOpen("frmConfigPMT"))
+                         Formas.frmConfigPMT.tbGG.Text = gg
+                         Formas.frmConfigPMT.tbDC.Text = "6"
+                         Formas.frmConfigPMT.btAceptar.PerformClick()
+                     End Sub)
+                Esperar(300)
+                EnUI(Sub()
+                         Assert.False(isOpen("frmConfigPMT"))
+                         Assert.Equal({"13"}, Filas(pmt, "SELECT valor FROM OtrosDatos WHERE campo='GG'"))
+                         Assert.Equal("2", pmt.GetOtrosDatos("DC", "2"))
+                     End Sub)
+                Assert.Contains("máximo permitido de decimales es 4", Mensajes.Single)
+            Next
         Finally
             CerrarTodo()
         End Try

@@ -15,12 +15,12 @@ Public Class frmInitAuto
         ' runs.
         If VerAutomaticos = "<ERROR>" Then
             MessageBox.Show("Error de conexión con el servidor. Inténtelo de nuevo más tarde.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
             Exit Sub
         ElseIf VerAutomaticos = "<2017>" Then
         Else
             MessageBox.Show(GetValueXML(HTMLdecode(GetMensajeAutomaticos()), "MSG"), "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
             Exit Sub
         End If
 

@@ -126,8 +126,7 @@ Module modTDB
             frmMain.txtInfo.Text = "Generando presupuesto..."
             For Contador = 0 To Tamano - 1
                 BitsDescargados(Contador) = CByte(FlujoInternet.ReadByte())
-                frmMain.AsignarPorcentajeProgreso(Contador)
-                Application.DoEvents()
+                If Contador Mod 1024 = 0 Then frmMain.AsignarPorcentajeProgreso(Contador) : Application.DoEvents()
             Next
             Using f As IO.Stream = File.Create(ruta_destino)
                 f.Write(BitsDescargados, 0, Tamano)

@@ -127,7 +127,7 @@ Public Class AutoTests
 
     ' J16: from frmInitAuto's first step (Pruebas) through the wizard to the budget modTDB makes from
     ' the downloaded type database, posted back to the server and opened.
-    <Fact(Skip:="Under Mono the run still does not finish once frmIndexAuto's items are clicked (hangs after the building type is chosen; cause not found yet)")>
+    <Fact>
     Public Sub Asistente_de_automaticos_genera_el_presupuesto()
         IniciarTrasLicencia()
         Dim ruta As String = Path.Combine(CarpetaTemporal(), "Auto.pm7")
@@ -262,7 +262,7 @@ Public Class AutoTests
 
     ' J13: the cells entered are stored in CfgXLS and the command registered for .xls is launched with
     ' the import template (a script stands in for Excel).
-    <Fact(Skip:="Under Mono the run does not finish after btContinuar (AbrirPlantillaXLS_PMT, then frmMain.Close); cause not found yet")>
+    <Fact(Skip:="Under Mono the test body ends, but the UI thread then stays blocked in DoEvents (the fixture's EnUI never returns), also with AbrirPlantillaXLS_PMT and frmMain.Close left out; cause not found yet")>
     Public Sub Importar_de_Excel_guarda_las_celdas_y_abre_la_plantilla()
         IniciarTrasLicencia()
         Dim dir As String = CarpetaTemporal()

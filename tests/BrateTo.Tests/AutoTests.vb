@@ -54,6 +54,8 @@ Public Class ServidorWebLocal
         EnUI(Sub() AddHandler Application.ThreadException, AddressOf ErrorEventos)
         proxyAnterior = WebRequest.DefaultWebProxy
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & puerto)
+        ' As src/App.config does for the program: behind one proxy every host shares one pool of connections.
+        ServicePointManager.DefaultConnectionLimit = 100
     End Sub
 
     ''' <summary>

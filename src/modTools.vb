@@ -485,10 +485,6 @@ Module modTools
         Return proceso.Id
     End Function
 
-    Private Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" _
-    (ByVal hWnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, _
-    ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
-
     ''' <summary>
     ''' Turns "major.minor.rest" into one comparable number: "9.2.15" gives 9*100000 + 2*10000 + 15
     ''' = 920015. The input needs at least two dots or Substring throws, and there is no Try here.

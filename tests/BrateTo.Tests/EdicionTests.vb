@@ -357,6 +357,36 @@ Public Class EdicionTests
         End Try
     End Sub
 
+    ' J42: File > "Generar archivos adjuntos" fetches an item's attachment that has only its URL into
+    ' the budget's attachment folder and records it as stored (MD5 set, URL cleared).
+    <Fact>
+    Public Sub Generar_archivos_adjuntos_descarga_los_enlazados()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        Dim foto As String = Path.Combine(dir, "foto.txt")
+        Dim plano As String = Path.Combine(dir, "web", "plano.txt")
+        File.WriteAllText(foto, "foto")
+        Directory.CreateDirectory(Path.GetDirectoryName(plano))
+        File.WriteAllText(plano, "plano")
+        Try
+            EnUI(Sub()
+                     AbrirObra(dir)
+                     Dim p01 As clsConcepto = pmt.Concepto("P01")
+                     p01.AñadirArchivoAdjunto(0, foto, 0, "Foto", "")
+                     p01.AñadirArchivoAdjunto(0, Path.Combine(dir, "falta", "plano.txt"), 0, "Plano", New Uri(plano).AbsoluteUri)
+                     Formas.frmMain.mnuFileGenerarADs.PerformClick()
+                     Dim guardado As String = Path.Combine(pmt.rutaAdjuntos, p01.GetDataString("idx"), "plano.txt")
+                     Assert.Equal("plano", File.ReadAllText(guardado))
+                     Assert.True(Directory.Exists(Path.Combine(pmt.rutaAdjuntos, "archivos_adjuntos(Obra.pm7)")))
+                     Dim cmd = pmt.cnn.CreateCommand()
+                     cmd.CommandText = "SELECT COUNT(*) FROM Adjuntos WHERE nombre_archivo='plano.txt' AND url='' AND md5<>''"
+                     Assert.Equal(1, CInt(cmd.ExecuteScalar()))
+                 End Sub)
+        Finally
+            Cerrar()
+        End Try
+    End Sub
+
     ' J34: unticking "columnas de presupuesto real" hides cant_real/imp_real and stores NO in the
     ' budget, which keeps it when opened again.
     <Fact>

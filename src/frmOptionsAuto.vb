@@ -197,8 +197,8 @@ Public Class frmOptionsAuto
     Private Sub Siguiente()
 
         Dim laFuente As Font = New Font("Tahoma", 8, FontStyle.Bold)
-        ' Blocks clicks while the buttons are rebuilt. It is only re-enabled when another level
-        ' follows.
+        ' Blocks clicks while the buttons are rebuilt. It is re-enabled when another level
+        ' follows, and just before the form closes.
         Me.Enabled = False
         ' The same text goes to the list and to OPCION n in the XML.
         Dim texto As String = gbOpciones.Text + " : " + nombre_opcion
@@ -228,6 +228,8 @@ Public Class frmOptionsAuto
         If vista.Count = 0 Then
             total_opciones = opcion
             frmMain.Cursor = Cursors.Default
+            ' Mono ignores Close on a disabled form (Windows closes it).
+            Me.Enabled = True
             Me.Close()
             ruta_tipo = codigo_indice + "/" + base_tipo + "/" + base_tipo + "-" + codigo_opciones + ".tdb"
             ' H03 opens a different detail screen.

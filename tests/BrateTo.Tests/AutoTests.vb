@@ -27,6 +27,7 @@ Public Class ServidorWebLocal
         Dim tipos As String = Path.Combine(Carpeta, "www.downloads.example", "v9", "2017")
         CrearTipo(Path.Combine(tipos, "A", "A01", "A01-1A2A.tdb"))
         CrearTipo(Path.Combine(tipos, "N", "N00", "N00-1A.tdb"))
+        CrearTipo(Path.Combine(tipos, "H", "H03", "H03-1A.tdb"), True)
 
         Dim exe As String = Path.Combine(raiz, "stubs", "ServidorWeb", "bin", "Debug", "net48", "ServidorWeb.exe")
         If Not File.Exists(exe) Then
@@ -61,20 +62,32 @@ Public Class ServidorWebLocal
     ''' <summary>
     ''' A type database as the program makes one (developer mode adds Preguntas and Calidades): two
     ''' chapters; C02's items hang on quality 1 ("1a"/"1b") and on answer A (number of bathrooms).
+    ''' A reform type (H03) also has the Trabajos table; its items hang on the works done in each
+    ''' room (31a: work 31 in room a) and on quality 1, their formulas on each room's share of a
+    ''' work (X31a) and surface (ZA).
     ''' </summary>
-    Private Shared Sub CrearTipo(ByVal ruta As String)
+    Private Shared Sub CrearTipo(ByVal ruta As String, Optional ByVal h03 As Boolean = False)
         Dim anterior As Boolean = version_desarrolladores
         version_desarrolladores = True
         Dim p As New clsPMTv8(ruta, ruta)
         version_desarrolladores = anterior
         Dim cap As Long = 0
         Dim capitulos, pos As Integer
-        For Each fila As String() In {New String() {"CIM#", "Cimentación", "", "", "", ""},
-                                      New String() {"EXC", "Excavación de zanjas", "m3", "20", "0.5", ""},
-                                      New String() {"CAR#", "Carpintería y baños", "", "", "", ""},
-                                      New String() {"CARP-AL", "Ventana de aluminio", "m2", "200", "0.1", "1a"},
-                                      New String() {"CARP-PVC", "Ventana de PVC", "m2", "250", "0.1", "1b"},
-                                      New String() {"BANO", "Cuarto de baño completo", "ud", "1500", "1", "A"}}
+        Dim filas As String()() = {New String() {"CIM#", "Cimentación", "", "", "", ""},
+                                   New String() {"EXC", "Excavación de zanjas", "m3", "20", "0.5", ""},
+                                   New String() {"CAR#", "Carpintería y baños", "", "", "", ""},
+                                   New String() {"CARP-AL", "Ventana de aluminio", "m2", "200", "0.1", "1a"},
+                                   New String() {"CARP-PVC", "Ventana de PVC", "m2", "250", "0.1", "1b"},
+                                   New String() {"BANO", "Cuarto de baño completo", "ud", "1500", "1", "A"}}
+        If h03 Then
+            p.Ejecutar("CREATE TABLE Trabajos ([codigo] TEXT(6), [texto] TEXT(150), [notas] TEXT(255), [posicion] LONG)")
+            filas = {New String() {"REV#", "Revestimientos", "", "", "", ""},
+                     New String() {"DEM-ALI", "Demolición de alicatado", "m2", "10", "1", "31a|31b", "X31a*ZA+X31b*ZB"},
+                     New String() {"ALI-AZ", "Alicatado de azulejo", "m2", "25", "1", "(32a|32b)&1a", "X32a*ZA+X32b*ZB"},
+                     New String() {"ALI-GRES", "Alicatado de gres", "m2", "40", "1", "(32a|32b)&1b", "X32a*ZA+X32b*ZB"},
+                     New String() {"LIMP", "Limpieza final", "m2", "2", "1", ""}}
+        End If
+        For Each fila As String() In filas
             Dim c As clsConcepto = p.Concepto(p.CrearNuevoConcepto())
             c.SetDataString("codigo", fila(0))
             c.SetDataString("textocorto", fila(1))
@@ -91,6 +104,7 @@ Public Class ServidorWebLocal
                 Dim partida As clsPartida = p.Partida(p.CrearNuevaPartida(cap, idx, pos))
                 partida.SetDataDecimal("cant_tipo", Decimal.Parse(fila(4), Globalization.CultureInfo.InvariantCulture))
                 If fila(5) = "A" Then partida.SetDataString("formula", "A") Else partida.SetDataString("condiciones", fila(5))
+                If fila.Length > 6 Then partida.SetDataString("formula", fila(6))
             End If
             p.UpdateDataSet("Descomposiciones")
         Next
@@ -138,7 +152,6 @@ Public Class AutoTests
                      If isOpen("frmGrid1") Then Formas.frmGrid1.Close()
                      Formas.frmMain.mnuFileAuto.PerformClick()
                      ' "Pruebas desarrollo" is hidden outside the developers' build: its click is raised.
-                     ' "Pruebas desarrollo" is hidden outside the developers' build: its click is raised.
                      GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Formas.frmInitAuto.btPruebas, {EventArgs.Empty})
                      Pulsar(Formas.frmIndexAuto.tsOpciones1, "A")
                      Pulsar(Formas.frmIndexAuto.tsOpciones1, "01")
@@ -164,6 +177,57 @@ Public Class AutoTests
                      Assert.Equal(6000D, pmt.totalTipo)
                  End Sub)
             Assert.Contains("base_tipo=A01-1A2A", File.ReadAllText(web.RegistroPosts))
+        Finally
+            RutaDialogo = Nothing
+            EnUI(Sub() If isOpen("frmGrid1") Then Formas.frmGrid1.Close())
+        End Try
+    End Sub
+
+    ' J16, reforms (H03): the surface of each room, the works done in each and their share there
+    ' take the place of the single surface and the questions; modTDB prices the items from them.
+    <Fact>
+    Public Sub Asistente_de_reformas_usa_superficies_y_trabajos()
+        IniciarTrasLicencia()
+        Dim ruta As String = Path.Combine(CarpetaTemporal(), "Reforma.pm7")
+        Try
+            EnUI(Sub()
+                     If isOpen("frmGrid1") Then Formas.frmGrid1.Close()
+                     Formas.frmMain.mnuFileAuto.PerformClick()
+                     GetType(Button).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Formas.frmInitAuto.btPruebas, {EventArgs.Empty})
+                     Pulsar(Formas.frmIndexAuto.tsOpciones1, "H")
+                     Pulsar(Formas.frmIndexAuto.tsOpciones1, "03")
+                     Pulsar(Formas.frmOptionsAuto.tsOpciones1, "1A")
+                     Assert.Equal("H/H03/H03-1A.tdb", ruta_tipo)
+                     ' Kitchen 10 m2, bathroom 5 m2
+                     Formas.frmSupsAuto.dgSuperficies.Rows(0).Cells(1).Value = "10"
+                     Formas.frmSupsAuto.dgSuperficies.Rows(1).Cells(1).Value = "5"
+                     Formas.frmSupsAuto.btSiguiente.PerformClick()
+                     ' Old tiles off in both rooms (half of the kitchen's), new tiles in the bathroom.
+                     With Formas.frmWorksAuto.dgTrabajos
+                         .Rows(0).Cells("a").Value = True : .Rows(0).Cells("b").Value = True : .Rows(1).Cells("b").Value = True
+                     End With
+                     Formas.frmWorksAuto.btSiguiente.PerformClick()
+                     With Formas.frmQuestionsAuto.FlexGrid
+                         .SetData(1, 5, 0.5D) : .SetData(1, 6, 1D) : .SetData(2, 6, 1D)
+                     End With
+                     Formas.frmQuestionsAuto.btSiguiente.PerformClick()
+                 End Sub)
+            Esperar(300)
+            EnUI(Sub()
+                     CType(Formas.frmQualitiesAuto.tsCalidades1.Items(1), ToolStripComboBox).SelectedIndex = 1
+                     RutaDialogo = ruta
+                     Formas.frmQualitiesAuto.btSiguiente.PerformClick()
+                 End Sub)
+            Esperar(300)
+            EnUI(Sub()
+                     Assert.Equal(ruta, pmt.rutaOriginal)
+                     Assert.Equal("H03", pmt.GetOtrosDatos("baseTipo", ""))
+                     Assert.True(pmt.ExisteConcepto("ALI-GRES"))
+                     Assert.False(pmt.ExisteConcepto("ALI-AZ"))
+                     ' 10 x (50% x 10 m2 + 100% x 5 m2) + 40 x 100% x 5 m2 + 2 x 15 m2
+                     Assert.Equal(330D, pmt.totalTipo)
+                     Assert.Equal("15", pmt.GetOtrosDatos("supConstruida", ""))
+                 End Sub)
         Finally
             RutaDialogo = Nothing
             EnUI(Sub() If isOpen("frmGrid1") Then Formas.frmGrid1.Close())

@@ -14,6 +14,11 @@ Partial Class frmExcel_Partidas
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
+    Public Sub New()
+        InitializeComponent()
+        Me.MdiParent = frmMain ' Mono makes an MDI child only while its window doesn't exist yet
+    End Sub
+
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.

@@ -5,7 +5,6 @@ Partial Public Class frmGrid2
 
     Private Sub frmGrid2_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
-            Me.MdiParent = frmMain
             InicializarFormatoRejilla()
             ActualizarVista(2, 0)
         Catch ex As Exception

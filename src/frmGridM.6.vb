@@ -3,7 +3,6 @@ Partial Public Class frmGridM
 
     Private Sub frmGridM_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
-            Me.MdiParent = frmMain
             InicializarFormatoRejilla()
             ActualizarVista(2, FlexGrid.Cols("descripcion").Index)
         Catch ex As Exception

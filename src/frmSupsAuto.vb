@@ -10,7 +10,6 @@ Public Class frmSupsAuto
         Dim ds As DataSet
 
         Me.Visible = False
-        Me.MdiParent = frmMain
         ' Paired with ActivarEntorno in FormClosed.
         modTools.DesactivarEntorno()
 

@@ -23,7 +23,6 @@ Public Class frmWorksAuto
 
     Private Sub frmWorksAuto_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Visible = False
-        Me.MdiParent = frmMain
         ' Paired with ActivarEntorno in FormClosed.
         modTools.DesactivarEntorno()
 

@@ -37,7 +37,6 @@ Public Class GridJobsTests
         EnUI(Sub()
                  NuevoPresupuesto(dir)
                  Dim rejilla = Formas.frmGrid1
-                 rejilla.MdiParent = Formas.frmMain
                  rejilla.Show()
                  Dim g = rejilla.FlexGrid
                  Assert.Equal("C01", g.GetDataDisplay(2, "codigo"))
@@ -60,7 +59,6 @@ Public Class GridJobsTests
         EnUI(Sub()
                  Dim ids = NuevoPresupuesto(dir)
                  Dim rejilla = Formas.frmGrid1
-                 rejilla.MdiParent = Formas.frmMain
                  rejilla.Show()
                  Dim g = rejilla.FlexGrid
                  Dim col As Integer = g.Cols("textocorto").Index

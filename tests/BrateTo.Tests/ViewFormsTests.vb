@@ -44,7 +44,6 @@ Public Class ViewFormsTests
         EnUI(Sub()
                  NuevoPresupuesto(dir)
                  Dim vista = Formas.frmSpecialView
-                 vista.MdiParent = Formas.frmMain
                  vista.Show()
                  Assert.Equal(New String() {"C01", "C02", "MO01", "MQ01", "MT01", "MT02"}, Codigos(vista.FlexGrid).ToArray)
                  vista.cbNaturaleza.SelectedIndex = 4 ' Materiales
@@ -67,7 +66,6 @@ Public Class ViewFormsTests
         EnUI(Sub()
                  Dim ids = NuevoPresupuesto(dir)
                  Dim plan = Formas.frmTimePlanning
-                 plan.MdiParent = Formas.frmMain
                  plan.Show()
                  Assert.Equal(New String() {"C01", "C02"}, Codigos(plan.FlexGrid).ToArray)
                  plan.FlexGrid.Row = 2
@@ -91,7 +89,6 @@ Public Class ViewFormsTests
         Try
             EnUI(Sub()
                      Dim cols = Formas.frmConfigCols
-                     cols.MdiParent = Formas.frmMain
                      cols.Show()
                      Assert.Equal(anterior, cols.tbPC.Text)
                      cols.tbPC.Text = "91"

@@ -301,22 +301,21 @@ Namespace Global.C1.Win.C1FlexGrid
             If _selectionMode = SelectionModeEnum.Cell Then rowSel = row : colSel = col
             If row = _row AndAlso col = _col AndAlso rowSel = _rowSel AndAlso colSel = _colSel Then Exit Sub
             If _editando Then FinishEditing()
-            Dim anterior As CellRange = Selection
             Dim nuevo As New CellRange(Me, row, col, rowSel, colSel)
             Dim cambiaCursor As Boolean = (row <> _row OrElse col <> _col)
             If cambiaCursor Then
-                Dim e As New RangeEventArgs(anterior, New CellRange(Me, row, col, row, col))
+                Dim e As New RangeEventArgs(New CellRange(Me, row, col, row, col))
                 RaiseEvent BeforeRowColChange(Me, e)
                 If e.Cancel Then Exit Sub
             End If
-            Dim es As New RangeEventArgs(anterior, nuevo)
+            Dim es As New RangeEventArgs(nuevo)
             RaiseEvent BeforeSelChange(Me, es)
             If es.Cancel Then Exit Sub
             _row = row : _col = col : _rowSel = rowSel : _colSel = colSel
             Invalidate()
             If cambiaCursor Then
                 RaiseEvent RowColChange(Me, EventArgs.Empty)
-                RaiseEvent AfterRowColChange(Me, New RangeEventArgs(anterior, nuevo))
+                RaiseEvent AfterRowColChange(Me, New RangeEventArgs(nuevo))
             End If
         End Sub
 

@@ -115,16 +115,11 @@ Namespace Global.C1.Win.C1FlexGrid
 
     Public Class RangeEventArgs
         Inherits EventArgs
-        Private _old, _new As CellRange
+        Private _new As CellRange
         Public Cancel As Boolean
-        Public Sub New(ByVal oldRange As CellRange, ByVal newRange As CellRange)
-            _old = oldRange : _new = newRange
+        Public Sub New(ByVal newRange As CellRange)
+            _new = newRange
         End Sub
-        Public ReadOnly Property OldRange() As CellRange
-            Get
-                Return _old
-            End Get
-        End Property
         Public ReadOnly Property NewRange() As CellRange
             Get
                 Return _new

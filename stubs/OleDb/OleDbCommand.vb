@@ -92,15 +92,6 @@ Namespace Global.System.Data.OleDb
             End Set
         End Property
 
-        Public Shadows Property Connection As OleDbConnection
-            Get
-                Return conexion
-            End Get
-            Set(ByVal value As OleDbConnection)
-                conexion = value
-            End Set
-        End Property
-
         Protected Overrides Property DbConnection As DbConnection
             Get
                 Return conexion
@@ -139,10 +130,6 @@ Namespace Global.System.Data.OleDb
                 Return parametros
             End Get
         End Property
-
-        Public Shadows Function CreateParameter() As OleDbParameter
-            Return New OleDbParameter()
-        End Function
 
         Protected Overrides Function CreateDbParameter() As DbParameter
             Return New OleDbParameter()
@@ -210,10 +197,6 @@ Namespace Global.System.Data.OleDb
                 End Try
             Next
             Return resultado
-        End Function
-
-        Public Shadows Function ExecuteReader() As DbDataReader
-            Return ExecuteDbDataReader(CommandBehavior.Default)
         End Function
 
         Protected Overrides Function ExecuteDbDataReader(ByVal behavior As CommandBehavior) As DbDataReader

@@ -120,12 +120,6 @@ Namespace Global.System.Data.OleDb
             sqlite = trans
         End Sub
 
-        Public Shadows ReadOnly Property Connection As OleDbConnection
-            Get
-                Return conexion
-            End Get
-        End Property
-
         Protected Overrides ReadOnly Property DbConnection As DbConnection
             Get
                 Return conexion

@@ -31,33 +31,6 @@ Namespace Global.System.Data.OleDb
             End Set
         End Property
 
-        Public Shadows Property InsertCommand As OleDbCommand
-            Get
-                Return DirectCast(MyBase.InsertCommand, OleDbCommand)
-            End Get
-            Set(ByVal value As OleDbCommand)
-                MyBase.InsertCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property UpdateCommand As OleDbCommand
-            Get
-                Return DirectCast(MyBase.UpdateCommand, OleDbCommand)
-            End Get
-            Set(ByVal value As OleDbCommand)
-                MyBase.UpdateCommand = value
-            End Set
-        End Property
-
-        Public Shadows Property DeleteCommand As OleDbCommand
-            Get
-                Return DirectCast(MyBase.DeleteCommand, OleDbCommand)
-            End Get
-            Set(ByVal value As OleDbCommand)
-                MyBase.DeleteCommand = value
-            End Set
-        End Property
-
         Protected Overrides Sub OnRowUpdating(ByVal value As RowUpdatingEventArgs)
             RaiseEvent RowUpdating(Me, value)
         End Sub
@@ -87,18 +60,6 @@ Namespace Global.System.Data.OleDb
                 MyBase.DataAdapter = value
             End Set
         End Property
-
-        Public Shadows Function GetInsertCommand() As OleDbCommand
-            Return DirectCast(MyBase.GetInsertCommand(), OleDbCommand)
-        End Function
-
-        Public Shadows Function GetUpdateCommand() As OleDbCommand
-            Return DirectCast(MyBase.GetUpdateCommand(), OleDbCommand)
-        End Function
-
-        Public Shadows Function GetDeleteCommand() As OleDbCommand
-            Return DirectCast(MyBase.GetDeleteCommand(), OleDbCommand)
-        End Function
 
         Public Overrides Function QuoteIdentifier(ByVal unquotedIdentifier As String) As String
             Return "[" & unquotedIdentifier & "]"

@@ -31,7 +31,7 @@ Partial Public Class frmMain
                         ' The flag is raised only for the duration of the import into the open
                         ' budget.
                         agregando_bc3 = True
-                        ImportarBC3(file)
+                        ImportarPresupuestoBC3(file)
                         agregando_bc3 = False
                     ElseIf bonito = ".pmt" Or bonito = ".pm7" Or bonito = ".pm8" Then
                         ' Own budget files open in a new instance of this same executable with the
@@ -71,7 +71,7 @@ Partial Public Class frmMain
                             ' temporary downloads folder.
                             urlfichero = My.Application.Info.DirectoryPath & "\Temp\descargas\" & filename
                             DescargarArchivo(dataString, urlfichero)
-                            ImportarBC3(urlfichero)
+                            ImportarPresupuestoBC3(urlfichero)
                             agregando_bc3 = False
                             NuevoCambio("")
                         Else

@@ -431,8 +431,8 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J11: a BC3 dropped on an open budget is merged into it; records that point at missing concepts
-    ' (~D/~M to P99/P98, ~T to NOEXISTE) or have no code are left out and the rest is imported.
+    ' J11: a BC3 dropped on an open budget is merged into it and totalled (C09 48 of 598, 8 %); records that
+    ' point at missing concepts (~D/~M to P99/P98, ~T to NOEXISTE) or have no code are left out and the rest is imported.
     <Fact>
     Public Sub Importar_BC3_en_el_abierto_y_registros_erroneos()
         IniciarTrasLicencia("/z")
@@ -443,14 +443,18 @@ Public Class ArchivoTests
             Dim bc3 As String = CopiaBC3("errores.bc3")
             EnUI(Sub()
                      SaveSetting("NORNEDOR", "CopyPaste", "pmt_origen", pmt.rutaPresupuesto)
-                     Respuesta = DialogResult.Yes
-                     RutaDialogo = bc3
-                     Formas.frmMain.mnuFileImportarBC3.PerformClick()
+                     Mensajes.Clear()
+                     GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Formas.frmMain,
+                         {New DragEventArgs(New DataObject(DataFormats.FileDrop, {bc3}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
                  End Sub)
             Esperar(300)
             EnUI(Sub()
                      Assert.Equal(pm7, pmt.rutaOriginal)
                      Assert.False(File.Exists(Path.ChangeExtension(bc3, ".pm7")))
+                     Assert.Equal(598D, pmt.totalReal)
+                     Assert.Contains("añadido correctamente", Mensajes.Last)
+                     Dim g = Formas.frmGrid1.FlexGrid
+                     Assert.Equal("8 %", Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).Where(Function(i) CStr(g.GetDataDisplay(i, "codigo")) = "C09").Select(Function(i) CStr(g.GetDataDisplay(i, "desv_tipo"))).Single)
                      Dim obtenidas As List(Of String) = Estructura(pmt).Where(Function(x) Not x.StartsWith("C09|") OrElse x.Contains("P09")).ToList
                      Assert.Equal(ObraEsperada.Concat({"C09|P09|4|12"}).OrderBy(Function(x) x.Split("|"c).Length.ToString & x, StringComparer.Ordinal),
                                   obtenidas.OrderBy(Function(x) x.Split("|"c).Length.ToString & x, StringComparer.Ordinal))

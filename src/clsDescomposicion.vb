@@ -873,7 +873,8 @@ Public Class clsDescomposicion
                                     If pegado_especial Then
                                         ' Replaces the local concept with the source one but keeps
                                         ' its uso and idx. Lines elsewhere that point at that idx
-                                        ' still resolve to it.
+                                        ' still resolve to it; the copy's own lines and attachments
+                                        ' follow it to that idx.
                                         If concepto_pegado.StartsWith(codigo_especial) Then
                                             Dim uso_existente As Integer = concepto_existente.GetDataInteger("uso")
                                             id_partida_padre = concepto_existente.GetDataLong("idx")
@@ -883,6 +884,12 @@ Public Class clsDescomposicion
                                             pmt_padre.DescargarConcepto(pmt_origen, concepto_pegado, concepto_pegado, progress_pct, (numero_partidas_pegadas + 1) * 100)
                                             concepto_existente = pmt_padre.Concepto(concepto_pegado)
                                             concepto_existente.SetDataInteger("uso", uso_existente)
+                                            For Each sql As String In {"UPDATE Descomposiciones SET [padre]=? WHERE [padre]=?", "UPDATE Adjuntos SET [id_concepto]=? WHERE [id_concepto]=?"}
+                                                Dim cmd As New OleDb.OleDbCommand(sql, pmt_padre.cnn)
+                                                cmd.Parameters.AddWithValue("@idx", id_partida_padre)
+                                                cmd.Parameters.AddWithValue("@copia", concepto_existente.GetDataLong("idx"))
+                                                cmd.ExecuteNonQuery()
+                                            Next
                                             concepto_existente.SetDataLong("idx", id_partida_padre)
                                         End If
                                     Else

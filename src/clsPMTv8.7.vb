@@ -213,7 +213,14 @@ Partial Public Class clsPMTv8
                                         concepto_hijo_destino.SetDataInteger("uso", uso_temp)
                                         ' Restoring the old idx keeps every line elsewhere that
                                         ' points at the replaced item attached to the new copy,
-                                        ' and restoring uso keeps its count of appearances.
+                                        ' and restoring uso keeps its count of appearances. The
+                                        ' copy's own lines and attachments follow it to that idx.
+                                        For Each sql As String In {"UPDATE Descomposiciones SET [padre]=? WHERE [padre]=?", "UPDATE Adjuntos SET [id_concepto]=? WHERE [id_concepto]=?"}
+                                            cmd = New OleDb.OleDbCommand(sql, cnn)
+                                            cmd.Parameters.AddWithValue("@idx", idx_hijo_destino)
+                                            cmd.Parameters.AddWithValue("@copia", concepto_hijo_destino.GetDataLong("idx"))
+                                            cmd.ExecuteNonQuery()
+                                        Next
                                         concepto_hijo_destino.SetDataLong("idx", idx_hijo_destino)
                                     End If
                                 Else

@@ -5,15 +5,16 @@ Public Class EdicionTests
 
     ''' <summary>
     ''' A budget made through clsPMTv8 in dir: C01 (P01 m2 12.5 x 10, P02 ud 4 x 2), C02 (P03 m 3 x 5),
-    ''' then opened by the program (AbrirPresupuesto) in frmGrid1 at the root. Returns its path.
+    ''' or datos (code, text, unit, parent, price, quantity), then opened by the program (AbrirPresupuesto)
+    ''' in frmGrid1 at the root. Returns its path.
     ''' </summary>
-    Private Function AbrirObra(ByVal dir As String, Optional ByVal base As Boolean = False) As String
+    Private Function AbrirObra(ByVal dir As String, Optional ByVal base As Boolean = False, Optional ByVal datos(,) As String = Nothing) As String
         Dim ruta As String = Path.Combine(dir, "Obra.pm7")
         Dim p As New clsPMTv8(ruta, ruta)
         If base Then p.SetBasePrecios(True)
         Dim ids As New Dictionary(Of String, Long)
         Dim posiciones As New Dictionary(Of Long, Integer)
-        Dim datos(,) As String = {{"C01", "Capítulo uno", "", "", "0", "0"}, {"P01", "Partida uno", "m2", "C01", "12.5", "10"},
+        If datos Is Nothing Then datos = {{"C01", "Capítulo uno", "", "", "0", "0"}, {"P01", "Partida uno", "m2", "C01", "12.5", "10"},
                                   {"P02", "Partida dos", "ud", "C01", "4", "2"}, {"C02", "Capítulo dos", "", "", "0", "0"},
                                   {"P03", "Partida tres", "m", "C02", "3", "5"}}
         Dim pmt_anterior As clsPMTv8 = pmt
@@ -196,6 +197,46 @@ Public Class EdicionTests
                      Assert.Equal(148D + 125D, pmt.totalReal)
                  End Sub)
         Finally
+            For i As Integer = 0 To ajustes.Length - 1
+                SaveSetting("NORNEDOR", "CopyPaste", ajustes(i), anteriores(i))
+            Next
+            Cerrar()
+        End Try
+    End Sub
+
+    ' J25: Pegado especial (super user) of chapter D01 into a base replaces the base's D01A (MO1 1) by
+    ' the source's, with its own lines: MO1 2 + MT1 10 = 31,5.
+    <Fact>
+    Public Sub Pegado_especial_en_una_base()
+        IniciarTrasLicencia("/z")
+        Dim ajustes = {"pmt_origen", "pmt_origen_adjuntos", "lineasD_origen", "lineasMC_origen", "conceptos_origen", "codigo_especial"}
+        Dim anteriores = ajustes.Select(Function(a) GetSetting("NORNEDOR", "CopyPaste", a, "/")).ToArray
+        Dim super As Boolean = version_super_usuario
+        Try
+            EnUI(Sub()
+                     AbrirObra(CarpetaTemporal(), False, {{"D01", "Capítulo D", "", "", "0", "0"}, {"D01A", "Muro", "m2", "D01", "0", "1"},
+                                                          {"MO1", "Peón", "h", "D01A", "15", "2"}, {"MT1", "Arena", "kg", "D01A", "0.15", "10"}})
+                     Dim g = Formas.frmGrid1.FlexGrid
+                     Formas.frmGrid1.Activate()
+                     g.Focus()
+                     g.Rows(Filas("D01")).Selected = True
+                     Formas.frmMain.mnuEditCopy.PerformClick()
+                     Respuesta = DialogResult.No
+                     Formas.frmGrid1.Close()
+                     Respuesta = DialogResult.OK
+                     AbrirObra(CarpetaTemporal(), True, {{"C01", "Capítulo uno", "", "", "0", "0"}, {"D01A", "Muro", "m2", "C01", "0", "1"},
+                                                         {"MO1", "Peón", "h", "D01A", "15", "1"}})
+                     version_super_usuario = True
+                     g = Formas.frmGrid1.FlexGrid
+                     Formas.frmGrid1.Activate()
+                     g.Focus()
+                     g.Select(g.Rows.Count - 1, g.Cols("codigo").Index, True)
+                     Formas.frmMain.mnuEditSpecialPaste.PerformClick()
+                     Assert.Equal(2, pmt.Concepto("D01A").Descomposicion.numeroHijos)
+                     Assert.Equal(31.5D, pmt.Concepto("D01A").GetDataPrecio)
+                 End Sub)
+        Finally
+            version_super_usuario = super
             For i As Integer = 0 To ajustes.Length - 1
                 SaveSetting("NORNEDOR", "CopyPaste", ajustes(i), anteriores(i))
             Next

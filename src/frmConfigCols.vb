@@ -358,4 +358,12 @@ Partial Public Class frmConfigCols
     Private Sub btCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btCancelar.Click
         Me.Close()
     End Sub
+
+    ''' <summary>
+    ''' The general configuration hides itself while this form is open: it is shown again here, and
+    ''' its own close turns the environment back on.
+    ''' </summary>
+    Private Sub frmConfigCols_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+        If isOpen("frmConfigGral") AndAlso Not frmConfigGral.Visible Then frmConfigGral.Show()
+    End Sub
 End Class

@@ -352,7 +352,7 @@ Public Class frmConfigGral
 
     Private Sub btEditarColumnas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btEditarColumnas.Click
         ' Hiding instead of closing keeps the environment disabled, because ActivarEntorno runs
-        ' only on FormClosed.
+        ' only on FormClosed. frmConfigCols shows this form again when it closes.
         Me.Hide()
         frmConfigCols.Show()
     End Sub

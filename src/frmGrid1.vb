@@ -157,9 +157,10 @@ Partial Public Class frmGrid1
             Me.MdiParent = frmMain
             ruta_grid1 = "/"
             ruta_pos1 = "/"
-            ' The budget's own view options and certification number, as the View menu and frmNextCert store them.
-            con_columnas_tipo = pmt.GetOtrosDatos("con_columnas_tipo", "SI") = "SI" : con_columnas_real = pmt.GetOtrosDatos("con_columnas_real", "SI") = "SI"
-            con_columnas_cert = pmt.GetOtrosDatos("con_columnas_cert", "SI") = "SI" : con_columnas_ta = pmt.GetOtrosDatos("con_columnas_ta", "SI") = "SI"
+            ' The budget's own view options and certification number, as the View menu and frmNextCert store them;
+            ' a column the budget stores no choice for follows the general configuration.
+            con_columnas_tipo = pmt.GetOtrosDatos("con_columnas_tipo", GetSetting("NORNEDOR", "Settings", "VerColumnaTipo", "SI")) = "SI" : con_columnas_real = pmt.GetOtrosDatos("con_columnas_real", GetSetting("NORNEDOR", "Settings", "VerColumnaReal", "SI")) = "SI"
+            con_columnas_cert = pmt.GetOtrosDatos("con_columnas_cert", GetSetting("NORNEDOR", "Settings", "VerColumnaCertificado", "SI")) = "SI" : con_columnas_ta = pmt.GetOtrosDatos("con_columnas_ta", "SI") = "SI"
             num_cert = CInt(Val(pmt.GetOtrosDatos("numCert", "0")))
             InicializarFormatoRejilla()
             ActivarMenusBotones()

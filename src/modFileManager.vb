@@ -26,10 +26,11 @@ Module modFileManager
     End Function
 
     ''' <summary>
-    ''' Copies to a full file path, overwriting a file already there.
+    ''' Copies to a full file path, overwriting a file already there; a missing destination folder is created.
     ''' </summary>
     Public Sub CopiarArchivo(ByVal origen As String, ByVal destino As String)
         Try
+            CrearCarpeta(Path.GetDirectoryName(RutaLocal(destino)))
             File.Copy(RutaLocal(origen), RutaLocal(destino), True)
         Catch ex As Exception
             AddLog("modFileManager.CopiarArchivo: " & ex.Message)

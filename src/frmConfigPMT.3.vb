@@ -758,6 +758,7 @@ Partial Public Class frmConfigPMT
             tbNumCert.Text = pmt.GetOtrosDatos("numCert", "0")
             tbMascaraUnitarios.Text = pmt.GetOtrosDatos("mascara_unitarios", "")
             tbNotaInferior0.Text = pmt.GetOtrosDatos("nota_inferior0", "")
+            tbUbicacion.Text = pmt.rutaDirectorio
 
             cbCC1.Checked = (pmt.GetOtrosDatos("confCC1", "NO") = "SI")
             cbCC2.Checked = (pmt.GetOtrosDatos("confCC2", "NO") = "SI")

@@ -183,7 +183,7 @@ Public Class frmReports
 
     ''' <summary>
     ''' Signature lines: each combo shows top and bottom joined by a space, and is split again at
-    ''' the first comma when saved (as frmReportRP does).
+    ''' the first comma when saved, the bottom line without that space (as frmReportRM does).
     ''' </summary>
     Friend Shared Sub CargarFirmas(ByVal cbIzq As ComboBox, ByVal cbCen As ComboBox, ByVal cbDer As ComboBox)
         For Each cb As ComboBox In New ComboBox() {cbIzq, cbCen, cbDer}
@@ -203,7 +203,7 @@ Public Class frmReports
             Dim abajo As String = ""
             If pie.Contains(",") Then
                 arriba = pie.Substring(0, pie.IndexOf(",") + 1)
-                abajo = pie.Substring(pie.IndexOf(",") + 1)
+                abajo = LTrim(pie.Substring(pie.IndexOf(",") + 1))
             End If
             pmt.UpdateOtrosDatos("firma" & lados(i) & "Top", arriba)
             pmt.UpdateOtrosDatos("firma" & lados(i) & "Bottom", abajo)

@@ -216,7 +216,8 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J57 (IP and AP): the item details and the contradictory price record take the item selected in frmGrid1.
+    ' J57 (IP and AP): the item details and the contradictory price record take the item selected in frmGrid1;
+    ' the signature's bottom line is stored again as it was.
     <Fact>
     Public Sub Detalles_y_precio_contradictorio_de_la_partida_seleccionada()
         IniciarTrasLicencia()
@@ -224,9 +225,14 @@ Public Class ListadosTests
             For Each par As String() In {New String() {"mnuListadoIP", "frmReportIP"}, New String() {"mnuListadoAP", "frmReportAP"}}
                 EnUI(Sub() NuevoPresupuesto())
                 Esperar(200)
-                EnUI(Sub() SeleccionarP01())
+                EnUI(Sub()
+                         SeleccionarP01()
+                         pmt.UpdateOtrosDatos("firmaITop", "EL ARQUITECTO,")
+                         pmt.UpdateOtrosDatos("firmaIBottom", "Fdo. Ana")
+                     End Sub)
                 Listar(par(0), par(1))
                 Assert.Equal("Excavación en zanja", informe_ds.Tables("PartidasCapitulos").Rows(0)("textocorto").ToString)
+                Assert.Equal("Fdo. Ana", pmt.GetOtrosDatos("firmaIBottom", ""))
                 Cerrar()
             Next
         Finally

@@ -355,45 +355,64 @@ Public Class ArchivoTests
     End Sub
 
     ' J14: File > General configuration: the ticked "save on a copy" box stores guardarLive=NO and, with no
-    ' budget open, shows the Save button.
+    ' budget open, shows the Save button; "Editar columnas" gives the window back when closed, and the unticked
+    ' type column stays hidden in a budget that stores no choice of its own.
     <Fact>
     Public Sub Configuracion_general_guarda_modo_diferido()
         IniciarTrasLicencia("/z")
         Dim antes As String = GetSetting("NORNEDOR", "CfgUser", "guardarLive", "SI")
+        Dim tipo As String = GetSetting("NORNEDOR", "Settings", "VerColumnaTipo", "SI")
         SaveSetting("NORNEDOR", "CfgUser", "guardarLive", "SI")
         Try
             EnUI(Sub()
                      Formas.frmMain.mnuFileConfigGeneral.PerformClick()
                      Assert.True(isOpen("frmConfigGral"))
+                     Formas.frmConfigGral.btEditarColumnas.PerformClick()
+                     Formas.frmConfigCols.btCancelar.PerformClick()
+                     Assert.True(Formas.frmConfigGral.Visible)
                      Assert.False(Formas.frmConfigGral.cbGuardarLive.Checked)
                      Formas.frmConfigGral.cbGuardarLive.Checked = True
+                     Formas.frmConfigGral.cbColumnaTipo.Checked = False
                      Formas.frmConfigGral.btAceptar.PerformClick()
                  End Sub)
             Esperar(300)
             EnUI(Sub()
                      Assert.False(isOpen("frmConfigGral"))
+                     Assert.True(Formas.frmMain.msMainMenu.Enabled)
                      Assert.Equal("NO", GetSetting("NORNEDOR", "CfgUser", "guardarLive", "SI"))
                      Assert.True(Formas.frmMain.tsbGuardar.Visible)
                  End Sub)
+            ObraImportada()
+            EnUI(Sub() Assert.False(Formas.frmGrid1.FlexGrid.Cols("imp_tipo").Visible))
         Finally
             CerrarTodo()
+            SaveSetting("NORNEDOR", "Settings", "VerColumnaTipo", tipo)
             SaveSetting("NORNEDOR", "CfgUser", "guardarLive", antes)
             EnUI(Sub() Formas.frmMain.tsbGuardar.Visible = (antes = "NO"))
         End Try
     End Sub
 
-    ' J15: File > Budget configuration stores the overheads percentage in OtrosDatos; more than 4
-    ' decimals is refused with its message, and a non-numeric percentage leaves the stored one as it was.
+    ' J15: File > Budget configuration shows the budget's folder and stores the overheads percentage in OtrosDatos;
+    ' more than 4 decimals is refused with its message, and a non-numeric percentage leaves the stored one as it was.
+    ' Its logo is copied into the budget's new attachments folder 0.
     <Fact>
     Public Sub Configuracion_del_presupuesto_guarda_porcentajes()
         IniciarTrasLicencia("/z")
         Try
-            ObraImportada()
+            Dim pm7 As String = ObraImportada()
+            Dim bmp As String = Path.Combine(CarpetaTemporal(), "logo.bmp")
+            Using b As New Drawing.Bitmap(4, 4) : b.Save(bmp) : End Using
             For Each gg As String In {"13", "seis"}
                 Mensajes.Clear()
                 EnUI(Sub()
                          Formas.frmMain.mnuFileConfigPresupuesto.PerformClick()
                          Assert.True(isOpen("frmConfigPMT"))
+                         Assert.Equal(Path.GetDirectoryName(pm7), Formas.frmConfigPMT.tbUbicacion.Text)
+                         RutaDialogo = bmp
+                         Formas.frmConfigPMT.btDefinirLogo.PerformClick()
+                         Formas.frmLogo.btDefinirLogo.PerformClick()
+                         Formas.frmLogo.btCancelar.PerformClick()
+                         Assert.True(File.Exists(RutaLocal(pmt.rutaAdjuntos & "\0\logo.bmp")))
                          Formas.frmConfigPMT.tbGG.Text = gg
                          Formas.frmConfigPMT.tbDC.Text = "6"
                          Formas.frmConfigPMT.btAceptar.PerformClick()

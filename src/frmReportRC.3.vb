@@ -89,21 +89,21 @@ Partial Public Class frmReportRC
         ' bottom "Firma". Without a comma the whole text goes on top and the bottom is empty.
         If pie1.Contains(",") Then
             pieIzqTop = pie1.Substring(0, pie1.IndexOf(",") + 1)
-            pieIzqBot = pie1.Substring(pie1.IndexOf(",") + 1)
+            pieIzqBot = LTrim(pie1.Substring(pie1.IndexOf(",") + 1))
         Else
             pieIzqTop = pie1
             pieIzqBot = ""
         End If
         If pie2.Contains(",") Then
             pieCenTop = pie2.Substring(0, pie2.IndexOf(",") + 1)
-            pieCenBot = pie2.Substring(pie2.IndexOf(",") + 1)
+            pieCenBot = LTrim(pie2.Substring(pie2.IndexOf(",") + 1))
         Else
             pieCenTop = pie2
             pieCenBot = ""
         End If
         If pie3.Contains(",") Then
             pieDerTop = pie3.Substring(0, pie3.IndexOf(",") + 1)
-            pieDerBot = pie3.Substring(pie3.IndexOf(",") + 1)
+            pieDerBot = LTrim(pie3.Substring(pie3.IndexOf(",") + 1))
         Else
             pieDerTop = pie3
             pieDerBot = ""

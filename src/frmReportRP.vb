@@ -269,10 +269,10 @@ Public Class frmReportRP
         'Pie de firma izquierdo (1 linea)
         If pieIzq.Contains(",") Then
             ' The text is split at the first comma, and the comma stays on the top line. For
-            ' example, "EL ARQUITECTO, Fdo." gives top "EL ARQUITECTO," and bottom " Fdo.".
+            ' example, "EL ARQUITECTO, Fdo." gives top "EL ARQUITECTO," and bottom "Fdo.".
             ' Without a comma, everything goes on the top line.
             pieIzqTop = pieIzq.Substring(0, pieIzq.IndexOf(",") + 1)
-            pieIzqBot = pieIzq.Substring(pieIzq.IndexOf(",") + 1)
+            pieIzqBot = LTrim(pieIzq.Substring(pieIzq.IndexOf(",") + 1))
         Else
             pieIzqTop = pieIzq
             pieIzqBot = ""
@@ -282,7 +282,7 @@ Public Class frmReportRP
         'Pie de firma centrado midle
         If pieCen.Contains(",") Then
             pieCenTop = pieCen.Substring(0, pieCen.IndexOf(",") + 1)
-            pieCenBot = pieCen.Substring(pieCen.IndexOf(",") + 1)
+            pieCenBot = LTrim(pieCen.Substring(pieCen.IndexOf(",") + 1))
         Else
             pieCenTop = pieCen
             pieCenBot = ""
@@ -292,7 +292,7 @@ Public Class frmReportRP
         'Pie de firma en la parte derecha
         If pieDer.Contains(",") Then
             pieDerTop = pieDer.Substring(0, pieDer.IndexOf(",") + 1)
-            pieDerBot = pieDer.Substring(pieDer.IndexOf(",") + 1)
+            pieDerBot = LTrim(pieDer.Substring(pieDer.IndexOf(",") + 1))
         Else
             pieDerTop = pieDer
             pieDerBot = ""

@@ -114,15 +114,21 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J52 (RM) and J53 (RC): the summary sheets carry each chapter's amount.
+    ' J52 (RM), J53 (RC) and J55 (RP): the summary sheets carry each chapter's amount; the signature's bottom line
+    ' is stored again as it was.
     <Fact>
     Public Sub Resumenes_llevan_el_importe_de_cada_capitulo()
         IniciarTrasLicencia()
         Try
-            For Each par As String() In {New String() {"mnuListadoRM", "frmReportRM"}, New String() {"mnuListadoRC", "frmReportRC"}}
-                EnUI(Sub() NuevoPresupuesto())
+            For Each par As String() In {New String() {"mnuListadoRM", "frmReportRM"}, New String() {"mnuListadoRC", "frmReportRC"}, New String() {"mnuListadoRP", "frmReportRP"}}
+                EnUI(Sub()
+                         NuevoPresupuesto()
+                         pmt.UpdateOtrosDatos("firmaITop", "EL ARQUITECTO,")
+                         pmt.UpdateOtrosDatos("firmaIBottom", "Fdo. Ana")
+                     End Sub)
                 Listar(par(0), par(1))
                 Assert.Equal({125D, 120D}, informe_ds.Tables("Capitulos").Rows.Cast(Of DataRow).OrderBy(Function(r) r("codigo")).Select(Function(r) CDec(r("importe"))))
+                Assert.Equal("Fdo. Ana", pmt.GetOtrosDatos("firmaIBottom", ""))
                 Cerrar()
             Next
         Finally

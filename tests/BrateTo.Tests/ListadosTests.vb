@@ -114,15 +114,21 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J52 (RM) and J53 (RC): the summary sheets carry each chapter's amount.
+    ' J52 (RM), J53 (RC) and J55 (RP): the summary sheets carry each chapter's amount; the signature's bottom line
+    ' is stored again as it was.
     <Fact>
     Public Sub Resumenes_llevan_el_importe_de_cada_capitulo()
         IniciarTrasLicencia()
         Try
-            For Each par As String() In {New String() {"mnuListadoRM", "frmReportRM"}, New String() {"mnuListadoRC", "frmReportRC"}}
-                EnUI(Sub() NuevoPresupuesto())
+            For Each par As String() In {New String() {"mnuListadoRM", "frmReportRM"}, New String() {"mnuListadoRC", "frmReportRC"}, New String() {"mnuListadoRP", "frmReportRP"}}
+                EnUI(Sub()
+                         NuevoPresupuesto()
+                         pmt.UpdateOtrosDatos("firmaITop", "EL ARQUITECTO,")
+                         pmt.UpdateOtrosDatos("firmaIBottom", "Fdo. Ana")
+                     End Sub)
                 Listar(par(0), par(1))
                 Assert.Equal({125D, 120D}, informe_ds.Tables("Capitulos").Rows.Cast(Of DataRow).OrderBy(Function(r) r("codigo")).Select(Function(r) CDec(r("importe"))))
+                Assert.Equal("Fdo. Ana", pmt.GetOtrosDatos("firmaIBottom", ""))
                 Cerrar()
             Next
         Finally
@@ -216,7 +222,8 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J57 (IP and AP): the item details and the contradictory price record take the item selected in frmGrid1.
+    ' J57 (IP and AP): the item details and the contradictory price record take the item selected in frmGrid1;
+    ' the signature's bottom line is stored again as it was.
     <Fact>
     Public Sub Detalles_y_precio_contradictorio_de_la_partida_seleccionada()
         IniciarTrasLicencia()
@@ -224,9 +231,14 @@ Public Class ListadosTests
             For Each par As String() In {New String() {"mnuListadoIP", "frmReportIP"}, New String() {"mnuListadoAP", "frmReportAP"}}
                 EnUI(Sub() NuevoPresupuesto())
                 Esperar(200)
-                EnUI(Sub() SeleccionarP01())
+                EnUI(Sub()
+                         SeleccionarP01()
+                         pmt.UpdateOtrosDatos("firmaITop", "EL ARQUITECTO,")
+                         pmt.UpdateOtrosDatos("firmaIBottom", "Fdo. Ana")
+                     End Sub)
                 Listar(par(0), par(1))
                 Assert.Equal("Excavación en zanja", informe_ds.Tables("PartidasCapitulos").Rows(0)("textocorto").ToString)
+                Assert.Equal("Fdo. Ana", pmt.GetOtrosDatos("firmaIBottom", ""))
                 Cerrar()
             Next
         Finally

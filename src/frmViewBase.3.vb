@@ -501,9 +501,8 @@ Partial Public Class frmViewBase
         fich.Close()
         fich = New FileStream(ruta_archivo, FileMode.Open, FileAccess.Write)
         '--wrap the file stream in a StreamWriter 
-        Dim sw As New StreamWriter(fich, System.Text.Encoding.Default)
-        ' The page declares iso-8859-1, but Encoding.Default writes the system ANSI code page. The
-        ' accented title only shows correctly where the two agree.
+        Dim sw As New StreamWriter(fich, System.Text.Encoding.GetEncoding(1252))
+        ' The page declares iso-8859-1; code page 1252 agrees with it for the accented title.
         sw.Write(codigo_html)
         sw.Close()
         fich.Close()

@@ -85,12 +85,12 @@ Module modBC3_Export
 
             Try
                 ' FileMode.Create empties any existing file. The stream is then reopened for
-                ' writing. Encoding.Default is the system ANSI code page, matching the ANSI
+                ' writing. Code page 1252 is the Windows ANSI code page, matching the ANSI
                 ' charset declared in ~V.
                 fs = New FileStream(destino, FileMode.Create, FileAccess.Write)
                 fs.Close()
                 fs = New FileStream(destino, FileMode.Open, FileAccess.Write)
-                sw = New StreamWriter(fs, Encoding.Default)
+                sw = New StreamWriter(fs, Encoding.GetEncoding(1252))
             Catch ex As Exception
                 MessageBox.Show("Error al crear el archivo destino ( " + ex.Message + " )", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
@@ -827,7 +827,7 @@ Module modBC3_Export
                 fs = New FileStream(destino_bc3, FileMode.Create, FileAccess.Write)
                 fs.Close()
                 fs = New FileStream(destino_bc3, FileMode.Open, FileAccess.Write)
-                sw = New StreamWriter(fs, Encoding.Default)
+                sw = New StreamWriter(fs, Encoding.GetEncoding(1252))
                 ' Fixed headers, independent of the project's decimal settings.
                 registroV = "~V|DALRODEX S.A.|" + "FIEBDC-3/2012\" + fecha + "|" + VER_NORNEDOR + "|\|ANSI|||||"
                 sw.WriteLine(registroV)
@@ -950,7 +950,7 @@ Module modBC3_Export
                 fs = New FileStream(destino_html, FileMode.Create, FileAccess.Write)
                 fs.Close()
                 fs = New FileStream(destino_html, FileMode.Open, FileAccess.Write)
-                sw = New StreamWriter(fs, Encoding.Default)
+                sw = New StreamWriter(fs, Encoding.GetEncoding(1252))
 
                 ' Estructura del contenido del archivo html
                 contenido_final = ""

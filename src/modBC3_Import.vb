@@ -240,7 +240,7 @@ Module modBC3_Import
 
         Dim cadena_aux As String
         Dim fs As New FileStream(ruta_bc3, FileMode.Open, FileAccess.Read)
-        Dim sr As New StreamReader(fs, Encoding.Default)
+        Dim sr As New StreamReader(fs, Encoding.GetEncoding(1252))
 
         cadena_aux = sr.ReadLine
         While Not cadena_aux.Contains("~V") And Not sr.EndOfStream
@@ -298,7 +298,7 @@ Module modBC3_Import
 
         Dim cadena, cadena_aux, cadena_nueva As String
         Dim fs As New FileStream(ruta_bc3, FileMode.Open, FileAccess.Read)
-        Dim sr As New StreamReader(fs, Encoding.Default)
+        Dim sr As New StreamReader(fs, Encoding.GetEncoding(1252))
         numero_linea = 0
         numero_registro = 0
         registros_leidos = 1
@@ -2923,7 +2923,7 @@ Module modBC3_Import
 
         Dim tipo_registro As String = "D"
         Dim fs As New FileStream(ruta_bc3, FileMode.Open, FileAccess.Read)
-        Dim sr As New StreamReader(fs, Encoding.Default)
+        Dim sr As New StreamReader(fs, Encoding.GetEncoding(1252))
         numero_linea = 0
         Dim cadena As String = "~" & tipo_registro
         Dim cadena_aux, cadena_nueva As String
@@ -3031,7 +3031,7 @@ Module modBC3_Import
 
         Dim tipo_registro As String = "D"
         Dim fs As New FileStream(ruta_bc3, FileMode.Open, FileAccess.Read)
-        Dim sr As New StreamReader(fs, Encoding.Default)
+        Dim sr As New StreamReader(fs, Encoding.GetEncoding(1252))
         numero_linea = 0
         Dim cadena As String = "~" & tipo_registro
         Dim cadena_aux, cadena_nueva As String
@@ -3168,7 +3168,7 @@ Module modBC3_Import
                     fs = New FileStream(nombre_fichero, FileMode.Create, FileAccess.Write)
                     fs.Close()
                     fs = New FileStream(nombre_fichero, FileMode.Open, FileAccess.Write)
-                    Dim sw As New StreamWriter(fs, Encoding.Default)
+                    Dim sw As New StreamWriter(fs, Encoding.GetEncoding(1252))
                     cadena_regimen_economico = GetRestoCampos(campos)
                     Do Until cadena_regimen_economico = ""
                         Dim titulo_actual As String = GetSubcampo(cadena_regimen_economico)
@@ -3198,7 +3198,7 @@ Module modBC3_Import
 
         Dim tipo_registro As String = "K"
         Dim fs As New FileStream(ruta_bc3, FileMode.Open, FileAccess.Read)
-        Dim sr As New StreamReader(fs, Encoding.Default)
+        Dim sr As New StreamReader(fs, Encoding.GetEncoding(1252))
         numero_linea = 0
         numero_registro = 0
         registros_leidos = 1

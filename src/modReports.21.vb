@@ -306,9 +306,9 @@ Partial Module modReports
             Dim fs As FileStream = New FileStream(path_informe, FileMode.Create, FileAccess.Write)
             fs.Close()
             fs = New System.IO.FileStream(path_informe, FileMode.Open, FileAccess.Write)
-            ' Encoding.Default is the system ANSI code page. The page declares no charset, so
+            ' Code page 1252 is the Windows ANSI code page. The page declares no charset, so
             ' accented text displays correctly only if the browser assumes the same code page.
-            Dim sw As StreamWriter = New StreamWriter(fs, System.Text.Encoding.Default)
+            Dim sw As StreamWriter = New StreamWriter(fs, System.Text.Encoding.GetEncoding(1252))
 
             ' Grabar documento HTML
             sw.Write(texto_final)

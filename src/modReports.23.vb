@@ -494,8 +494,8 @@ Partial Module modReports
 
             'creamos un elemento para escribir en el fichero abierto anteriormente
             Dim sw As IO.StreamWriter
-            ' Encoding.Default writes in the system ANSI code page.
-            sw = New IO.StreamWriter(fs, System.Text.Encoding.Default)
+            ' Code page 1252 is the Windows ANSI code page.
+            sw = New IO.StreamWriter(fs, System.Text.Encoding.GetEncoding(1252))
 
             'se escribe el archivo
             sw.Write(contenido)

@@ -354,7 +354,7 @@ Partial Module modWeb
             flujoArchivo.Close()
             flujoArchivo = New FileStream(rutaCapituloCompleto, FileMode.Open, FileAccess.Write)
             'colocamos la lista en el fichero
-            stringWriter = New StreamWriter(flujoArchivo, System.Text.Encoding.Default)
+            stringWriter = New StreamWriter(flujoArchivo, System.Text.Encoding.GetEncoding(1252))
             stringWriter.Write(contenidoFichero)
             stringWriter.Close()
             flujoArchivo.Close()
@@ -366,7 +366,7 @@ Partial Module modWeb
             flujoArchivo = New FileStream(rutaFichero, FileMode.Create, FileAccess.Write)
             flujoArchivo.Close()
             flujoArchivo = New FileStream(rutaFichero, FileMode.Open, FileAccess.Write)
-            stringWriter = New StreamWriter(flujoArchivo, System.Text.Encoding.Default)
+            stringWriter = New StreamWriter(flujoArchivo, System.Text.Encoding.GetEncoding(1252))
 
             ' borramos los datos previos
             consulta = "DELETE FROM YIU_Busqueda;"

@@ -293,10 +293,9 @@ Partial Module modWeb
             fstemp.Close()
 
             fstemp = New FileStream(ruta_archivo, FileMode.Open, FileAccess.Write)
-            ' Encoding.Default is the machine's ANSI code page, while the page declares
-            ' iso-8859-1. Accented text such as DIRECCIÓN shows correctly only where the two
-            ' agree.
-            sw = New StreamWriter(fstemp, (Encoding.Default))
+            ' Code page 1252 (Windows ANSI) agrees with the iso-8859-1 the page declares, so
+            ' accented text such as DIRECCIÓN shows correctly.
+            sw = New StreamWriter(fstemp, (Encoding.GetEncoding(1252)))
             sw.Write(Html)
             sw.Close()
             fstemp.Close()

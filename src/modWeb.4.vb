@@ -256,9 +256,9 @@ Partial Module modWeb
 
                         'Crear el html
                         htmlFile = New System.IO.FileStream(rutaHtml, FileMode.Open, FileAccess.Write)
-                        ' Encoding.Default is the system ANSI code page. The meta tag declares
+                        ' Code page 1252 is the Windows ANSI code page. The meta tag declares
                         ' iso-8859-1, so change both together if either changes.
-                        writer = New System.IO.StreamWriter(htmlFile, System.Text.Encoding.Default)
+                        writer = New System.IO.StreamWriter(htmlFile, System.Text.Encoding.GetEncoding(1252))
                         writer.Write(STRHTML)
 
                         writer.Close()

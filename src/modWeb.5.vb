@@ -761,9 +761,9 @@ Partial Module modWeb
                     ' alone would write over it in place and keep the tail of a longer old file.
                     fs.Close()
                     fs = New FileStream(ficheroHtml, FileMode.Open, FileAccess.Write)
-                    ' Encoding.Default is the system ANSI code page, which has to agree with the
+                    ' Code page 1252 is the Windows ANSI code page, which has to agree with the
                     ' iso-8859-1 charset declared at 99.
-                    sw = New StreamWriter(fs, Encoding.Default)
+                    sw = New StreamWriter(fs, Encoding.GetEncoding(1252))
                     sw.Write(sContenido)
                     ' Closing the writer also closes fs, so the Close at 639 only repeats it.
                     sw.Close()

@@ -74,8 +74,8 @@ Partial Module modWeb
                     str = str & "<!DOCTYPE html>[=]"
                     str = str & "<html>[=]"
                     str = str & "<head>[=]"
-                    ' The declared charset has to match the bytes written further down with
-                    ' Encoding.Default, the system ANSI code page. Change the two together.
+                    ' The declared charset has to match the bytes written further down in
+                    ' code page 1252, the Windows ANSI code page. Change the two together.
                     str = str & "[»]<meta http-equiv=[']content-type['] content=[']text/html;charset=iso-8859-1[']>[=]"
                     str = str & "[»]<title>Normativa - " & CodigoNNTE & " " & descriptor_corto_NNTE & "</title>[=]"
                     str = str & "</head>[=]"
@@ -670,9 +670,9 @@ Partial Module modWeb
                     ' The file is created empty, which truncates any old content, and is then
                     ' reopened for writing.
                     fs = New System.IO.FileStream(path_html, IO.FileMode.Open, IO.FileAccess.Write)
-                    ' Encoding.Default writes in the system ANSI code page, which the meta charset
+                    ' Code page 1252 is the Windows ANSI code page, which the meta charset
                     ' of the page declares.
-                    Dim sr As New IO.StreamWriter(fs, System.Text.Encoding.Default)
+                    Dim sr As New IO.StreamWriter(fs, System.Text.Encoding.GetEncoding(1252))
                     sr.Write(str)
                     sr.Close() : fs.Close()
                     My.Application.DoEvents()

@@ -33,9 +33,9 @@ Partial Module modWeb
             fs.Close()
 
             fs = New IO.FileStream(archivo, IO.FileMode.Open, IO.FileAccess.Write)
-            ' Encoding.Default is the system ANSI code page. The page declares iso-8859-1, so
+            ' Code page 1252 is the Windows ANSI code page. The page declares iso-8859-1, so
             ' accented characters display correctly only when these two match.
-            Dim sw As New IO.StreamWriter(fs, System.Text.Encoding.Default)
+            Dim sw As New IO.StreamWriter(fs, System.Text.Encoding.GetEncoding(1252))
             sw.Write(texto)
             sw.Close()
             fs.Close()
@@ -722,7 +722,7 @@ FIN_EPIGRAFE:
                 ' the string never holds more than one chapter.
                 texto = texto.Replace("[»]", vbTab).Replace("[']", """").Replace("[=]", vbCrLf).Replace("[ ]", "&nbsp;")
                 fs = New IO.FileStream(archivo, IO.FileMode.Append, IO.FileAccess.Write)
-                sw = New IO.StreamWriter(fs, System.Text.Encoding.Default)
+                sw = New IO.StreamWriter(fs, System.Text.Encoding.GetEncoding(1252))
                 sw.Write(texto)
                 sw.Close()
                 fs.Close()
@@ -737,7 +737,7 @@ Salir:
 
             texto = texto.Replace("[»]", vbTab).Replace("[']", """").Replace("[=]", vbCrLf).Replace("[ ]", "&nbsp;")
             fs = New IO.FileStream(archivo, IO.FileMode.Append, IO.FileAccess.Write)
-            sw = New IO.StreamWriter(fs, System.Text.Encoding.Default)
+            sw = New IO.StreamWriter(fs, System.Text.Encoding.GetEncoding(1252))
             sw.Write(texto)
             sw.Close()
             fs.Close()

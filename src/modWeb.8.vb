@@ -353,9 +353,9 @@ Partial Module modWeb
             fs = New FileStream(fichero_destino, FileMode.Create, FileAccess.Write)
             fs.Close()
             fs = New FileStream(fichero_destino, FileMode.Open, FileAccess.Write)
-            ' Encoding.Default is the system ANSI code page, and it must stay consistent with the
+            ' Code page 1252 is the Windows ANSI code page, and it must stay consistent with the
             ' charset declared in the meta tag.
-            sw = New StreamWriter(fs, System.Text.Encoding.Default)
+            sw = New StreamWriter(fs, System.Text.Encoding.GetEncoding(1252))
             sw.Write(str_html)
             sw.Close()
             fs.Close()

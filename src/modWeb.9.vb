@@ -100,9 +100,8 @@ Partial Module modWeb
                     strHTML &= "<!DOCTYPE html>[=]"
                     strHTML &= "<html>[=]"
                     strHTML &= "<head>[=]"
-                    ' The page declares iso-8859-1, but the file is written with Encoding.Default,
-                    ' the system ANSI code page. Accented names display correctly only where those
-                    ' two agree.
+                    ' The page declares iso-8859-1; the file is written in code page 1252, which
+                    ' agrees with it for accented names.
                     strHTML &= "[»]<meta http-equiv=[']content-type['] content=[']text/html;charset=iso-8859-1[']>[=]"
                     strHTML &= "[»]<title>Informes - " & textoCorto & "." & strSubcapitulo & "</title>[=]"
                     strHTML &= "</head>[=]"
@@ -585,9 +584,9 @@ Partial Module modWeb
                     ' writer starts from the beginning of an empty file.
                     fs = New FileStream(rutaHTML, FileMode.Open, FileAccess.Write)
 
-                    ' The file is written in the system ANSI code page to match the charset
+                    ' The file is written in code page 1252 to match the charset
                     ' declared in the page head.
-                    sw = New StreamWriter(fs, System.Text.Encoding.Default)
+                    sw = New StreamWriter(fs, System.Text.Encoding.GetEncoding(1252))
                     sw.Write(strHTML)
                     sw.Close()
                     fs.Close()

@@ -463,7 +463,7 @@ Public Class ArchivoTests
     End Sub
 
     ' J12: File > Export BC3 (real) writes <title>.bc3; imported again (J11) it gives the same chapters,
-    ' items, quantities and prices.
+    ' items, quantities and prices; accented texts go both ways in code page 1252.
     <Fact>
     Public Sub Exportar_BC3_real_y_volver_a_importar()
         IniciarTrasLicencia("/z")
@@ -480,6 +480,9 @@ Public Class ArchivoTests
             Assert.Contains("Generación correcta", Mensajes.Last)
             File.Copy(bc3, otra)
             Assert.Contains("~M|", File.ReadAllText(otra))
+            Dim ansi As String = Text.Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(otra))
+            Assert.Contains("|Cimentación|", ansi)
+            Assert.Contains("|Albañilería|", ansi)
             EnUI(Sub()
                      Formas.frmGrid1.Close()
                      RutaDialogo = otra
@@ -489,6 +492,7 @@ Public Class ArchivoTests
             EnUI(Sub()
                      Assert.Equal(Path.ChangeExtension(otra, ".pm7"), pmt.rutaOriginal)
                      Assert.Equal(ObraEsperada, Estructura(pmt))
+                     Assert.Equal({"Cimentación", "Albañilería"}, Filas(pmt, "SELECT textocorto FROM Conceptos WHERE esCap ORDER BY codigo"))
                  End Sub)
         Finally
             CerrarTodo()

@@ -4,6 +4,7 @@
 '   DELETE * FROM t              -> DELETE FROM t
 '   SELECT TOP n ...             -> SELECT ... LIMIT n
 '   LEN(x)                       -> LENGTH(x)
+'   2AND, 2OR (number, keyword)  -> 2 AND, 2 OR (Jet reads the number, then the keyword)
 '   "text" string literals       -> 'text'
 '   ? placeholders               -> @p1, @p2... (bound by position)
 '   COUNTER [PRIMARY KEY]        -> INTEGER [PRIMARY KEY AUTOINCREMENT]
@@ -62,6 +63,7 @@ Namespace Global.System.Data.OleDb
 
             m = Regex.Replace(m, "^DELETE\s+\*\s+FROM\b", "DELETE FROM", op)
             m = Regex.Replace(m, "\bLEN\s*\(", "LENGTH(", op)
+            m = Regex.Replace(m, "(?<![\w.])(\d+(\.\d+)?)(?=(AND|OR)\b)", "$1 ", op)
             g = Regex.Match(m, "^SELECT\s+TOP\s+(\d+)\s+(.*)$", op)
             If g.Success Then m = "SELECT " & g.Groups(2).Value & " LIMIT " & g.Groups(1).Value
 

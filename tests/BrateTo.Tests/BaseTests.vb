@@ -145,7 +145,7 @@ Public Class BaseTests
     End Sub
 
     ' J46: "Ver base fuente" lists the base's chapters; "Insertar en el capítulo actual"
-    ' (Insertar1) copies the chapter with its items into the open budget.
+    ' (Insertar1) copies the chapter with its items into the open budget; Buscar opens a found item in the tree.
     <Fact>
     Public Sub Ver_base_e_insertar_capitulo_en_el_presupuesto()
         IniciarTrasLicencia("/z")
@@ -170,6 +170,9 @@ Public Class BaseTests
                                    ' An empty budget first gets chapter C01 at its root; the insert goes in it.
                                    Assert.True(pmt.ExisteConcepto("C01"), "C01")
                                    Assert.True(pmt.ExisteConcepto("C02"), "C02")
+                                   Formas.frmViewBase.tbBusqueda.Text = "E02"
+                                   Formas.frmViewBase.btBuscar.PerformClick()
+                                   Assert.Equal(CLng(db_pmt.Concepto("E02").GetDataString("idx")), CLng(Formas.frmViewBase.tvPrecios.SelectedNode.Tag))
                                End Sub)
                       End Sub)
     End Sub

@@ -288,8 +288,8 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J38: "Transformar cantidades", Real -> Certificado copied for all chapters: the certified
-    ' quantities and total equal the real ones.
+    ' J38: "Transformar cantidades", Real -> Certificado copied for the chapter range C02 to C02: the
+    ' certified total equals C02's real amount.
     <Fact>
     Public Sub Transformar_cantidades()
         IniciarTrasLicencia("/z")
@@ -299,13 +299,15 @@ Public Class EdicionTests
                      Assert.Equal(0D, pmt.totalCertificado)
                      Formas.frmMain.mnuToolsTransform.PerformClick()
                      With Formas.frmTransform
-                         .rbTodos.Checked = True
+                         .rbCapitulos.Checked = True
+                         .cbDesde.SelectedIndex = 1
+                         .cbHasta.SelectedIndex = 1
                          .rbRC.Checked = True
                          .rbCopiar.Checked = True
                          .btTransformar.PerformClick()
                      End With
                      Assert.False(isOpen("frmTransform"))
-                     Assert.Equal(148D, pmt.totalCertificado)
+                     Assert.Equal(15D, pmt.totalCertificado)
                  End Sub)
         Finally
             Cerrar()

@@ -2025,7 +2025,7 @@ Module modKernel
             oLlave = Registry.ClassesRoot.OpenSubKey(tipo & "\shell\open\command")
             Pref = oLlave.GetValue("").ToString
             If Pref <> "" Then
-                Pref = Pref & " " & Chr(34) & ruta_xlt & Chr(34)
+                Pref = Pref & " " & Chr(34) & RutaLocal(ruta_xlt) & Chr(34)
                 Shell(Pref, AppWinStyle.NormalFocus)
             Else
                 MessageBox.Show("Error al abrir la plantilla. Consulte la ayuda para abrirla manualmente.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -2063,7 +2063,7 @@ Module modKernel
             oLlave = Registry.ClassesRoot.OpenSubKey(tipo & "\shell\open\command")
             Pref = oLlave.GetValue("").ToString
             If Pref <> "" Then
-                Pref = Pref & " " & Chr(34) & ruta_xlt & Chr(34)
+                Pref = Pref & " " & Chr(34) & RutaLocal(ruta_xlt) & Chr(34)
                 Shell(Pref, AppWinStyle.NormalFocus)
             Else
                 MessageBox.Show("Error al abrir la plantilla. Consulte la ayuda para abrirla manualmente.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)

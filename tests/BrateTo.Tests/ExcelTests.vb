@@ -56,7 +56,7 @@ Public Class ExcelTests
                 If File.Exists(lanzado) Then Exit For
                 Threading.Thread.Sleep(100)
             Next
-            Assert.EndsWith("plantillaXLS_PMT 2017v10.0.xls", File.ReadAllText(lanzado).Trim)
+            Assert.EndsWith("/Plantillas/plantillaXLS_PMT 2017v10.0.xls", File.ReadAllText(lanzado).Trim)
         Finally
             RutaDialogo = Nothing
             Registry.ClassesRoot.DeleteSubKeyTree("BrateToPrueba.Sheet", False)

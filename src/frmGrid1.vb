@@ -207,10 +207,11 @@ Partial Public Class frmGrid1
         End Try
     End Sub
 
-    ''' <summary>Menus off, the budget file closed and its .cap lock released.</summary>
+    ''' <summary>Menus off, the budget file closed and its .cap lock released; the next budget starts unmodified.</summary>
     Private Sub frmGrid1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Try
             DesactivarMenusBotones()
+            presupuesto_modificado = False
             Dim ruta_cap As String = pmt.rutaOriginal & ".cap"
             pmt.Cerrar()
             If pmtfs IsNot Nothing Then pmtfs.Close()

@@ -69,7 +69,10 @@ Public Class frmRename
 
 
             ' The grid is closed before the lock-file check so the budget file can be released.
+            ' Load disabled it, and Mono ignores Close on a disabled form. Answered Cancel, it stays open.
+            modTools.ActivarGrids()
             frmGrid1.Close()
+            If isOpen("frmGrid1") Then Exit Sub
 
             ' Drops the last four characters, so the extension is assumed to be ".pm7" or ".tdb";
             ' a leftover ".ldb" means the file is still held open and cannot be renamed.

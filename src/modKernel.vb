@@ -1552,6 +1552,8 @@ Module modKernel
                 ' The attachments folder is the new file name without its four-character
                 ' extension, for example "D:\Obras\Nueva.pm7" gives "D:\Obras\Nueva".
                 ruta_adjuntos = .FileName.Substring(0, .FileName.Length - 4)
+                ' The texts typed in the grid are still only in the DataSet: written first, so the copy has them.
+                UpdateDataSetPMT()
                 CopiarArchivo(ruta_pmt, .FileName)
                 frmMain.tsbGuardar.Enabled = False
                 frmGrid1.Close()

@@ -197,12 +197,12 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    Private Function PrecioEnArchivo(ByVal ruta As String, ByVal codigo As String) As List(Of String)
+    Private Function PrecioEnArchivo(ByVal ruta As String, ByVal codigo As String, Optional ByVal campo As String = "precio") As List(Of String)
         Dim copia As String = Path.Combine(CarpetaTemporal(), "copia.pm7")
         File.Copy(ruta, copia)
         Dim p As New clsPMTv8(copia, copia)
         Try
-            Return Filas(p, "SELECT precio FROM Conceptos WHERE codigo='" & codigo & "'")
+            Return Filas(p, "SELECT " & campo & " FROM Conceptos WHERE codigo='" & codigo & "'")
         Finally
             p.Cerrar()
         End Try
@@ -236,14 +236,28 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J07: File > Save as copies the budget under the new name and opens the copy.
+    ' Types texto as the short text of chapter C01 (row 2 of the chapters) through the grid's edit path.
+    Private Sub EscribirTextoC01(ByVal texto As String)
+        Dim g = Formas.frmGrid1.FlexGrid
+        Assert.True(g.StartEditing(2, g.Cols("textocorto").Index, ChrW(0)))
+        g.Editor.Text = texto
+        g.FinishEditing()
+    End Sub
+
+    ' J07: File > Save as copies the budget under the new name, with the text typed just before, and opens the
+    ' copy. On a working copy (guardarLive NO) the original, answered No, keeps its text, and the copy closes
+    ' without asking to save.
     <Fact>
     Public Sub Guardar_como_abre_la_copia()
         IniciarTrasLicencia("/z")
+        Dim antes As String = GetSetting("NORNEDOR", "CfgUser", "guardarLive", "SI")
+        SaveSetting("NORNEDOR", "CfgUser", "guardarLive", "NO")
         Try
             Dim pm7 As String = ObraImportada()
             Dim copia As String = Path.GetDirectoryName(pm7) & "/copia.pm7"
+            Dim texto As List(Of String) = PrecioEnArchivo(pm7, "C01", "textocorto")
             EnUI(Sub()
+                     EscribirTextoC01("Vaciados")
                      RutaDialogo = copia
                      Respuesta = DialogResult.No
                      Formas.frmMain.mnuFileSaveAs.PerformClick()
@@ -254,9 +268,15 @@ Public Class ArchivoTests
                      Assert.True(isOpen("frmGrid1"))
                      Assert.Equal(copia, pmt.rutaOriginal)
                      Assert.Equal(9, Estructura(pmt).Count)
+                     Assert.Equal("Vaciados", pmt.Concepto("C01").GetDataTextoCorto)
+                     Mensajes.Clear()
+                     Formas.frmGrid1.Close()
                  End Sub)
+            Assert.Empty(Mensajes)
+            Assert.Equal(texto, PrecioEnArchivo(pm7, "C01", "textocorto"))
         Finally
             CerrarTodo()
+            SaveSetting("NORNEDOR", "CfgUser", "guardarLive", antes)
         End Try
     End Sub
 
@@ -269,6 +289,7 @@ Public Class ArchivoTests
             Dim pm7 As String = ObraImportada()
             Dim dir As String = Path.GetDirectoryName(pm7)
             EnUI(Sub()
+                     EscribirTextoC01("Vaciados")
                      Formas.frmMain.sfdGuardar.FilterIndex = 2
                      RutaDialogo = dir & "/antigua.pmt"
                      Respuesta = DialogResult.No
@@ -295,13 +316,15 @@ Public Class ArchivoTests
                      Assert.Equal(dir & "/antigua.pm7", pmt.rutaOriginal)
                      Assert.True(File.Exists(dir & "/antigua.pmt.v6"))
                      Assert.Equal(9, Estructura(pmt).Count)
+                     Assert.Equal("Vaciados", pmt.Concepto("C01").GetDataTextoCorto)
                  End Sub)
         Finally
             CerrarTodo()
         End Try
     End Sub
 
-    ' J08: File > Rename renames the file and reopens it under the new name.
+    ' J08: File > Rename closes the budget (saving the text typed just before, releasing its .cap) and reopens
+    ' it under the new name.
     <Fact>
     Public Sub Renombrar_presupuesto()
         IniciarTrasLicencia("/z")
@@ -309,6 +332,7 @@ Public Class ArchivoTests
             Dim pm7 As String = ObraImportada()
             Dim dir As String = Path.GetDirectoryName(pm7)
             EnUI(Sub()
+                     EscribirTextoC01("Vaciados")
                      Formas.frmMain.mnuFileRename.PerformClick()
                      Formas.frmRename.tbNombre.Text = "obra2"
                      Formas.frmRename.btAceptar.PerformClick()
@@ -320,6 +344,8 @@ Public Class ArchivoTests
                      Assert.True(isOpen("frmGrid1"))
                      Assert.Equal(dir & "/obra2.pm7", pmt.rutaOriginal.Replace("\", "/"))
                      Assert.Equal(9, Estructura(pmt).Count)
+                     Assert.Equal("Vaciados", pmt.Concepto("C01").GetDataTextoCorto)
+                     Assert.False(File.Exists(pm7 & ".cap"))
                  End Sub)
         Finally
             CerrarTodo()

@@ -527,7 +527,7 @@ Partial Public Class clsPMTv8
             UpdateDataSet("PMT")
             ClearDataSet("PMT")
 
-            MessageBox.Show("Encontrados " & errores_encontrados & " errores, puede encontrar un informe en el archivo:" & vbCrLf & Me.rutaAdjuntos & ".inf", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            MessageBox.Show("Encontrados " & errores_encontrados & " errores, puede encontrar un informe en el archivo:" & vbCrLf & Me.rutaOriginal & ".inf", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End If
 
 

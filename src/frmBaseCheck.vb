@@ -10,9 +10,26 @@ Public Class frmBaseCheck
         MostrarResumen()
     End Sub
 
-    Private Sub frmBaseCheck_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        ' btVerPruebas turns the environment off while this window is shown.
+    Private Sub frmBaseCheck_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' btVerPruebas turns the environment off while this window is shown. Left by the user, the
+        ' window is hidden with its results, and frmMain's "Ver errores" brings it back.
         ActivarEntorno()
+        If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
+        e.Cancel = True
+        Me.Hide()
+        frmMain.btVerPruebas.Visible = True
+        frmMain.btVerPruebas.BringToFront() ' Mono draws a control shown later under the others
+    End Sub
+
+    Private Sub frmBaseCheck_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        ' Shown again, the window goes over the grid once shown: Mono keeps a re-shown MDI child under
+        ' the one activated meanwhile, and raises it only when its place among the children changes.
+        If Me.Visible And Me.IsHandleCreated Then Me.BeginInvoke(New MethodInvoker(AddressOf Elevar))
+    End Sub
+
+    Private Sub Elevar()
+        Me.SendToBack()
+        Me.BringToFront()
     End Sub
 
     Private Function Contar(ByVal sql As String) As Integer

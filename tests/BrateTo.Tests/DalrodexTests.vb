@@ -51,11 +51,43 @@ Public Class DalrodexTests
                      c.SetDataInteger("uso", 1)
                      pmt.UpdateDataSet("Conceptos")
                      Formas.frmMain.mnuDALRODEX_ComprobarIntegridadPresupuesto.Enabled = True
+                     Mensajes.Clear()
                      Formas.frmMain.mnuDALRODEX_ComprobarIntegridadPresupuesto.PerformClick()
                  End Sub)
             Esperar(300)
             Assert.Contains("Partida pérdida (sin padre): X99", File.ReadAllText(ruta & ".inf"))
+            Assert.Contains(Mensajes, Function(m) m.Contains(ruta & ".inf")) ' the message names the file written
             EnUI(Sub() Assert.Equal(0, pmt.Concepto("X99").GetDataInteger("uso")))
+        Finally
+            Terminar()
+        End Try
+    End Sub
+
+    ' J58: "Comprobar integridad de la base de precios" opens frmBaseCheck; left, it is kept with
+    ' its results and "Ver errores" brings it back with the environment off.
+    <Fact>
+    Public Sub Ver_errores_vuelve_a_la_comprobacion_de_la_base()
+        IniciarSuperUsuario()
+        Try
+            Dim ruta As String = Path.Combine(CarpetaTemporal(), "BASE.pm7")
+            BaseTests.CrearArchivo(ruta, True)
+            EnUI(Sub() AbrirPresupuesto(ruta))
+            Esperar(300)
+            EnUI(Sub()
+                     Formas.frmMain.mnuDALRODEX_ComprobarIntegridadBase.Enabled = True
+                     Formas.frmMain.mnuDALRODEX_ComprobarIntegridadBase.PerformClick()
+                     Formas.frmBaseCheck.btCerrar.PerformClick()
+                 End Sub)
+            Esperar(200)
+            EnUI(Sub()
+                     Assert.False(Formas.frmBaseCheck.Visible)
+                     Assert.True(Formas.frmMain.btVerPruebas.Visible)
+                     Assert.True(Formas.frmMain.msMainMenu.Enabled)
+                     Formas.frmMain.btVerPruebas.PerformClick()
+                     Assert.True(Formas.frmBaseCheck.Visible)
+                     Assert.Contains("Conceptos: 4", Formas.frmBaseCheck.tbResultado.Text)
+                     Assert.False(Formas.frmMain.msMainMenu.Enabled)
+                 End Sub)
         Finally
             Terminar()
         End Try

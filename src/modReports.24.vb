@@ -276,6 +276,13 @@ Partial Module modReports
         rs = New OleDb.OleDbCommand(sqlInsert, informe_cnn)
         rs.ExecuteNonQuery()
 
+        ' The main part's tables, loaded into informe_ds as the other listings load theirs.
+        informe_ds = New DataSet
+        Dim da As New OleDbDataAdapter(New OleDbCommand("SELECT * FROM otrosDatos", informe_cnn))
+        da.Fill(informe_ds, "otrosDatos")
+        da = New OleDbDataAdapter(New OleDbCommand("SELECT * FROM Preferencias", informe_cnn))
+        da.Fill(informe_ds, "Preferencias")
+
         ' The preview opens only after both rows have been inserted.
         CargarVistaPrevia("LC1")
     End Sub

@@ -130,6 +130,24 @@ Public Class ListadosTests
         End Try
     End Sub
 
+    ' J52 (LC1): the combined summary + measurements listing gives its main part its own rows.
+    <Fact>
+    Public Sub Listado_conjunto_lleva_sus_datos_en_la_parte_principal()
+        IniciarTrasLicencia()
+        Try
+            EnUI(Sub() NuevoPresupuesto())
+            Listar("mnuListadoLC", "frmReportRM")
+            EnUI(Sub()
+                     Dim informe = CType(Formas.frmReportViewer.CrystalReportViewer1.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument)
+                     Dim principal As String = informe.TextoInforme().Split({"== "}, StringSplitOptions.None)(0)
+                     Assert.Contains("[otrosDatos]", principal)
+                     Assert.Contains("[Preferencias]", principal)
+                 End Sub)
+        Finally
+            Cerrar()
+        End Try
+    End Sub
+
     ' J56 (DD): the decomposed prices list each item of the budget.
     <Fact>
     Public Sub Descompuestos_listan_cada_partida()

@@ -549,6 +549,8 @@ Partial Public Class clsPMTv8
         Ejecutar("CREATE TABLE IrA ([id] LONG, [campos] LONGTEXT)")
         Ejecutar("CREATE TABLE Deshacer ([idx] COUNTER PRIMARY KEY,[id] INTEGER, [tabla] TEXT(50), [operacion] INTEGER, [campos] LONGTEXT, [subId] INTEGER)")
         Ejecutar("CREATE TABLE Historico ([idx] LONG, [tabla] TEXT(50), [operacion] INTEGER, [campos] LONGTEXT, [subId] INTEGER)")
+        ' The visits the published catalogue counts (clsPMTv8.Visitas, web generation of AAA).
+        Ejecutar("CREATE TABLE Visitas ([codigo] TEXT(30), [visitas] LONG)")
 
         cnn.Close()
     End Sub

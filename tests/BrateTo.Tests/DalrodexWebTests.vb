@@ -206,8 +206,7 @@ Public Class DalrodexWebTests
                      pmt.UpdateDataSet("Conceptos")
                      pmt.CrearNuevaPartida(pmt.Concepto("E01").GetDataLong("idx"), m01.GetDataLong("idx"), 1)
                      pmt.UpdateDataSet("Descomposiciones")
-                     ' The visits the published catalogue counted, kept in the base by the web side.
-                     pmt.Ejecutar("CREATE TABLE Visitas ([codigo] TEXT(30), [visitas] LONG)")
+                     ' The visits the published catalogue counted, in the table the program made with the base.
                      pmt.Ejecutar("INSERT INTO Visitas VALUES ('E01', 7)")
                      Formas.frmMain.mnuDALRODEX_GeneracionWeb.PerformClick()
                      Assert.True(isOpen("frmWeb"))
@@ -222,6 +221,7 @@ Public Class DalrodexWebTests
             Assert.Contains("'E01', '', 'Concepto E01'", script)
             Assert.Contains("'E02', '', 'Concepto E02'", script)
             Assert.Contains("INSERT INTO AAA_Busqueda(codigo, palabra, visitas) VALUES('E01', 'concepto', 7);", script)
+            Assert.Contains("INSERT INTO AAA_Busqueda(codigo, palabra, visitas) VALUES('E02', 'concepto', 0);", script)
             Assert.DoesNotContain("'C01'", script)
             Assert.Contains("~D|RAIZ##|E01\1\0\|", File.ReadAllText(Path.Combine(dir, "updates", fecha, "BC3", "E01", "E01.bc3")))
             Assert.Contains("Mortero", File.ReadAllText(Path.Combine(dir, "updates", fecha, "BC3", "E01", "E01.html")))

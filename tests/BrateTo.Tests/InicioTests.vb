@@ -49,4 +49,30 @@ Public Class InicioTests
             SaveSetting("NORNEDOR", "CfgUser", "showMenuInicial", valor)
         End Try
     End Sub
+
+    ' ENV: each help tip the program calls is in the Ayuda\msgTT.xml the build puts beside the
+    ' executable (put here where the test host runs the program) and shows in frmAyuda.
+    <Fact>
+    Public Sub Cada_consejo_de_ayuda_se_muestra()
+        IniciarTrasLicencia("/z")
+        Dim consejos As String = My.Application.Info.DirectoryPath & "/Ayuda/msgTT.xml"
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(consejos))
+        IO.File.Copy(IO.Path.GetDirectoryName(GetType(clsPMTv8).Assembly.Location) & "/Ayuda/msgTT.xml", consejos, True)
+        For Each id As String In {"IntroducirCodigos", "Certificar", "BuscarTexto", "ImportarExcel", "ImprimirLogos"}
+            Dim claves() As String = {"countTT_" & id, "countTT_" & id & "_S"}, valores() As String = {"8", "0"}
+            Dim antes() As String = {GetSetting("NORNEDOR", "Ayuda", claves(0), "8"), GetSetting("NORNEDOR", "Ayuda", claves(1), "0")}
+            Try
+                For i As Integer = 0 To 1 : SaveSetting("NORNEDOR", "Ayuda", claves(i), valores(i)) : Next
+                EnUI(Sub()
+                         SetToolTip(id)
+                         Assert.True(isOpen("frmAyuda"), id)
+                         Assert.NotEqual("", Formas.frmAyuda.Label1.Text)
+                         Formas.frmAyuda.Close()
+                     End Sub)
+            Finally
+                For i As Integer = 0 To 1 : SaveSetting("NORNEDOR", "Ayuda", claves(i), antes(i)) : Next
+            End Try
+        Next
+        IO.File.Delete(consejos)
+    End Sub
 End Class

@@ -467,6 +467,7 @@ Module modTools
     Public Sub Run_Explorer(ByRef strFilePath As String, Optional ByRef strParms As String = "", Optional ByRef strDir As String = "")
         ' Opens the file with its associated program (xdg-open outside Windows).
         Try
+            If Path.DirectorySeparatorChar <> "\"c Then Process.Start(New ProcessStartInfo("xdg-open", Chr(34) & RutaLocal(strFilePath) & Chr(34)) With {.UseShellExecute = False}) : Exit Sub
             Process.Start(New ProcessStartInfo(strFilePath, strParms) With {.UseShellExecute = True, .WorkingDirectory = strDir})
         Catch ex As Exception
             AddLog("modTools.Run_Explorer: " & ex.Message)

@@ -215,10 +215,9 @@ Partial Public Class frmGrid1
             MessageBox.Show("No se pudo completar la operación. Consulte al servicio técnico.")
         End Try
     End Sub
-    Private Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEliminar.Click
-        ' Sends the Delete key instead of deleting directly, so deletion goes through the same
-        ' path as pressing the key.
-        SendKeys.Send("{Delete}")
+    Public Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEliminar.Click
+        ' Deletion goes through the same path as pressing the Delete key.
+        FlexGrid_KeyDown(FlexGrid, New KeyEventArgs(Keys.Delete))
     End Sub
     Private Sub mnuOpcionesRejillaSpecialPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaSpecialPaste.Click
         frmMain.mnuEditSpecialPaste.PerformClick()

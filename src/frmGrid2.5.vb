@@ -152,9 +152,9 @@ Partial Public Class frmGrid2
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEliminar.Click
-        ' Sends a Delete keystroke instead of deleting directly.
-        SendKeys.Send("{Delete}")
+    Public Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEliminar.Click
+        ' Deletes as the Delete key does.
+        FlexGrid_KeyDown(FlexGrid, New KeyEventArgs(Keys.Delete))
     End Sub
 
     Private Sub mnuOpcionesRejillaCortar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaCortar.Click

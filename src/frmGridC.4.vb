@@ -402,11 +402,10 @@ Partial Public Class frmGridC
             Call AddLogReload("frmGridC", "mnuOpcionesRejillaSuma_Click", ex.Message)
         End Try
     End Sub
-    Private Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEliminar.Click
+    Public Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEliminar.Click
         Try
-            ' This sends a Delete keystroke to the focused control rather than calling
-            ' EliminarSeleccion directly.
-            SendKeys.Send("{Delete}")
+            ' Deletes as the Delete key does rather than calling EliminarSeleccion directly.
+            FlexGrid_KeyDown(FlexGrid, New KeyEventArgs(Keys.Delete))
         Catch ex As Exception
             Call AddLogReload("frmGridC", "mnuOpcionesRejillaEliminar_Click", ex.Message)
         End Try

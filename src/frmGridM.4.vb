@@ -417,11 +417,10 @@ Partial Public Class frmGridM
         End Try
     End Sub
 
-    Private Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEliminar.Click
+    Public Sub mnuOpcionesRejillaEliminar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpcionesRejillaEliminar.Click
         Try
-            ' The menu reuses the Delete key path. SendKeys posts the keystroke to whichever
-            ' control has focus.
-            SendKeys.Send("{Delete}")
+            ' The menu reuses the Delete key path.
+            FlexGrid_KeyDown(FlexGrid, New KeyEventArgs(Keys.Delete))
         Catch ex As Exception
             AddLogReload("frmGridM", "mnuOpcionesRejillaEliminar_Click", ex.Message)
         End Try

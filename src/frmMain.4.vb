@@ -147,8 +147,9 @@ Partial Public Class frmMain
     Private Sub mnuEditDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditDelete.Click
         If ActiveMdiChild Is Nothing Then Exit Sub
 
-        ' The Delete key goes to whatever control currently has focus, with no check of the window
-        ' type.
+        ' A focused grid of a grid window runs its own Delete-key path (under Mono a key sent after a
+        ' menu click reaches no grid); any other focused control gets the Delete key.
+        If TypeOf ActiveMdiChild.ActiveControl Is C1.Win.C1FlexGrid.C1FlexGrid AndAlso ActiveMdiChild.ActiveControl.Focused AndAlso ActiveMdiChild.Name Like "frmGrid?" Then CType(ActiveMdiChild, Object).mnuOpcionesRejillaEliminar_Click(sender, e) : Exit Sub
         SendKeys.Send("{Delete}")
     End Sub
 

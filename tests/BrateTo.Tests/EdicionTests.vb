@@ -92,7 +92,7 @@ Public Class EdicionTests
     End Sub
 
     ' J20: a new item typed on the append row of C01 (code, unit, text, quantity, price) is
-    ' stored and the chapter's amount recalculated; Insert adds an empty row, Delete removes P02.
+    ' stored and the chapter's amount recalculated; Insert adds an empty row, Edit > Delete removes P02.
     <Fact>
     Public Sub Editar_partidas_en_la_rejilla()
         IniciarTrasLicencia("/z")
@@ -122,7 +122,8 @@ Public Class EdicionTests
                      Assert.Equal(filas_antes + 1, g.Rows.Count)
                      g.Select(Filas("P02"), g.Cols("codigo").Index, True)
                      Respuesta = DialogResult.Yes
-                     GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New KeyEventArgs(Keys.Delete)})
+                     g.Focus()
+                     Formas.frmMain.mnuEditDelete.PerformClick() ' as the Delete key
                      Assert.Equal({"P01", "P04"}, Filas.Keys.ToArray)
                      Assert.Equal(140D + 31.5D, pmt.totalReal)
                  End Sub)

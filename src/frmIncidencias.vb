@@ -514,7 +514,7 @@ Public Class frmIncidencias
 
     End Sub
 
-    Private Sub cbCapitulo_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbCapitulo.TextChanged
+    Private Sub cbCapitulo_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbCapitulo.TextChanged, cbCapitulo.SelectedIndexChanged
         ' ----------------------------------------------
         ' Cambio de capítulo
         ' ----------------------------------------------
@@ -542,7 +542,7 @@ Public Class frmIncidencias
 
     End Sub
 
-    Private Sub cbPartida_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbPartida.TextChanged
+    Private Sub cbPartida_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbPartida.TextChanged, cbPartida.SelectedIndexChanged
         ' -----------------------------------------------------------------
         ' Seleccionada una partida, leemos el texto
         ' -----------------------------------------------------------------

@@ -225,8 +225,21 @@ Public Class ListadosTests
                 EnUI(Sub() NuevoPresupuesto())
                 Esperar(200)
                 EnUI(Sub() SeleccionarP01())
+                If par(1) = "frmReportAP" Then ' Incidencias: chapter C02, its item P02, -4 x its price
+                    EnUI(Sub() Formas.frmMain.mnuListadoAP.PerformClick())
+                    EnUI(Sub()
+                             Formas.frmReportAP.btIncidencias.PerformClick()
+                             Formas.frmIncidencias.btAñadir.PerformClick()
+                             Formas.frmIncidencias.cbCapitulo.SelectedItem = "C02"
+                             Formas.frmIncidencias.cbPartida.SelectedItem = "(1) P02"
+                             Formas.frmIncidencias.tbCantidad.Text = "-4"
+                             Formas.frmIncidencias.btAplicar.PerformClick()
+                             Formas.frmIncidencias.Close()
+                         End Sub)
+                End If
                 Listar(par(0), par(1))
                 Assert.Equal("Excavación en zanja", informe_ds.Tables("PartidasCapitulos").Rows(0)("textocorto").ToString)
+                If par(1) = "frmReportAP" Then Assert.Equal({"P02 -120"}, informe_ds.Tables("Incidencias").Rows.Cast(Of DataRow).Select(Function(r) r("codigo") & " " & CDec(r("importe"))))
                 Cerrar()
             Next
         Finally

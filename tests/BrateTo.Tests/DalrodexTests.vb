@@ -145,26 +145,23 @@ Public Class DalrodexTests
         End Try
     End Sub
 
-    ' J67: Help > "Guía del usuario" opens the guide already in <app>\Ayuda without downloading
-    ' it again.
+    ' J67: Help > "Guía del usuario" hands the guide already in <app>\Ayuda, not downloaded again, to xdg-open.
     <Fact>
     Public Sub Guia_del_usuario_abre_el_archivo_local()
         IniciarTrasLicencia("/z")
         Dim ayuda As String = Path.Combine(My.Application.Info.DirectoryPath, "Ayuda")
         Dim guia As String = Path.Combine(ayuda, "Guía del Usuario NORNEDOR 2017v10.0.pdf")
-        Dim marca As String = Path.Combine(CarpetaTemporal(), "abierto")
         Directory.CreateDirectory(ayuda)
-        ' The guide put in place is a script, so that opening it leaves a mark.
-        File.WriteAllText(guia, "#!/bin/sh" & vbLf & "touch '" & marca & "'" & vbLf)
+        File.WriteAllText(guia, "%PDF")
+        File.Delete(XdgOpen)
         Try
-            Process.Start("chmod", "+x """ & guia & """").WaitForExit()
             EnUI(Sub() Formas.frmMain.mnuHelpContents.PerformClick())
             For i As Integer = 1 To 50
-                If File.Exists(marca) Then Exit For
+                If File.Exists(XdgOpen) Then Exit For
                 Threading.Thread.Sleep(100)
             Next
-            Assert.True(File.Exists(marca))
-            Assert.StartsWith("#!/bin/sh", File.ReadAllText(guia))
+            Assert.Equal(guia & vbLf, File.ReadAllText(XdgOpen))
+            Assert.Equal("%PDF", File.ReadAllText(guia))
         Finally
             File.Delete(guia)
         End Try

@@ -117,12 +117,22 @@ Public Module Entorno
         Next
     End Sub
 
+    ''' <summary>The file where the xdg-open put first in PATH by IniciarTrasLicencia writes what it is given to open (no test opens a real program).</summary>
+    Public XdgOpen As String
+
     ''' <summary>
     ''' The program's start past the licence check: IniciarPrograma runs its first steps (folders),
     ''' stops at frmSerial without a key, and the steps after the check are taken here as
     ''' IniciarPrograma takes them. Then EvaluarArgumentos(argumento).
     ''' </summary>
     Public Sub IniciarTrasLicencia(Optional ByVal argumento As String = "/z")
+        If XdgOpen Is Nothing Then
+            Dim bin As String = CarpetaTemporal()
+            File.WriteAllText(bin & "/xdg-open", "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" >> " & bin & "/args" & vbLf)
+            Process.Start("chmod", "+x " & bin & "/xdg-open").WaitForExit()
+            Environment.SetEnvironmentVariable("PATH", bin & ":" & Environment.GetEnvironmentVariable("PATH"))
+            XdgOpen = bin & "/args"
+        End If
         EnUI(Sub()
                  If Not iniciado Then
                      VER_NORNEDOR = "NORNEDOR 2017 v10.0"

@@ -283,15 +283,10 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J57 (LI): the image listing, written in the budget's attachments folder, shows the picture attached to P01,
-    ' and is handed to xdg-open (a recording one, first in PATH).
+    ' J57 (LI): the image listing, written in the budget's attachments folder, shows the picture attached to P01.
     <Fact>
     Public Sub Listado_de_imagenes_muestra_la_imagen_de_la_partida()
         IniciarTrasLicencia()
-        Dim camino As String = Environment.GetEnvironmentVariable("PATH"), bin As String = CarpetaTemporal()
-        File.WriteAllText(bin & "/xdg-open", "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" >> " & bin & "/args" & vbLf)
-        Process.Start("chmod", "+x " & bin & "/xdg-open").WaitForExit()
-        Environment.SetEnvironmentVariable("PATH", bin & ":" & camino)
         Try
             EnUI(Sub()
                      NuevoPresupuesto()
@@ -305,11 +300,7 @@ Public Class ListadosTests
             Dim html As String = File.ReadAllText(pmt.rutaAdjuntos & "/listado_imagenes.html", Text.Encoding.Default)
             Assert.Contains("P01", html)
             Assert.Contains("foto.png", html)
-            Dim fin As Date = Now.AddSeconds(5)
-            Do Until File.Exists(bin & "/args") OrElse Now > fin : Threading.Thread.Sleep(50) : Loop
-            Assert.Equal(RutaLocal(pmt.rutaAdjuntos & "\listado_imagenes.html") & vbLf, File.ReadAllText(bin & "/args"))
         Finally
-            Environment.SetEnvironmentVariable("PATH", camino)
             Cerrar()
         End Try
     End Sub

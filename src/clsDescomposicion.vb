@@ -884,12 +884,7 @@ Public Class clsDescomposicion
                                             pmt_padre.DescargarConcepto(pmt_origen, concepto_pegado, concepto_pegado, progress_pct, (numero_partidas_pegadas + 1) * 100)
                                             concepto_existente = pmt_padre.Concepto(concepto_pegado)
                                             concepto_existente.SetDataInteger("uso", uso_existente)
-                                            For Each sql As String In {"UPDATE Descomposiciones SET [padre]=? WHERE [padre]=?", "UPDATE Adjuntos SET [id_concepto]=? WHERE [id_concepto]=?"}
-                                                Dim cmd As New OleDb.OleDbCommand(sql, pmt_padre.cnn)
-                                                cmd.Parameters.AddWithValue("@idx", id_partida_padre)
-                                                cmd.Parameters.AddWithValue("@copia", concepto_existente.GetDataLong("idx"))
-                                                cmd.ExecuteNonQuery()
-                                            Next
+                                            pmt_padre.ReasignarLineasAdjuntos(concepto_existente, id_partida_padre)
                                             concepto_existente.SetDataLong("idx", id_partida_padre)
                                         End If
                                     Else

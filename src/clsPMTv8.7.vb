@@ -215,12 +215,7 @@ Partial Public Class clsPMTv8
                                         ' points at the replaced item attached to the new copy,
                                         ' and restoring uso keeps its count of appearances. The
                                         ' copy's own lines and attachments follow it to that idx.
-                                        For Each sql As String In {"UPDATE Descomposiciones SET [padre]=? WHERE [padre]=?", "UPDATE Adjuntos SET [id_concepto]=? WHERE [id_concepto]=?"}
-                                            cmd = New OleDb.OleDbCommand(sql, cnn)
-                                            cmd.Parameters.AddWithValue("@idx", idx_hijo_destino)
-                                            cmd.Parameters.AddWithValue("@copia", concepto_hijo_destino.GetDataLong("idx"))
-                                            cmd.ExecuteNonQuery()
-                                        Next
+                                        ReasignarLineasAdjuntos(concepto_hijo_destino, idx_hijo_destino)
                                         concepto_hijo_destino.SetDataLong("idx", idx_hijo_destino)
                                     End If
                                 Else
@@ -628,6 +623,19 @@ error_concepto:
             Dim importe As Decimal = partida_linea.LineasMedicion.GetSuma
             partida_linea.SetDataCantidad("cant_real", importe)
             frmGrid1.ActualizarPartidaConReferencia(idx_partida)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Pegado especial: before the downloaded copy takes back the idx of the concept it replaces, its
+    ''' own decomposition lines and attachments are moved to that idx.
+    ''' </summary>
+    Friend Sub ReasignarLineasAdjuntos(ByVal copia As clsConcepto, ByVal idx As Long)
+        For Each sql As String In {"UPDATE Descomposiciones SET [padre]=? WHERE [padre]=?", "UPDATE Adjuntos SET [id_concepto]=? WHERE [id_concepto]=?"}
+            Dim cmd As New OleDb.OleDbCommand(sql, cnn)
+            cmd.Parameters.AddWithValue("@idx", idx)
+            cmd.Parameters.AddWithValue("@copia", copia.GetDataLong("idx"))
+            cmd.ExecuteNonQuery()
         Next
     End Sub
 

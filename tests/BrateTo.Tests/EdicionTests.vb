@@ -166,13 +166,23 @@ Public Class EdicionTests
         End Try
     End Sub
 
+    ''' <summary>Keeps the copy/paste settings (CopyPaste\*) that a paste test changes; the action returned restores them.</summary>
+    Private Function GuardarCopiaPega() As Action
+        Dim ajustes = {"pmt_origen", "pmt_origen_adjuntos", "lineasD_origen", "lineasMC_origen", "conceptos_origen", "codigo_especial"}
+        Dim anteriores = ajustes.Select(Function(a) GetSetting("NORNEDOR", "CopyPaste", a, "/")).ToArray
+        Return Sub()
+                   For i As Integer = 0 To ajustes.Length - 1
+                       SaveSetting("NORNEDOR", "CopyPaste", ajustes(i), anteriores(i))
+                   Next
+               End Sub
+    End Function
+
     ' J25: P01 copied in C01 and pasted in C02 of the same budget, and in another budget.
     <Fact>
     Public Sub Copiar_y_pegar_partidas()
         IniciarTrasLicencia("/z")
         Dim dir As String = CarpetaTemporal()
-        Dim ajustes = {"pmt_origen", "pmt_origen_adjuntos", "lineasD_origen", "lineasMC_origen", "conceptos_origen", "codigo_especial"}
-        Dim anteriores = ajustes.Select(Function(a) GetSetting("NORNEDOR", "CopyPaste", a, "/")).ToArray
+        Dim restaurar As Action = GuardarCopiaPega()
         Try
             EnUI(Sub()
                      AbrirObra(dir)
@@ -198,9 +208,7 @@ Public Class EdicionTests
                      Assert.Equal(148D + 125D, pmt.totalReal)
                  End Sub)
         Finally
-            For i As Integer = 0 To ajustes.Length - 1
-                SaveSetting("NORNEDOR", "CopyPaste", ajustes(i), anteriores(i))
-            Next
+            restaurar()
             Cerrar()
         End Try
     End Sub
@@ -210,8 +218,7 @@ Public Class EdicionTests
     <Fact>
     Public Sub Pegado_especial_en_una_base()
         IniciarTrasLicencia("/z")
-        Dim ajustes = {"pmt_origen", "pmt_origen_adjuntos", "lineasD_origen", "lineasMC_origen", "conceptos_origen", "codigo_especial"}
-        Dim anteriores = ajustes.Select(Function(a) GetSetting("NORNEDOR", "CopyPaste", a, "/")).ToArray
+        Dim restaurar As Action = GuardarCopiaPega()
         Dim super As Boolean = version_super_usuario
         Try
             EnUI(Sub()
@@ -238,9 +245,7 @@ Public Class EdicionTests
                  End Sub)
         Finally
             version_super_usuario = super
-            For i As Integer = 0 To ajustes.Length - 1
-                SaveSetting("NORNEDOR", "CopyPaste", ajustes(i), anteriores(i))
-            Next
+            restaurar()
             Cerrar()
         End Try
     End Sub

@@ -148,8 +148,14 @@ Partial Public Class frmMain
         If ActiveMdiChild Is Nothing Then Exit Sub
 
         ' A focused grid of a grid window runs its own Delete-key path (under Mono a key sent after a
-        ' menu click reaches no grid); any other focused control gets the Delete key.
+        ' menu click reaches no control); a focused text box loses what the Delete key removes (the
+        ' selection, else the next character); any other focused control gets the Delete key.
         If TypeOf ActiveMdiChild.ActiveControl Is C1.Win.C1FlexGrid.C1FlexGrid AndAlso ActiveMdiChild.ActiveControl.Focused AndAlso ActiveMdiChild.Name Like "frmGrid?" Then CType(ActiveMdiChild, Object).mnuOpcionesRejillaEliminar_Click(sender, e) : Exit Sub
+        Dim texto As TextBox = TryCast(ActiveMdiChild.ActiveControl, TextBox)
+        If texto IsNot Nothing AndAlso texto.Focused AndAlso Not texto.ReadOnly Then
+            If texto.SelectionLength = 0 Then texto.SelectionLength = If(Mid(texto.Text, texto.SelectionStart + 1, 2) = vbCrLf, 2, Math.Min(1, texto.TextLength - texto.SelectionStart))
+            texto.SelectedText = "" : Exit Sub
+        End If
         SendKeys.Send("{Delete}")
     End Sub
 

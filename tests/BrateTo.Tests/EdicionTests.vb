@@ -116,6 +116,12 @@ Public Class EdicionTests
                      Assert.Equal(3D, p04.GetDataPrecio)
                      Assert.Equal(148D + 31.5D, pmt.totalReal)
                      Assert.Equal({"P01", "P02", "P04"}, Filas.Keys.ToArray)
+                     ' Edit > Delete in the cell editor removes the selected word, as the Delete key does.
+                     Assert.True(g.StartEditing(Filas("P04"), g.Cols("textocorto").Index, ChrW(0)))
+                     CType(g.Editor, TextBox).Select(7, 7)
+                     Formas.frmMain.mnuEditDelete.PerformClick()
+                     g.FinishEditing()
+                     Assert.Equal("Partida", p04.GetDataTextoCorto)
 
                      Dim filas_antes As Integer = g.Rows.Count
                      g.Select(Filas("P02"), g.Cols("codigo").Index, True)

@@ -194,7 +194,8 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J31: View > Long text: the text typed in the editor is saved to the item on closing.
+    ' J31: View > Long text: the text typed in the editor is saved to the item on closing; Edit > Delete
+    ' at a line's end joins the lines, as the Delete key does.
     <Fact>
     Public Sub Texto_largo_editado_se_guarda()
         IniciarTrasLicencia("/z")
@@ -207,7 +208,10 @@ Public Class EditFormsTests
                      Formas.frmGoTo.btAceptar.PerformClick()
                      Formas.frmMain.mnuViewTL.PerformClick()
                      Assert.True(isOpen("frmLongText"))
-                     Formas.frmLongText.tbTexto.Text = "Excavación en zanja de hasta 2 m de profundidad."
+                     Formas.frmLongText.tbTexto.Text = "Excavación en zanja" & vbCrLf & " de hasta 2 m de profundidad."
+                     Formas.frmLongText.tbTexto.Focus()
+                     Formas.frmLongText.tbTexto.Select(19, 0)
+                     Formas.frmMain.mnuEditDelete.PerformClick()
                      Formas.frmLongText.Close()
                      Assert.Equal("Excavación en zanja de hasta 2 m de profundidad.", pmt.Concepto("P01").GetDataTextoLargo)
                  Finally

@@ -15,6 +15,7 @@ Partial Public Class frmMain
 
             panelAA.Left = Me.Width - 42
             panelAA.Top = 21
+            tsBusqueda.BringToFront() : tbBusqueda.BringToFront() : panelAA.BringToFront()
 
             btShowHideAdds.Enabled = 0
             tbBusqueda.Enabled = 0

@@ -314,8 +314,15 @@ Public Class EdicionTests
     Public Sub Buscar_en_presupuesto_y_base()
         IniciarTrasLicencia("/z")
         Try
+            EnUI(Sub() AbrirObra(CarpetaTemporal()))
+            Esperar(300)
             EnUI(Sub()
-                     AbrirObra(CarpetaTemporal())
+                     ' The box is drawn over the menu and tool bars (under Mono only once brought to the front).
+                     Dim caja As Rectangle = Formas.frmMain.tbBusqueda.RectangleToScreen(Formas.frmMain.tbBusqueda.ClientRectangle)
+                     Using b As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(b)
+                         g.CopyFromScreen(caja.Right - 10, caja.Top + caja.Height \ 2, 0, 0, New Size(1, 1))
+                         Assert.Equal(SystemColors.Window.ToArgb, b.GetPixel(0, 0).ToArgb)
+                     End Using
                      Formas.frmMain.tbBusqueda.Text = "tres"
                      Formas.frmMain.mnuEditSearch.PerformClick()
                      Dim arbol As TreeView = Formas.frmSearch.tvBusqueda

@@ -577,8 +577,8 @@ Partial Public Class frmConfigPMT
 
     Private Sub btAbrirCarpetaContenedora_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAbrirCarpetaContenedora.Click
         Dim ruta As String = pmt.rutaDirectorio
-        ' Opens Windows Explorer on the budget's directory.
-        Shell("explorer.exe root = " & ruta, AppWinStyle.NormalFocus)
+        ' Opens the budget's directory with the desktop's program (Explorer on Windows).
+        Run_Explorer(ruta)
     End Sub
 
     Private Sub btEliminarObservaciones_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btEliminarObservaciones.Click

@@ -420,7 +420,7 @@ Public Class ArchivoTests
 
     ' J15: File > Budget configuration shows the budget's folder and stores the overheads percentage in OtrosDatos;
     ' more than 4 decimals is refused with its message, and a non-numeric percentage leaves the stored one as it was.
-    ' Its logo is copied into the budget's new attachments folder 0.
+    ' Its logo is copied into the budget's new attachments folder 0, and its folder button hands the folder to xdg-open.
     <Fact>
     Public Sub Configuracion_del_presupuesto_guarda_porcentajes()
         IniciarTrasLicencia("/z")
@@ -439,6 +439,9 @@ Public Class ArchivoTests
                          Formas.frmLogo.btDefinirLogo.PerformClick()
                          Formas.frmLogo.btCancelar.PerformClick()
                          Assert.True(File.Exists(RutaLocal(pmt.rutaAdjuntos & "\0\logo.bmp")))
+                         File.Delete(XdgOpen)
+                         Formas.frmConfigPMT.tcOpcionesPresupuesto.SelectedTab = Formas.frmConfigPMT.tpVarios
+                         Formas.frmConfigPMT.btAbrirCarpetaContenedora.PerformClick()
                          Formas.frmConfigPMT.tbGG.Text = gg
                          Formas.frmConfigPMT.tbDC.Text = "6"
                          Formas.frmConfigPMT.btAceptar.PerformClick()
@@ -449,6 +452,7 @@ Public Class ArchivoTests
                          Assert.Equal({"13"}, Filas(pmt, "SELECT valor FROM OtrosDatos WHERE campo='GG'"))
                          Assert.Equal("2", pmt.GetOtrosDatos("DC", "2"))
                      End Sub)
+                Assert.Equal(Path.GetDirectoryName(pm7) & vbLf, File.ReadAllText(XdgOpen))
                 Assert.Contains("máximo permitido de decimales es 4", Mensajes.Single)
             Next
         Finally

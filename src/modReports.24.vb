@@ -222,6 +222,7 @@ Partial Module modReports
         Dim sqlInsert As String
         Dim rs As OleDb.OleDbCommand
 
+        RecuperarCabecerasLC()
         fecha = pmt.GetOtrosDatos("fecha", "")
         ' CInt throws if the stored page value is not numeric.
         numero_pagina = CInt(pmt.GetOtrosDatos("pagina", "1"))

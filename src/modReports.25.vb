@@ -1,28 +1,44 @@
 Partial Module modReports
  
 
+    ' The LC1 headings, title, flags and notes, read for its main part (CrearListadoConjunto1) and its summary.
+    Private Sub RecuperarCabecerasLC()
+        cabecera1 = TLeft(pmt.GetOtrosDatos("cab1", ""), 100)
+        cabecera2 = TLeft(pmt.GetOtrosDatos("cab2", ""), 100)
+        cabecera3 = TLeft(pmt.GetOtrosDatos("NombreCabecera", pmt.titulo), 100)
+        ' "#Null#" as the heading means the budget name is left blank.
+        If cabecera3 = "#Null#" Then
+            nombre_presupuesto = ""
+        Else
+            nombre_presupuesto = cabecera3
+        End If
+        ' These flags are true only for the exact text "SI". Any other stored value counts as
+        ' off.
+        con_porcentajes = (pmt.GetOtrosDatos("con_porcentajes", "NO") = "SI")
+        con_nulos = (pmt.GetOtrosDatos("con_conceptosNulos", "NO") = "SI")
+        con_logo = (pmt.GetOtrosDatos("con_logo", "NO") = "SI")
+        con_imagen = (pmt.GetOtrosDatos("con_imagen", "NO") = "SI")
+        titulo = pmt.GetOtrosDatos("titulo_contrata", "")
+        ' The notes come from the user settings, not from the budget data.
+        If GetSetting("NORNEDOR", "Variables", "con_nota_sup1", "NO") = "SI" Then
+            nota_superior = GetSetting("NORNEDOR", "Variables", "NotaSuperior", "")
+        Else
+            nota_superior = ""
+        End If
+        If GetSetting("NORNEDOR", "Variables", "con_nota_inf1", "NO") = "SI" Then
+            nota_inferior = GetSetting("NORNEDOR", "Variables", "Nota", "")
+        Else
+            nota_inferior = ""
+        End If
+    End Sub
+
     Sub CargarListado_ResumenMedicionesLC()
         Try
             frmMain.ActivarBarraProgreso()
             frmMain.Cursor = Cursors.WaitCursor
 
             'Recuperamos las cabeceras de pie y pagina, titulo y demas valores                                    
-            cabecera1 = TLeft(pmt.GetOtrosDatos("cab1", ""), 100)
-            cabecera2 = TLeft(pmt.GetOtrosDatos("cab2", ""), 100)
-            cabecera3 = TLeft(pmt.GetOtrosDatos("NombreCabecera", pmt.titulo), 100)
-            ' "#Null#" as the heading means the budget name is left blank.
-            If cabecera3 = "#Null#" Then
-                nombre_presupuesto = ""
-            Else
-                nombre_presupuesto = cabecera3
-            End If
-            ' These flags are true only for the exact text "SI". Any other stored value counts as
-            ' off.
-            con_porcentajes = (pmt.GetOtrosDatos("con_porcentajes", "NO") = "SI")
-            con_nulos = (pmt.GetOtrosDatos("con_conceptosNulos", "NO") = "SI")
-            con_logo = (pmt.GetOtrosDatos("con_logo", "NO") = "SI")
-            con_imagen = (pmt.GetOtrosDatos("con_imagen", "NO") = "SI")
-            titulo = pmt.GetOtrosDatos("titulo_contrata", "")
+            RecuperarCabecerasLC()
             pieIzqTop = TLeft(pmt.GetOtrosDatos("firmaITop", ""), 50)
             pieIzqBot = TLeft(pmt.GetOtrosDatos("firmaIBottom", ""), 50)
             pieDerTop = TLeft(pmt.GetOtrosDatos("firmaDTop", ""), 50)
@@ -62,18 +78,8 @@ Partial Module modReports
             PND2 = pmt.GetOtrosDatos("factura.ambito_descuento2", "")
 
 
-            ' The notes, the total in words and the subchapter option come from the user settings,
+            ' The total in words and the subchapter option come from the user settings,
             ' not from the budget data.
-            If GetSetting("NORNEDOR", "Variables", "con_nota_sup1", "NO") = "SI" Then
-                nota_superior = GetSetting("NORNEDOR", "Variables", "NotaSuperior", "")
-            Else
-                nota_superior = ""
-            End If
-            If GetSetting("NORNEDOR", "Variables", "con_nota_inf1", "NO") = "SI" Then
-                nota_inferior = GetSetting("NORNEDOR", "Variables", "Nota", "")
-            Else
-                nota_inferior = ""
-            End If
             Dim total_en_letra_con_cabecera As String
             If GetSetting("NORNEDOR", "Variables", "con_total_letra1", "NO") = "SI" Then
                 ' The total in words is stored in upper case.

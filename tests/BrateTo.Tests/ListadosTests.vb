@@ -136,20 +136,30 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J52 (LC1): the combined summary + measurements listing gives its main part its own rows.
+    ' J52 (LC1): the combined summary + measurements listing gives its main part its own rows, with the open
+    ' budget's heading data, not the listing's before (budget B's, "Cliente B", no percentages).
     <Fact>
     Public Sub Listado_conjunto_lleva_sus_datos_en_la_parte_principal()
         IniciarTrasLicencia()
+        Dim anterior As String = GetSetting("NORNEDOR", "Variables", "con_porcentajes1", "SI")
         Try
-            EnUI(Sub() NuevoPresupuesto())
-            Listar("mnuListadoLC", "frmReportRM")
-            EnUI(Sub()
-                     Dim informe = CType(Formas.frmReportViewer.CrystalReportViewer1.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument)
-                     Dim principal As String = informe.TextoInforme().Split({"== "}, StringSplitOptions.None)(0)
-                     Assert.Contains("[otrosDatos]", principal)
-                     Assert.Contains("[Preferencias]", principal)
-                 End Sub)
+            For Each cab1 As String In {"Cliente B", "Comunidad A"}
+                EnUI(Sub()
+                         NuevoPresupuesto(ruta:=Path.Combine(CarpetaTemporal(), cab1.Last & ".pm7"))
+                         pmt.UpdateOtrosDatos("cab1", cab1)
+                         SaveSetting("NORNEDOR", "Variables", "con_porcentajes1", If(cab1 = "Comunidad A", "SI", "NO"))
+                     End Sub)
+                Listar("mnuListadoLC", "frmReportRM")
+                EnUI(Sub()
+                         Dim informe = CType(Formas.frmReportViewer.CrystalReportViewer1.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument)
+                         Dim principal() As String = informe.TextoInforme().Split({"== "}, StringSplitOptions.None)(0).Split({vbCrLf, vbLf}, StringSplitOptions.None)
+                         Assert.StartsWith("1" & vbTab & pmt.titulo & vbTab & cab1 & vbTab, principal(Array.IndexOf(principal, "[otrosDatos]") + 2))
+                         Assert.StartsWith((cab1 = "Comunidad A").ToString, principal(Array.IndexOf(principal, "[Preferencias]") + 2))
+                     End Sub)
+                Cerrar()
+            Next
         Finally
+            SaveSetting("NORNEDOR", "Variables", "con_porcentajes1", anterior)
             Cerrar()
         End Try
     End Sub

@@ -1555,8 +1555,15 @@ Module modKernel
                 ' The texts typed in the grid are still only in the DataSet: written first, so the copy has them.
                 UpdateDataSetPMT()
                 CopiarArchivo(ruta_pmt, .FileName)
-                frmMain.tsbGuardar.Enabled = False
                 frmGrid1.Close()
+                ' Answered Cancel, the grid stays open: the copy goes and the old budget stays as it was.
+                If isOpen("frmGrid1") Then
+                    EliminarArchivo(.FileName)
+                    frmMain.DesactivarBarraProgreso()
+                    frmMain.Cursor = Cursors.Default
+                    Return
+                End If
+                frmMain.tsbGuardar.Enabled = False
                 ' A .pmt target is made readable as v6 by undoing the percentage correction and
                 ' dropping Entidades, the table versionPMT uses to detect v7. The previous
                 ' document is then reopened instead of the copy.

@@ -246,7 +246,7 @@ Public Class ArchivoTests
 
     ' J07: File > Save as copies the budget under the new name, with the text typed just before, and opens the
     ' copy. On a working copy (guardarLive NO) the original, answered No, keeps its text, and the copy closes
-    ' without asking to save.
+    ' without asking to save. Answered Cancel, there is no copy and the original stays open and editable.
     <Fact>
     Public Sub Guardar_como_abre_la_copia()
         IniciarTrasLicencia("/z")
@@ -256,13 +256,18 @@ Public Class ArchivoTests
             Dim pm7 As String = ObraImportada()
             Dim copia As String = Path.GetDirectoryName(pm7) & "/copia.pm7"
             Dim texto As List(Of String) = PrecioEnArchivo(pm7, "C01", "textocorto")
-            EnUI(Sub()
-                     EscribirTextoC01("Vaciados")
-                     RutaDialogo = copia
-                     Respuesta = DialogResult.No
-                     Formas.frmMain.mnuFileSaveAs.PerformClick()
-                 End Sub)
-            Esperar(300)
+            For Each respuestaDada As DialogResult In {DialogResult.Cancel, DialogResult.No}
+                EnUI(Sub()
+                         EscribirTextoC01(If(respuestaDada = DialogResult.No, "Vaciados", "Zanjas"))
+                         RutaDialogo = copia
+                         Respuesta = respuestaDada
+                         Mensajes.Clear()
+                         Formas.frmMain.mnuFileSaveAs.PerformClick()
+                     End Sub)
+                Esperar(300)
+                Assert.Contains("cambios realizados en obra?", Mensajes(0))
+                Assert.Equal(respuestaDada = DialogResult.No, File.Exists(copia))
+            Next
             EnUI(Sub()
                      Assert.True(File.Exists(pm7))
                      Assert.True(isOpen("frmGrid1"))

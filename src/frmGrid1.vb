@@ -213,6 +213,9 @@ Partial Public Class frmGrid1
         Try
             DesactivarMenusBotones()
             presupuesto_modificado = False
+            ' The base check, hidden when left (its Close only hides it), goes with the base, and so does "Ver errores".
+            If isOpen("frmBaseCheck") Then frmBaseCheck.Dispose()
+            frmMain.btVerPruebas.Visible = False
             Dim ruta_cap As String = pmt.rutaOriginal & ".cap"
             pmt.Cerrar()
             If pmtfs IsNot Nothing Then pmtfs.Close()

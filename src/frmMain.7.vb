@@ -278,6 +278,7 @@ Partial Public Class frmMain
         End If
 
         frmBaseCheck.Show()
+        frmBaseCheck.MostrarResumen() ' shown again while hidden, Load does not run: the summary is read anew
     End Sub
 
 

@@ -64,7 +64,8 @@ Public Class DalrodexTests
     End Sub
 
     ' J58: "Comprobar integridad de la base de precios" opens frmBaseCheck; left, it is kept with
-    ' its results and "Ver errores" brings it back with the environment off.
+    ' its results and "Ver errores" brings it back with the environment off. The menu shows it again with
+    ' the summary read anew; the base closed, the window and "Ver errores" go.
     <Fact>
     Public Sub Ver_errores_vuelve_a_la_comprobacion_de_la_base()
         IniciarSuperUsuario()
@@ -87,6 +88,15 @@ Public Class DalrodexTests
                      Assert.True(Formas.frmBaseCheck.Visible)
                      Assert.Contains("Conceptos: 4", Formas.frmBaseCheck.tbResultado.Text)
                      Assert.False(Formas.frmMain.msMainMenu.Enabled)
+                     Formas.frmBaseCheck.btCerrar.PerformClick()
+                     pmt.CrearNuevoConcepto()
+                     Formas.frmMain.mnuDALRODEX_ComprobarIntegridadBase.PerformClick()
+                     Assert.Contains("Conceptos: 5", Formas.frmBaseCheck.tbResultado.Text)
+                     Dim ventana As Form = Formas.frmBaseCheck
+                     ventana.Close()
+                     Formas.frmGrid1.Close()
+                     Assert.True(ventana.IsDisposed)
+                     Assert.False(Formas.frmMain.btVerPruebas.Visible)
                  End Sub)
         Finally
             Terminar()

@@ -19,6 +19,7 @@ Partial Public Class frmGridC
 
     Public Sub ActualizarCampo(ByVal valor As String)
         Try
+            partida_actual = pmt.Partida(partida_actual.idx)
             ' Nothing is written when the value has not changed.
             If valor = texto_anterior Then
                 Exit Sub

@@ -223,6 +223,7 @@ Partial Public Class frmGridC
     End Sub
     Public Sub EliminarSeleccion(ByVal preguntar As Boolean)
         Try
+            partida_actual = pmt.Partida(partida_actual.idx)
             Dim borrado As Boolean : borrado = True
             Dim cantidad_linea, suma As Decimal
             Dim row, row_actual As Integer

@@ -289,6 +289,7 @@ Partial Public Class frmGridM
         Dim i, i_pos, x As Integer
 
         Try
+            partida_actual = pmt.Partida(partida_actual.idx)
             cont_filas = True
             ' The add row is never counted or deleted.
             FlexGrid.Rows(FlexGrid.Rows.Count - 1).Selected = False

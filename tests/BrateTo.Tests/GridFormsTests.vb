@@ -45,6 +45,27 @@ Public Class GridFormsTests
         g.FinishEditing()
     End Sub
 
+    ''' <summary>
+    ''' Deletes line 3 of P01's decomposition in frmGrid2, which reloads the data (UpdateDataSetPMT /
+    ''' ClearDataSetPMT). The first time frmGrid2 opens beside the measurement/certification grid
+    ''' and gets the lines MO01 2 x 20, MT01 1 x 8 and MT02 1 x 2 (P01 then costs 42, then 40).
+    ''' </summary>
+    Private Sub BorrarLineaDeDescomposicion()
+        If Not isOpen("frmGrid2") Then
+            Formas.frmGrid1.FlexGrid.Select(2, Formas.frmGrid1.FlexGrid.Cols("precio").Index, True)
+            Formas.frmGrid1.BajarNivel()
+            Dim lineas(,) As String = {{"MO01", "2", "20"}, {"MT01", "1", "8"}, {"MT02", "1", "2"}}
+            For i As Integer = 0 To 2
+                Escribir(Formas.frmGrid2.FlexGrid, i + 2, "codigo", lineas(i, 0))
+                Escribir(Formas.frmGrid2.FlexGrid, i + 2, "cant_real", lineas(i, 1))
+                Escribir(Formas.frmGrid2.FlexGrid, i + 2, "precio", lineas(i, 2))
+            Next
+        End If
+        Formas.frmGrid2.FlexGrid.Row = 3
+        Formas.frmGrid2.FlexGrid.Rows(3).Selected = True
+        Formas.frmGrid2.EliminarSeleccion(False)
+    End Sub
+
     ''' <summary>Closes the grids and the budget, and opens the budget again from its file.</summary>
     Private Sub Reabrir()
         For Each n As String In {"frmGrid2", "frmGridM", "frmGridC", "frmGrid1"}
@@ -97,7 +118,8 @@ Public Class GridFormsTests
     End Sub
 
     ' J22: measurement lines typed into frmGridM, one by dimensions and one by formula, give the
-    ' item's measured quantity, and the form shows them when it opens again.
+    ' item's measured quantity, and the form shows them when it opens again; a line deleted after
+    ' a decomposition line was deleted in frmGrid2 takes its share off the item's quantity and amount.
     <Fact>
     Public Sub Lineas_de_medicion_con_formula_dan_la_cantidad_de_la_partida()
         IniciarTrasLicencia("/z")
@@ -117,13 +139,20 @@ Public Class GridFormsTests
                  Assert.Equal("Zanja", g.GetDataDisplay(2, "descripcion"))
                  Assert.Equal("= 2 * 1.5", g.GetDataDisplay(3, "descripcion"))
                  Assert.Equal("3,00", g.GetDataDisplay(3, "parcial"))
+                 Escribir(g, 4, "descripcion", "=4")
+                 BorrarLineaDeDescomposicion()
+                 g.Row = 3
+                 g.Rows(3).Selected = True
+                 Formas.frmGridM.EliminarSeleccion(False)
+                 Assert.Equal(420D, pmt.Partida(ids("LP01")).GetDataDecimal("imp_real"))
                  Reabrir()
-                 Assert.Equal(9D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_real"))
+                 Assert.Equal(10D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_real"))
                  pmt.Cerrar()
              End Sub)
     End Sub
 
-    ' J23: a certification line typed into frmGridC gives the item's certified quantity.
+    ' J23: certification lines typed into frmGridC give the item's certified quantity, also when
+    ' typed or deleted after a decomposition line was deleted in frmGrid2.
     <Fact>
     Public Sub Linea_de_certificacion_da_la_cantidad_certificada()
         IniciarTrasLicencia("/z")
@@ -135,8 +164,17 @@ Public Class GridFormsTests
                  Escribir(g, 2, "descripcion", "Tramo 1")
                  Escribir(g, 2, "ud", "4")
                  Escribir(g, 2, "longitud", "2,5")
+                 Escribir(g, 3, "descripcion", "=3")
+                 BorrarLineaDeDescomposicion()
+                 g.Row = 3
+                 g.Rows(3).Selected = True
+                 Formas.frmGridC.EliminarSeleccion(False)
+                 Assert.Equal(420D, pmt.Partida(ids("LP01")).GetDataDecimal("imp_cert"))
+                 BorrarLineaDeDescomposicion()
+                 Escribir(g, 3, "descripcion", "=5")
+                 Assert.Equal(600D, pmt.Partida(ids("LP01")).GetDataDecimal("imp_cert"))
                  Reabrir()
-                 Assert.Equal(10D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_cert"))
+                 Assert.Equal(15D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_cert"))
                  pmt.Cerrar()
              End Sub)
     End Sub

@@ -65,6 +65,8 @@ Public Class frmAA
                 tvArchivosAdjuntos.Nodes(j).ToolTipText = dv(j)("id_referencia").ToString
                 If dv(j)("titulo").ToString = "#" Then tvArchivosAdjuntos.Nodes(j).ForeColor = Color.Blue
                 url_archivos_adjuntos(j) = dv(j)("url").ToString
+                ' A link row keeps its address as nombre_archivo, with no url and no md5 (clsConcepto.AñadirArchivoAdjunto).
+                If dv(j)("url").ToString = "" And dv(j)("md5").ToString = "" Then tvArchivosAdjuntos.Nodes(j).Tag = dv(j)("nombre_archivo").ToString
                 idx_adjuntos(j) = CLng(dv(j)("idx"))
                 If nombre <> "" And dv(j)("nombre_archivo").ToString = nombre Then
                     tvArchivosAdjuntos.SelectedNode = tvArchivosAdjuntos.Nodes(j)
@@ -157,6 +159,8 @@ Public Class frmAA
                 EjecutarArchivo(ruta)
             ElseIf url_archivos_adjuntos(j) <> "" Then
                 Run_Explorer(url_archivos_adjuntos(j), "", "")
+            ElseIf tvArchivosAdjuntos.Nodes(j).Tag IsNot Nothing Then
+                Run_Explorer(tvArchivosAdjuntos.Nodes(j).Tag, "", "")
             Else
                 MessageBox.Show("No se encuentra el archivo " & ruta, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If

@@ -216,7 +216,8 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J32: Attach files (grid menu) adds the file chosen to the item's attachments in frmAA.
+    ' J32: Attach files (grid menu) adds the file chosen to the item's attachments in frmAA; with two
+    ' web links added through "URL", Abrir hands each address and the file's local path to xdg-open.
     <Fact>
     Public Sub Adjuntar_archivo_a_la_partida()
         IniciarTrasLicencia("/z")
@@ -230,8 +231,25 @@ Public Class EditFormsTests
                      Formas.frmGoTo.btAceptar.PerformClick()
                      RutaDialogo = dir & "/plano.txt"
                      Formas.frmGrid1.mnuOpcionesRejillaAdjuntarArchivos.PerformClick()
-                     Assert.Equal(1, Formas.frmAA.tvArchivosAdjuntos.Nodes.Count)
-                     Assert.Equal("plano.txt", Formas.frmAA.tvArchivosAdjuntos.Nodes(0).Text)
+                     Dim enlaces As String() = {"http://obra.example/ficha.pdf", "https://obra.example/planos?h=2"}
+                     For Each enlace As String In enlaces
+                         Formas.frmAA.btAA_URL.PerformClick()
+                         Formas.frmDownloadURL.tbURL.Text = enlace
+                         Formas.frmDownloadURL.btAdjuntarURL.PerformClick()
+                     Next
+                     Dim nodos = Formas.frmAA.tvArchivosAdjuntos.Nodes
+                     Assert.Equal(3, nodos.Count)
+                     Assert.Equal("plano.txt", nodos(0).Text)
+                     File.Delete(XdgOpen)
+                     For j As Integer = 0 To 2
+                         Formas.frmAA.tvArchivosAdjuntos.SelectedNode = nodos(j)
+                         Formas.frmAA.btAA_Abrir.PerformClick()
+                         For i As Integer = 1 To 50
+                             If File.Exists(XdgOpen) AndAlso File.ReadAllLines(XdgOpen).Length > j Then Exit For
+                             Threading.Thread.Sleep(100)
+                         Next
+                     Next
+                     Assert.Equal({RutaLocal(pmt.rutaAdjuntos & "\" & nodos(0).ToolTipText & "\plano.txt"), enlaces(0), enlaces(1)}, File.ReadAllLines(XdgOpen))
                  Finally
                      Cerrar()
                  End Try

@@ -874,7 +874,7 @@ Public Class clsDescomposicion
                                         ' Replaces the local concept with the source one but keeps
                                         ' its uso and idx. Lines elsewhere that point at that idx
                                         ' still resolve to it; the copy's own lines and attachments
-                                        ' follow it to that idx.
+                                        ' and parameters follow it to that idx.
                                         If concepto_pegado.StartsWith(codigo_especial) Then
                                             Dim uso_existente As Integer = concepto_existente.GetDataInteger("uso")
                                             id_partida_padre = concepto_existente.GetDataLong("idx")

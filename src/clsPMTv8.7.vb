@@ -214,7 +214,7 @@ Partial Public Class clsPMTv8
                                         ' Restoring the old idx keeps every line elsewhere that
                                         ' points at the replaced item attached to the new copy,
                                         ' and restoring uso keeps its count of appearances. The
-                                        ' copy's own lines and attachments follow it to that idx.
+                                        ' copy's own lines, attachments and parameters follow it to that idx.
                                         ReasignarLineasAdjuntos(concepto_hijo_destino, idx_hijo_destino)
                                         concepto_hijo_destino.SetDataLong("idx", idx_hijo_destino)
                                     End If
@@ -628,10 +628,14 @@ error_concepto:
 
     ''' <summary>
     ''' Pegado especial: before the downloaded copy takes back the idx of the concept it replaces, its
-    ''' own decomposition lines and attachments are moved to that idx.
+    ''' own decomposition lines, attachments and parameters are moved to that idx, where the replaced
+    ''' concept's own parameters are removed first.
     ''' </summary>
     Friend Sub ReasignarLineasAdjuntos(ByVal copia As clsConcepto, ByVal idx As Long)
-        For Each sql As String In {"UPDATE Descomposiciones SET [padre]=? WHERE [padre]=?", "UPDATE Adjuntos SET [id_concepto]=? WHERE [id_concepto]=?"}
+        Dim borrar As New OleDb.OleDbCommand("DELETE FROM Variables WHERE [id_concepto]=?", cnn)
+        borrar.Parameters.AddWithValue("@idx", idx)
+        borrar.ExecuteNonQuery()
+        For Each sql As String In {"UPDATE Descomposiciones SET [padre]=? WHERE [padre]=?", "UPDATE Adjuntos SET [id_concepto]=? WHERE [id_concepto]=?", "UPDATE Variables SET [id_concepto]=? WHERE [id_concepto]=?"}
             Dim cmd As New OleDb.OleDbCommand(sql, cnn)
             cmd.Parameters.AddWithValue("@idx", idx)
             cmd.Parameters.AddWithValue("@copia", copia.GetDataLong("idx"))

@@ -214,16 +214,25 @@ Public Class EdicionTests
     End Sub
 
     ' J25: Pegado especial (super user) of chapter D01 into a base replaces the base's D01A (MO1 1) by
-    ' the source's, with its own lines: MO1 2 + MT1 10 = 31,5.
+    ' the source's, with its own lines: MO1 2 + MT1 10 = 31,5; and the base's parametric D01P$ (10/20 cm)
+    ' by the source's, with its own options (15/25/35 cm) and no parameter rows left over.
     <Fact>
     Public Sub Pegado_especial_en_una_base()
         IniciarTrasLicencia("/z")
         Dim restaurar As Action = GuardarCopiaPega()
         Dim super As Boolean = version_super_usuario
+        Dim opciones = Sub(valores As String)
+                           Dim cmd = pmt.cnn.CreateCommand()
+                           cmd.CommandText = "INSERT INTO Variables (idx, id_concepto, nombre, valores) VALUES (" & pmt.idx_variables & "," & pmt.Concepto("D01P$").GetDataLong("idx") & ",'$A','" & valores & "')"
+                           cmd.ExecuteNonQuery()
+                           pmt.idx_variables += 1
+                       End Sub
         Try
             EnUI(Sub()
                      AbrirObra(CarpetaTemporal(), False, {{"D01", "Capítulo D", "", "", "0", "0"}, {"D01A", "Muro", "m2", "D01", "0", "1"},
-                                                          {"MO1", "Peón", "h", "D01A", "15", "2"}, {"MT1", "Arena", "kg", "D01A", "0.15", "10"}})
+                                                          {"MO1", "Peón", "h", "D01A", "15", "2"}, {"MT1", "Arena", "kg", "D01A", "0.15", "10"},
+                                                          {"D01P$", "Solera", "m2", "D01", "0", "1"}})
+                     opciones("15 cm|25 cm|35 cm")
                      Dim g = Formas.frmGrid1.FlexGrid
                      Formas.frmGrid1.Activate()
                      g.Focus()
@@ -233,7 +242,8 @@ Public Class EdicionTests
                      Formas.frmGrid1.Close()
                      Respuesta = DialogResult.OK
                      AbrirObra(CarpetaTemporal(), True, {{"C01", "Capítulo uno", "", "", "0", "0"}, {"D01A", "Muro", "m2", "C01", "0", "1"},
-                                                         {"MO1", "Peón", "h", "D01A", "15", "1"}})
+                                                         {"MO1", "Peón", "h", "D01A", "15", "1"}, {"D01P$", "Solera", "m2", "C01", "0", "1"}})
+                     opciones("10 cm|20 cm")
                      version_super_usuario = True
                      g = Formas.frmGrid1.FlexGrid
                      Formas.frmGrid1.Activate()
@@ -242,6 +252,10 @@ Public Class EdicionTests
                      Formas.frmMain.mnuEditSpecialPaste.PerformClick()
                      Assert.Equal(2, pmt.Concepto("D01A").Descomposicion.numeroHijos)
                      Assert.Equal(31.5D, pmt.Concepto("D01A").GetDataPrecio)
+                     Assert.Equal("35 cm", pmt.ValorParametroString(pmt.Concepto("D01P$").GetDataLong("idx"), "$A", "c", 3))
+                     Dim cuenta = pmt.cnn.CreateCommand()
+                     cuenta.CommandText = "SELECT COUNT(*) FROM Variables"
+                     Assert.Equal(1, CInt(cuenta.ExecuteScalar()))
                  End Sub)
         Finally
             version_super_usuario = super

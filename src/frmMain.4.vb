@@ -147,8 +147,8 @@ Partial Public Class frmMain
     Private Sub mnuEditDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuEditDelete.Click
         If ActiveMdiChild Is Nothing Then Exit Sub
 
-        ' A focused grid of a grid window runs its own Delete-key path (under Mono a key sent after a
-        ' menu click reaches no control); a focused text box loses what the Delete key removes (the
+        ' A focused grid of a grid window runs its own Delete-key path (a key sent after a menu click
+        ' reaches no control under Mono without a window manager); a focused text box loses what the Delete key removes (the
         ' selection, else the next character); any other focused control gets the Delete key.
         If TypeOf ActiveMdiChild.ActiveControl Is C1.Win.C1FlexGrid.C1FlexGrid AndAlso ActiveMdiChild.ActiveControl.Focused AndAlso ActiveMdiChild.Name Like "frmGrid?" Then CType(ActiveMdiChild, Object).mnuOpcionesRejillaEliminar_Click(sender, e) : Exit Sub
         Dim texto As TextBox = TryCast(ActiveMdiChild.ActiveControl, TextBox)

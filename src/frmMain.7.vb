@@ -277,8 +277,9 @@ Partial Public Class frmMain
             End If
         End If
 
+        ' Shown again while hidden, its Load does not run: the summary is read anew here.
+        If isOpen("frmBaseCheck") Then frmBaseCheck.MostrarResumen()
         frmBaseCheck.Show()
-        frmBaseCheck.MostrarResumen() ' shown again while hidden, Load does not run: the summary is read anew
     End Sub
 
 

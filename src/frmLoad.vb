@@ -36,6 +36,7 @@ Public Class frmLoad
             If f.Name = "frmMain" Then
                 If Not CType(f, frmMain).bgwLibrerias.IsBusy Then
                     tmrCerrar.Enabled = False
+                    Me.Enabled = True ' Mono doesn't close a window disabled by an open dialog
                     Me.Close()
                 End If
                 Exit Sub

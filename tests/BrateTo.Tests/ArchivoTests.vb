@@ -3,18 +3,22 @@ Imports Xunit
 
 Public Class ArchivoTests
 
-    ' J03: File > New asks for a name, creates the budget with its tables and opens it in frmGrid1.
+    ' J03: File > New asks for a name, creates the budget with its tables and opens it in frmGrid1, with no
+    ' "Cargando librerías..." window left over it even when the save dialog is left open a while.
     <Fact>
     Public Sub Nuevo_presupuesto_clasico_se_crea_y_se_abre()
         IniciarTrasLicencia("/z")
         Dim dir As String = CarpetaTemporal()
         EnUI(Sub()
                  RutaDialogo = dir & "/prueba"
+                 reloj.Interval = 8000 ' the save dialog is left open a while
                  Formas.frmMain.mnuFileNew.PerformClick()
+                 reloj.Interval = 200
              End Sub)
         Esperar(500)
         EnUI(Sub()
                  Assert.True(File.Exists(dir & "/prueba.pm7"))
+                 Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) f.Name = "frmLoad" AndAlso f.Visible)
                  Assert.True(isOpen("frmGrid1"))
                  Assert.Equal(dir & "/prueba.pm7", pmt.rutaOriginal)
                  Formas.frmGrid1.Close()

@@ -13,7 +13,7 @@ Public Module Entorno
     Private hilo As Thread
     Private ReadOnly cola As New System.Collections.Concurrent.BlockingCollection(Of Action)
     Private iniciado As Boolean
-    Private WithEvents reloj As System.Windows.Forms.Timer
+    Friend WithEvents reloj As System.Windows.Forms.Timer
 
     ''' <summary>The program's default form instances (frmMain, frmGrid1...) of the UI thread.</summary>
     Friend ReadOnly Property Formas As BrateTo.My.MyProject.MyForms

@@ -145,6 +145,7 @@ Partial Public Class frmGrid1
         frmMain.tsbVerPlanTiempos.Enabled = True
         frmMain.btShowHideAdds.Enabled = True
 
+        frmMain.tsBusqueda.Enabled = True
         frmMain.tbBusqueda.Enabled = True
         frmMain.tsbBuscar.Enabled = True
 
@@ -258,6 +259,7 @@ Partial Public Class frmGrid1
         ' next one.
         frmMain.mnuEditGoToHistory.DropDownItems.Clear()
 
+        frmMain.tsBusqueda.Enabled = False
         frmMain.tbBusqueda.Enabled = False
         frmMain.tsbBuscar.Enabled = False
 

@@ -70,7 +70,8 @@ Public Class ArchivoTests
     Private ReadOnly ObraEsperada As String() = {"C01|350", "C02|200", "C01|P01|10|20", "C01|P02|5|30", "C02|P03|2|100",
                                                  "P01|MO01|0.5|20", "P01|MQ01|0.2|50", "P02|MO01|1|20", "P02|MT01|2|5"}
 
-    ' J11: File > Import BC3 makes obra.pm7 beside the .bc3 with its chapters, items, decompositions and measurement lines.
+    ' J11: File > Import BC3 makes obra.pm7 beside the .bc3 with its chapters, items, decompositions and measurement lines;
+    ' then a real click on "Buscar en el presupuesto" lists the two concepts with "hormigon".
     <Fact>
     Public Sub Importar_BC3_crea_el_presupuesto()
         IniciarTrasLicencia("/z")
@@ -82,6 +83,15 @@ Public Class ArchivoTests
                      Assert.Equal(pm7, pmt.rutaOriginal)
                      Assert.Equal(ObraEsperada, Estructura(pmt))
                      Assert.Equal({"Zanja A|1|4|1|4", "Zanja B|2|3|1|6"}, Filas(pmt, "SELECT descripcion, l.ud, longitud, anchura, parcial FROM LineasMedicion l, Conceptos c, Descomposiciones d WHERE l.partida=d.idx AND d.hijo=c.idx AND c.codigo='P01' ORDER BY l.posicion"))
+                     Formas.frmMain.tbBusqueda.Text = "hormigon"
+                 End Sub)
+            Dim boton As Rectangle
+            EnUI(Sub() boton = Formas.frmMain.tsBusqueda.RectangleToScreen(Formas.frmMain.tsbBuscar.Bounds))
+            Process.Start("xdotool", "mousemove " & boton.X + boton.Width \ 2 & " " & boton.Y + boton.Height \ 2 & " click 1").WaitForExit()
+            Esperar(500)
+            EnUI(Sub()
+                     Assert.Equal({"P02", "MT01"}, Formas.frmSearch.tvBusqueda.Nodes(0).Nodes.Cast(Of TreeNode).Select(Function(n) n.Nodes(0).Text.Split(" "c)(0)))
+                     Formas.frmSearch.Close()
                  End Sub)
         Finally
             CerrarTodo()

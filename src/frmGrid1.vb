@@ -187,6 +187,10 @@ Partial Public Class frmGrid1
     ''' </summary>
     Private Sub frmGrid1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Try
+            ' The long text and the notes save their pending edit on closing, before the question that counts it.
+            For Each nombre As String In New String() {"frmLongText", "frmNotes"}
+                If isOpen(nombre) Then Application.OpenForms(nombre).Close()
+            Next
             guardar_cambios = DialogResult.No
             If pmt.rutaPresupuesto <> pmt.rutaOriginal And presupuesto_modificado Then
                 guardar_cambios = MessageBox.Show("¿Desea guardar los cambios realizados en " & pmt.titulo & "?", "NORNEDOR", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)

@@ -194,28 +194,45 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J31: View > Long text: the text typed in the editor is saved to the item on closing; Edit > Delete
-    ' at a line's end joins the lines, as the Delete key does.
+    ' J31: View > Long text: the text typed in the editor is saved to the item when File > Close closes the
+    ' editor, and on a working copy (guardarLive NO) it counts for the save question; so does a line's note
+    ' pending in View > Notes. Edit > Delete at a line's end joins the lines, as the Delete key does.
     <Fact>
     Public Sub Texto_largo_editado_se_guarda()
         IniciarTrasLicencia("/z")
         Dim dir As String = CarpetaTemporal()
+        Dim antes As String = GetSetting("NORNEDOR", "CfgUser", "guardarLive", "SI")
+        SaveSetting("NORNEDOR", "CfgUser", "guardarLive", "NO")
         EnUI(Sub()
                  Try
                      NuevoPresupuesto(dir)
                      Formas.frmMain.mnuEditGoToCodigo.PerformClick()
                      Formas.frmGoTo.cbCodigo.Text = "P01"
                      Formas.frmGoTo.btAceptar.PerformClick()
+                     Dim linea As Long = Formas.frmGrid1.id_linea_actual
+                     Formas.frmMain.mnuViewNotes.PerformClick()
                      Formas.frmMain.mnuViewTL.PerformClick()
                      Assert.True(isOpen("frmLongText"))
+                     Formas.frmNotes.tbTexto.Text = "Con entibación"
                      Formas.frmLongText.tbTexto.Text = "Excavación en zanja" & vbCrLf & " de hasta 2 m de profundidad."
                      Formas.frmLongText.tbTexto.Focus()
                      Formas.frmLongText.tbTexto.Select(19, 0)
                      Formas.frmMain.mnuEditDelete.PerformClick()
-                     Formas.frmLongText.Close()
-                     Assert.Equal("Excavación en zanja de hasta 2 m de profundidad.", pmt.Concepto("P01").GetDataTextoLargo)
+                     Respuesta = DialogResult.Yes
+                     Mensajes.Clear()
+                     Formas.frmMain.mnuFileClose.PerformClick()
+                     Assert.False(isOpen("frmLongText") Or isOpen("frmNotes"))
+                     Assert.Contains("¿Desea guardar los cambios", Mensajes(0))
+                     Dim p As New clsPMTv8(dir & "/obra.pm7", dir & "/obra.pm7")
+                     Try
+                         Assert.Equal("Excavación en zanja de hasta 2 m de profundidad.", p.Concepto("P01").GetDataTextoLargo)
+                         Assert.Equal("Con entibación", p.Partida(linea).GetDataString("notas"))
+                     Finally
+                         p.Cerrar()
+                     End Try
                  Finally
                      Cerrar()
+                     SaveSetting("NORNEDOR", "CfgUser", "guardarLive", antes)
                  End Try
              End Sub)
     End Sub

@@ -11,7 +11,9 @@ Public Class ArchivoTests
         Dim dir As String = CarpetaTemporal()
         EnUI(Sub()
                  RutaDialogo = dir & "/prueba"
-                 reloj.Interval = 8000 ' the save dialog is left open a while
+                 reloj.Interval = 8000 ' the save dialog is left open a while, while the start's worker shows frmLoad
+                 If Not Formas.frmMain.bgwLibrerias.IsBusy Then Formas.frmMain.bgwLibrerias.RunWorkerAsync()
+                 Do Until Application.OpenForms.Cast(Of Form).Any(Function(f) f.Name = "frmLoad" AndAlso f.Visible) : Application.DoEvents() : Loop
                  Formas.frmMain.mnuFileNew.PerformClick()
                  reloj.Interval = 200
              End Sub)

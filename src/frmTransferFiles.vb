@@ -144,9 +144,11 @@ Public Class frmTransferFiles
                                 idx = CLng(frmAA.tvArchivosAdjuntos.Nodes.Item(j).ToolTipText)
                                 ruta_rel = frmAA.tvArchivosAdjuntos.Nodes.Item(j).Text
                                 ' A blue node is an "#" entry. It is attached under the target's
-                                ' own index, with its text used as is and no URL. Any other node
-                                ' becomes a path such as rutaAdjuntos "C:\Adj", index 42,
-                                ' "plano.pdf" giving "C:\Adj\42\plano.pdf".
+                                ' own index, with its text used as is and no URL. A link node
+                                ' (frmAA keeps its address in the Tag) goes as the same link: no
+                                ' path, and the address as URL. Any other node becomes a path such
+                                ' as rutaAdjuntos "C:\Adj", index 42, "plano.pdf" giving
+                                ' "C:\Adj\42\plano.pdf".
                                 If frmAA.tvArchivosAdjuntos.Nodes.Item(j).ForeColor = Color.Blue Then
                                     ord_alf = "#"
                                 Else
@@ -156,6 +158,9 @@ Public Class frmTransferFiles
                                     idx = idxConcepto
                                     url_rel = ""
                                     codigo = ruta_rel
+                                ElseIf frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag IsNot Nothing Then
+                                    codigo = ""
+                                    url_rel = frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag
                                 Else
                                     args = {pmt.rutaAdjuntos, "\", idx, "\", ruta_rel}
                                     codigo = String.Concat(args)
@@ -196,6 +201,9 @@ Public Class frmTransferFiles
                                     idx = idxConcepto
                                     url_rel = ""
                                     codigo = ruta_rel
+                                ElseIf frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag IsNot Nothing Then
+                                    codigo = ""
+                                    url_rel = frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag
                                 Else
                                     args = {pmt.rutaAdjuntos, "\", idx, "\", ruta_rel}
                                     codigo = String.Concat(args)
@@ -236,6 +244,9 @@ Public Class frmTransferFiles
                                 idx = idxConcepto
                                 url_rel = ""
                                 codigo = ruta_rel
+                            ElseIf frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag IsNot Nothing Then
+                                codigo = ""
+                                url_rel = frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag
                             Else
                                 args = {pmt.rutaAdjuntos, "\", idx, "\", ruta_rel}
                                 codigo = String.Concat(args)
@@ -290,6 +301,9 @@ Public Class frmTransferFiles
                                     idx = idxConcepto
                                     url_rel = ""
                                     codigo = ruta_rel
+                                ElseIf frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag IsNot Nothing Then
+                                    codigo = ""
+                                    url_rel = frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag
                                 Else
                                     args = {pmt.rutaAdjuntos, "\", idx, "\", ruta_rel}
                                     codigo = String.Concat(args)
@@ -328,6 +342,9 @@ Public Class frmTransferFiles
                                         idx = idxConcepto
                                         url_rel = ""
                                         codigo = ruta_rel
+                                    ElseIf frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag IsNot Nothing Then
+                                        codigo = ""
+                                        url_rel = frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag
                                     Else
                                         args = {pmt.rutaAdjuntos, "\", idx, "\", ruta_rel}
                                         codigo = String.Concat(args)

@@ -221,7 +221,8 @@ Public Class EditFormsTests
     End Sub
 
     ' J32: Attach files (grid menu) adds the file chosen to the item's attachments in frmAA; with two
-    ' web links added through "URL", Abrir hands each address and the file's local path to xdg-open.
+    ' web links added through "URL", Abrir hands each address and the file's local path to xdg-open;
+    ' "Copiar a otras partidas" gives the sibling and the parent the same file and links.
     <Fact>
     Public Sub Adjuntar_archivo_a_la_partida()
         IniciarTrasLicencia("/z")
@@ -244,16 +245,35 @@ Public Class EditFormsTests
                      Dim nodos = Formas.frmAA.tvArchivosAdjuntos.Nodes
                      Assert.Equal(3, nodos.Count)
                      Assert.Equal("plano.txt", nodos(0).Text)
-                     File.Delete(XdgOpen)
-                     For j As Integer = 0 To 2
-                         Formas.frmAA.tvArchivosAdjuntos.SelectedNode = nodos(j)
-                         Formas.frmAA.btAA_Abrir.PerformClick()
-                         For i As Integer = 1 To 50
-                             If File.Exists(XdgOpen) AndAlso File.ReadAllLines(XdgOpen).Length > j Then Exit For
-                             Threading.Thread.Sleep(100)
-                         Next
+                     Dim esperado As String() = {RutaLocal(pmt.rutaAdjuntos & "\" & nodos(0).ToolTipText & "\plano.txt"), enlaces(0), enlaces(1)}
+                     Dim abrir = Function() As String()
+                                     File.Delete(XdgOpen)
+                                     For j As Integer = 0 To 2
+                                         Formas.frmAA.tvArchivosAdjuntos.SelectedNode = nodos(j)
+                                         Formas.frmAA.btAA_Abrir.PerformClick()
+                                         For i As Integer = 1 To 50
+                                             If File.Exists(XdgOpen) AndAlso File.ReadAllLines(XdgOpen).Length > j Then Exit For
+                                             Threading.Thread.Sleep(100)
+                                         Next
+                                     Next
+                                     Return File.ReadAllLines(XdgOpen)
+                                 End Function
+                     Assert.Equal(esperado, abrir())
+                     ' "Copiar a otras partidas" with the three ticked, to the sibling P02 and the parent C01.
+                     For Each nodo As TreeNode In nodos
+                         nodo.Checked = True
                      Next
-                     Assert.Equal({RutaLocal(pmt.rutaAdjuntos & "\" & nodos(0).ToolTipText & "\plano.txt"), enlaces(0), enlaces(1)}, File.ReadAllLines(XdgOpen))
+                     Formas.frmAA.btAA_Transferir.PerformClick()
+                     Formas.frmTransferFiles.tvHermanos.Nodes(0).Checked = True
+                     Formas.frmTransferFiles.cbPadre.Checked = True
+                     Formas.frmTransferFiles.btTrasmitir.PerformClick()
+                     For Each codigo As String In {"P02", "C01"}
+                         Formas.frmMain.mnuEditGoToCodigo.PerformClick()
+                         Formas.frmGoTo.cbCodigo.Text = codigo
+                         Formas.frmGoTo.btAceptar.PerformClick()
+                         Assert.Equal(3, nodos.Count)
+                         Assert.Equal(esperado, abrir())
+                     Next
                  Finally
                      Cerrar()
                  End Try

@@ -79,7 +79,7 @@ Public Class frmAA
         End Try
     End Sub
 
-    ''' <summary>Full path of the file behind node j ("" for notes and links).</summary>
+    ''' <summary>Full path of the file behind node j ("" for notes; for a link, a path built from its address, which names no file).</summary>
     Private Function RutaAdjunto(ByVal j As Integer) As String
         Dim nodo As TreeNode = tvArchivosAdjuntos.Nodes(j)
         If nodo.ForeColor = Color.Blue Then Return ""

@@ -57,7 +57,6 @@ Partial Public Class frmGrid1
         ' The row's "idx" value is the line id. Zero means no line is selected, and the notes and
         ' status bar are then cleared below.
         id_linea_actual = TLng(FlexGrid.GetDataDisplay(fila, "idx"))
-        frmAA.ActualizarAdjuntos("")
 
 
         ActualizarCaptionColumns()
@@ -111,6 +110,8 @@ Partial Public Class frmGrid1
             frmMain.ActualizarBarraEstado("", "")
 
         End If
+        ' The attachments panel lists id_textolargo's files, so it reloads once that is set.
+        frmAA.ActualizarAdjuntos("")
         ConfigurarAnchoColumnas()
 
 

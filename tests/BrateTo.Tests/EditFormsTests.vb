@@ -276,6 +276,11 @@ Public Class EditFormsTests
                                      Return File.ReadAllLines(XdgOpen)
                                  End Function
                      Assert.Equal(esperado, abrir())
+                     ' Ver > Subir lists C01's (none), Ver > Bajar P01's again, at once.
+                     Formas.frmMain.mnuViewSubir.PerformClick()
+                     Assert.Equal(0, nodos.Count)
+                     Formas.frmMain.mnuViewBajar.PerformClick()
+                     Assert.Equal(esperado, abrir())
                      ' "Copiar a otras partidas" with the three ticked, to the sibling P02 and the parent C01.
                      For Each nodo As TreeNode In nodos
                          nodo.Checked = True

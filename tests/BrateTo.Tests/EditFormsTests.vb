@@ -293,6 +293,9 @@ Public Class EditFormsTests
                          Formas.frmMain.mnuEditGoToCodigo.PerformClick()
                          Formas.frmGoTo.cbCodigo.Text = codigo
                          Formas.frmGoTo.btAceptar.PerformClick()
+                         ' Going to a chapter opens it on its first item; Subir selects the chapter itself.
+                         If codigo = "C01" Then Formas.frmMain.mnuViewSubir.PerformClick()
+                         Assert.Equal(pmt.Concepto(codigo).GetDataLong("idx"), id_textolargo)
                          Assert.Equal(3, nodos.Count)
                          Assert.Equal(esperado, abrir())
                      Next

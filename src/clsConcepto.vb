@@ -78,6 +78,7 @@ Public Class clsConcepto
             pmt_padre.FillDataSet("Conceptos", "SELECT * FROM Conceptos WHERE [codigo]='" + Replace(codigo, "'", "''") + "'")
             If filter.Count = 0 Then error_carga = New System.Exception("clsConcepto.New: " + codigo.ToString)
         End If
+        If error_carga IsNot Nothing Then filter.Dispose() : Throw error_carga
         idx = filter.Item(0)("idx")
         ' The row is taken from the table by primary key, not from the view, so it stays valid
         ' after the view is disposed.
@@ -101,6 +102,7 @@ Public Class clsConcepto
                 pmt_padre.FillDataSet("Conceptos", "SELECT * FROM Conceptos WHERE [idx]=" & indice)
                 data_row = pmt_padre.dataset.Tables("Conceptos").Rows.Find(indice)
                 If data_row Is Nothing Then error_carga = New System.Exception("clsConcepto.New: " + indice.ToString)
+                If error_carga IsNot Nothing Then Throw error_carga
             End If
         End If
     End Sub
@@ -243,7 +245,7 @@ Public Class clsConcepto
                 ' Subchapters add their own estimate, which is computed the same way
                 ' recursively.
                 If concepto.esCapitulo Then
-                    tiempo_medio += concepto.EstimarDuracionCapitulo
+                    tiempo_medio += concepto.EstimarDuracionCapitulo * 8
                 Else
                     If tipo_pmt = "Por descomposiciones" Then
                         Dim dur As Decimal = concepto.EstimarDuracionPartida
@@ -527,7 +529,7 @@ Public Class clsConcepto
         old_tipo = GetDataTipo()
         old_tipo = old_tipo.Replace("0", "").Replace("1", "").Replace("2", "").Replace("3", "")
         old_tipo = old_tipo + tipo
-        SetDataString("tipo", tipo)
+        SetDataString("tipo", old_tipo)
         ' Si el elemento es un capítulo, establece el tipo para los hijos
         '
         If esCapitulo() And pmt_padre.esBasePrecios Then Descomposicion.SetNaturaleza(tipo)
@@ -809,16 +811,15 @@ Public Class clsConcepto
 
                     ' Actualización de partidas cuyo padre es capítulo
                     '
-                    precio = RoundDec(precio, decDUO)
+                    precio_real = RoundDec(precio, decDUO)
 
                     ' Calcular importes
                     '
-                    importe = RoundDec((RoundDec((cantidad * factor), decDS)) * precio, decDC)
-                    ' In this branch and the next one, precio itself is overwritten with its
-                    ' rounded value, so later rows in the loop start from the value rounded
-                    ' for the previous row.
-                    importe_real = RoundDec((RoundDec((cantidad_real * factor), decDS)) * precio, decDC)
-                    importe_certificado = RoundDec((RoundDec((cantidad_certificada * factor), decDS)) * precio, decDC)
+                    importe = RoundDec((RoundDec((cantidad * factor), decDS)) * precio_real, decDC)
+                    ' In this branch and the next one, the rounded value goes into
+                    ' precio_real, so precio stays unrounded for later rows in the loop.
+                    importe_real = RoundDec((RoundDec((cantidad_real * factor), decDS)) * precio_real, decDC)
+                    importe_certificado = RoundDec((RoundDec((cantidad_certificada * factor), decDS)) * precio_real, decDC)
 
                 Else
 
@@ -830,18 +831,18 @@ Public Class clsConcepto
                         ' breakdown to decDEC, and a simple item to decDES. Amounts inside a
                         ' parent item then use quantities rounded to decDRS and results
                         ' rounded to decDI.
-                        precio = RoundDec(precio, decDI)
+                        precio_real = RoundDec(precio, decDI)
                     ElseIf Me.Descomposicion.numeroHijos > 0 Then
-                        precio = RoundDec(precio, decDEC)
+                        precio_real = RoundDec(precio, decDEC)
                     Else
-                        precio = RoundDec(precio, decDES)
+                        precio_real = RoundDec(precio, decDES)
                     End If
 
                     ' Calcular importes
                     '
-                    importe = RoundDec((RoundDec((cantidad * factor), decDRS)) * precio, decDI)
-                    importe_real = RoundDec((RoundDec((cantidad_real * factor), decDRS)) * precio, decDI)
-                    importe_certificado = RoundDec((RoundDec((cantidad_certificada * factor), decDRS)) * precio, decDI)
+                    importe = RoundDec((RoundDec((cantidad * factor), decDRS)) * precio_real, decDI)
+                    importe_real = RoundDec((RoundDec((cantidad_real * factor), decDRS)) * precio_real, decDI)
+                    importe_certificado = RoundDec((RoundDec((cantidad_certificada * factor), decDRS)) * precio_real, decDI)
 
                 End If
 
@@ -899,7 +900,7 @@ Public Class clsConcepto
         ' Guarda la información para poder deshacer
         ' la modificación realizada
         '
-        If campo <> "uso" And campo <> "profundidad" Then
+        If campo <> "uso" And campo <> "prof" Then
             data_row.Item("fecha") = Now()
         End If
         ' No undo entry is written while frmGrid1 is closed or grabar_deshacer is off. The
@@ -2242,10 +2243,11 @@ Public Class clsConcepto
                                 Else
                                     My.Computer.FileSystem.RenameDirectory(carpeta, txtcorto)
                                 End If
+                                concepto.SetDataString("tags", txtcorto)
                             Catch ex As Exception
+                                ruta = carpeta
                                 MessageBox.Show("Error al renombrar: " & carpeta, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             End Try
-                            concepto.SetDataString("tags", txtcorto)
                         End If
                         Exit For
                     End If

@@ -922,6 +922,10 @@ Public Class clsDescomposicion
                     If pmt_padre.rutaPresupuesto = pmt_origen.rutaPresupuesto Then
                         If idPadre = id_partida_padre Then
                             cadena_log &= vbCrLf & "El concepto " & concepto_pegado & " no puede pegarse en la ubicación actual."
+                            DecrementarPosiciones(pos_partida)
+                            If Not pmt_padre.Concepto(id_partida_padre).esCapitulo Then
+                                concepto_existente.SetDataInteger("uso", concepto_existente.GetDataInteger("uso") - 1)
+                            End If
                             Exit While
                         End If
                     End If
@@ -1117,14 +1121,14 @@ Public Class clsDescomposicion
                 'Se pega un capítulo
                 dp_hijo = concepto.Descomposicion()
 
-                ' Totals are read from the child breakdown before the recursive paste below fills
-                ' its lines. Moving this call changes which amounts end up on this line.
+                ' Totals are read from the child breakdown after the recursive paste fills its
+                ' lines. Moving this call changes which amounts end up on this line.
+                dp_hijo.PegarLineasMC(concepto_hijo.Descomposicion(), pmt_origen)
+
                 dp_hijo.CalcularTotales()
                 partida.datos.importe_tipo = total_tipo
                 partida.datos.importe_real = total_real
                 partida.datos.importe_cert = total_cert
-
-                dp_hijo.PegarLineasMC(concepto_hijo.Descomposicion(), pmt_origen)
             Else
                 ' Amounts use the destination concept's price, not the source's. Here imp_tipo is
                 ' copied whatever insert_cod_mat says in PegarPartidas.

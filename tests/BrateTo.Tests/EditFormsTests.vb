@@ -361,6 +361,39 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
+    ' J20: an item pasted into its own breakdown is refused; the lines keep their positions and the
+    ' item its use count.
+    <Fact>
+    Public Sub Pegar_partida_en_su_propia_descomposicion_no_cambia_nada()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        Dim ruta_anterior As String = GetSetting("NORNEDOR", "CopyPaste", "pmt_origen", "")
+        Dim lineas_anterior As String = GetSetting("NORNEDOR", "CopyPaste", "lineasD_origen", "/")
+        EnUI(Sub()
+                 Try
+                     Dim ids = NuevoPresupuesto(dir)
+                     Dim mt As Long = pmt.CrearNuevoConcepto()
+                     pmt.Concepto(mt).SetDataString("codigo", "MT01")
+                     pmt.UpdateDataSet("Conceptos")
+                     Dim linea_mt As Long = pmt.CrearNuevaPartida(ids("P01"), mt, 1)
+                     pmt.UpdateDataSet("PMT")
+                     Dim uso As Integer = pmt.Concepto("P01").GetDataInteger("uso")
+                     SaveSetting("NORNEDOR", "CopyPaste", "pmt_origen", pmt.rutaPresupuesto)
+                     SaveSetting("NORNEDOR", "CopyPaste", "lineasD_origen", "/" & CLng(pmt.Concepto(ids("C01")).Descomposicion.data_view(0)("idx")) & "/")
+                     Mensajes.Clear()
+                     pmt.Concepto(ids("P01")).Descomposicion.PegarPartidas(1)
+                     Assert.Contains(Mensajes, Function(m) m.Contains("P01 no puede pegarse"))
+                     Assert.Equal(1, pmt.Concepto("P01").Descomposicion.numeroHijos)
+                     Assert.Equal(1, pmt.Partida(linea_mt).GetDataPosicion)
+                     Assert.Equal(uso, pmt.Concepto("P01").GetDataInteger("uso"))
+                 Finally
+                     SaveSetting("NORNEDOR", "CopyPaste", "pmt_origen", ruta_anterior)
+                     SaveSetting("NORNEDOR", "CopyPaste", "lineasD_origen", lineas_anterior)
+                     Cerrar()
+                 End Try
+             End Sub)
+    End Sub
+
     ' J33: the parametric price dialog lists the options of the item's parameters, works out the
     ' price and points the budget line at the instance of the chosen option.
     <Fact>

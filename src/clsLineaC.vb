@@ -27,6 +27,7 @@ Public Class clsLineaC
             data_row = pmt_padre.dataset.Tables("LineasCertificacion").Rows.Find(indice)
             If data_row Is Nothing Then
                 Dim e As New Exception("clsLineaC.New: " & indice.ToString)
+                Throw e
             End If
         End If
 

@@ -27,6 +27,7 @@ Public Class clsLineaM
             If data_row Is Nothing Then
                 AddLog("clsLineaM.New: " & indice.ToString)
                 Dim e As New Exception("clsLineaM.New: " & indice.ToString)
+                Throw e
             End If
         End If
 

@@ -337,6 +337,7 @@ Partial Public Class clsPMTv8
             MessageBox.Show("El presupuesto pertenece a la versión 6.0.1 (no es válido)", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             frmMain.DesactivarBarraProgreso()
             frmMain.Cursor = Cursors.Default
+            ActivarEntorno()
             Exit Sub
         End If
 
@@ -346,6 +347,7 @@ Partial Public Class clsPMTv8
             MessageBox.Show("El presupuesto pertenece a la versión 6.0.1 (no es válido)", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             frmMain.DesactivarBarraProgreso()
             frmMain.Cursor = Cursors.Default
+            ActivarEntorno()
             Exit Sub
         End If
 
@@ -438,15 +440,17 @@ Partial Public Class clsPMTv8
         For c = 0 To idx_conceptos.Count - 1
             frmMain.AsignarPorcentajeProgreso(c)
             idx_descomp = idx_conceptos.Item(c).Item("partida")
-            c1 = Me.Partida(idx_descomp)
+            If Me.ExistePartida(idx_descomp) Then
+                c1 = Me.Partida(idx_descomp)
 
-            cantidad_a_corregir = c1.GetDataDecimal("cant_cert")
-            ' The certified quantity must equal the sum of its certification lines.
-            If (cantidad_a_corregir <> c1.LineasCertificacion.GetSuma) Then
-                idx_padre_partidas_perdidas2 = idx_padre_partidas_perdidas2 & idx_descomp & "/"
-                AddLogIntegridadPresupuesto("La cantidad no coincide con las líneas de certificación: " & Me.Concepto(c1.GetDataLong("hijo")).GetDataCodigo)
-                errores_encontrados = errores_encontrados + 1
-                log_errores_certs = True
+                cantidad_a_corregir = c1.GetDataDecimal("cant_cert")
+                ' The certified quantity must equal the sum of its certification lines.
+                If (cantidad_a_corregir <> c1.LineasCertificacion.GetSuma) Then
+                    idx_padre_partidas_perdidas2 = idx_padre_partidas_perdidas2 & idx_descomp & "/"
+                    AddLogIntegridadPresupuesto("La cantidad no coincide con las líneas de certificación: " & Me.Concepto(c1.GetDataLong("hijo")).GetDataCodigo)
+                    errores_encontrados = errores_encontrados + 1
+                    log_errores_certs = True
+                End If
             End If
 
             My.Application.DoEvents()
@@ -465,6 +469,7 @@ Partial Public Class clsPMTv8
             frmMain.Cursor = Cursors.Default
             MessageBox.Show("Error grave: existe un registro en Descomposiciones donde [padre]=[hijo].", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ClearDataSet("PMT")
+            ActivarEntorno()
             Exit Sub
         End If
 
@@ -558,8 +563,8 @@ Partial Public Class clsPMTv8
 
         If (log_mediciones_perdidas) Then
             If (MessageBox.Show("¿Desea eliminar las líneas de medición perdidas?", "NORNEDOR", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes) Then
-                ' Deletes every measurement line whose partida has no row in Descomposiciones.
-                Ejecutar("DELETE * FROM LineasMedicion WHERE NOT [partida] IN (SELECT idx FROM Descomposiciones)")
+                ' Deletes every measurement line with a non-negative partida that has no row in Descomposiciones.
+                Ejecutar("DELETE * FROM LineasMedicion WHERE ([partida]>=0) AND (NOT [partida] IN (SELECT idx FROM Descomposiciones))")
                 log_mediciones_perdidas = False
             End If
         End If
@@ -577,8 +582,8 @@ Partial Public Class clsPMTv8
 
         If (log_certificaciones_perdidas) Then
             If (MessageBox.Show("¿Desea eliminar las líneas de certificación perdidas?", "NORNEDOR", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes) Then
-                ' Deletes every certification line whose partida has no row in Descomposiciones.
-                Ejecutar("DELETE * FROM LineasCertificacion WHERE NOT [partida] IN (SELECT idx FROM Descomposiciones)")
+                ' Deletes every certification line with a non-negative partida that has no row in Descomposiciones.
+                Ejecutar("DELETE * FROM LineasCertificacion WHERE ([partida]>=0) AND (NOT [partida] IN (SELECT idx FROM Descomposiciones))")
                 log_certificaciones_perdidas = False
             End If
         End If

@@ -63,6 +63,40 @@ Public Class DalrodexTests
         End Try
     End Sub
 
+    ' J58: the check deletes, when asked, the certification lines whose item is gone, keeps those
+    ' with a negative partida, and gives the menus back, also when it stops at a 6.0.1 budget.
+    <Fact>
+    Public Sub Integridad_del_presupuesto_borra_solo_las_lineas_perdidas()
+        IniciarSuperUsuario()
+        Try
+            Dim ruta As String = AbrirObra(CarpetaTemporal(), ".pm7")
+            EnUI(Sub()
+                     pmt.Ejecutar("INSERT INTO LineasCertificacion ([idx], [partida], [posicion], [parcial]) VALUES (9001, 99999, 1, 2)")
+                     pmt.Ejecutar("INSERT INTO LineasCertificacion ([idx], [partida], [posicion], [parcial]) VALUES (9002, -5, 1, 3)")
+                     Respuesta = DialogResult.Yes
+                     Formas.frmMain.mnuDALRODEX_ComprobarIntegridadPresupuesto.Enabled = True
+                     Formas.frmMain.mnuDALRODEX_ComprobarIntegridadPresupuesto.PerformClick()
+                 End Sub)
+            Esperar(300)
+            Assert.Contains("Linea de certificación perdida: 9001", File.ReadAllText(ruta & ".inf"))
+            EnUI(Sub()
+                     Assert.True(Formas.frmMain.msMainMenu.Enabled)
+                     Dim cmd = pmt.cnn.CreateCommand()
+                     cmd.CommandText = "SELECT COUNT(*) FROM LineasCertificacion WHERE [idx]=9001 OR [idx]=9002"
+                     Assert.Equal(1, CInt(cmd.ExecuteScalar))
+                     cmd.CommandText = "SELECT partida FROM LineasCertificacion WHERE [idx]=9002"
+                     Assert.Equal(-5L, CLng(cmd.ExecuteScalar))
+                     pmt.Ejecutar("INSERT INTO LineasMedicion ([idx], [partida], [posicion], [parcial]) VALUES (0, -5, 1, 1)")
+                     Mensajes.Clear()
+                     Formas.frmMain.mnuDALRODEX_ComprobarIntegridadPresupuesto.PerformClick()
+                     Assert.Contains(Mensajes, Function(m) m.Contains("6.0.1"))
+                     Assert.True(Formas.frmMain.msMainMenu.Enabled)
+                 End Sub)
+        Finally
+            Terminar()
+        End Try
+    End Sub
+
     ' J58: "Comprobar integridad de la base de precios" opens frmBaseCheck; left, it is kept with
     ' its results and "Ver errores" brings it back with the environment off. The menu shows it again with
     ' the summary read anew; the base closed, the window and "Ver errores" go.

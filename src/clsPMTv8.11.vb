@@ -69,6 +69,7 @@ Partial Public Class clsPMTv8
             End If
 
             If condiciones <> "" Then
+                error_en_expresion = False
                 EvaluarExpresionBooleana(condiciones, 100, 1)
                 If error_en_expresion Then
                     hijo = p.GetDataLong("hijo")
@@ -125,6 +126,7 @@ Partial Public Class clsPMTv8
                 posAnterior = 0
                 ultima = desc.ultimaPosicion()
                 Do While Not desc.esCorrectaPosicionalmente()
+                    posAnterior = 0
                     For n = 0 To desc.numeroHijos() - 1
                         idxPartida = desc.data_view(n)("idx")
                         p = Partida(idxPartida)

@@ -153,7 +153,7 @@ Partial Public Class clsPMTv8
                                             ' recursion never ends.
                                             referencia_nueva = codigo_precio_nuevo_concepto.Substring(0, 6) & "$"
                                             raiz_parametros = codigo_precio_nuevo_concepto.Substring(6).ToLower
-                                            If ExisteConcepto(referencia) Then ' pudiera darse el caso de que nos llegue aqui un error de descomposicion del tipo [O , O]
+                                            If ExisteConcepto(referencia_nueva) Then ' pudiera darse el caso de que nos llegue aqui un error de descomposicion del tipo [O , O]
                                                 GenerarInstanciaPrecioParametrico(referencia_nueva, raiz_parametros)
                                                 concepto_hijo = Me.Concepto(codigo_precio_nuevo_concepto)
                                                 idx_hijo = concepto_hijo.GetDataLong("idx")
@@ -163,7 +163,7 @@ Partial Public Class clsPMTv8
                                                 ' down here. If that fails too, idx_hijo stays 0 and
                                                 ' the line is only logged.
                                                 If Not rutaOriginal = db_pmt.rutaOriginal Then
-                                                    If db_pmt.ExisteConcepto(referencia) Then
+                                                    If db_pmt.ExisteConcepto(referencia_nueva) Then
                                                         db_pmt.GenerarInstanciaPrecioParametrico(referencia_nueva, raiz_parametros)
                                                         DescargarConcepto(db_pmt, codigo_precio_nuevo_concepto, codigo_precio_nuevo_concepto, 0, 100)
                                                         concepto_hijo = Me.Concepto(codigo_precio_nuevo_concepto)
@@ -382,9 +382,9 @@ Partial Public Class clsPMTv8
             concepto_actual = Me.Concepto(id)
             precio = concepto_actual.GetDataPrecio
             ' Converts a percentage price to a fraction, for example 13 to 0.13. Each run divides
-            ' again, so it must run exactly once per conversion. Rounding to 2 decimals loses
-            ' data: 12.34 becomes 0.12, and undoing that gives 12.
-            concepto_actual.SetDataDecimal("precio", RoundDec(precio / 100, 2))
+            ' again, so it must run exactly once per conversion. The division is not rounded:
+            ' 12.34 becomes 0.1234, and undoing that gives 12.34.
+            concepto_actual.SetDataDecimal("precio", precio / 100)
         Next
         ' Prices are saved and the cache cleared before the second pass, so the recalculation
         ' reloads the converted prices.
@@ -527,6 +527,9 @@ Partial Public Class clsPMTv8
             ClearDataSet("Conceptos")
         Catch ex As Exception
             AddLog("clsPMTv8.RenombrarCarpetasArchivosAdjuntos: " & ex.Message)
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+            ActivarEntorno()
         End Try
     End Sub
 

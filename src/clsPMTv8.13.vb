@@ -297,7 +297,9 @@ Partial Public Class clsPMTv8
             ClearDataSet("Conceptos")
             ClearDataSet("Descomposiciones")
         Catch exc As Exception
-            'Si hubiera algun error no se quejará el usuario
+            'Si hubiera algun error se avisa al usuario
+            AddLog("clsPMTv8.CorregirCapitulosVacios: " & exc.Message)
+            MessageBox.Show("Error corrigiendo los capítulos vacíos. Consulte al servicio técnico.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -29,10 +29,13 @@ Partial Public Class clsPMTv8
 
 
             Dim num_hito As Long   ' Numero del hito generado
-            ' The first row in descending [num] order gives the start for new numbers. With a top
+            ' The highest numeric [num] value gives the start for new numbers. With a top
             ' value of 7, the first added milestone is 8. [num] is a text column, so this value
             ' must convert with CLng.
             num_hito = CLng(dataview(0)("num")) + 1
+            For Each fila As DataRowView In dataview
+                If CLng(fila("num")) >= num_hito Then num_hito = CLng(fila("num")) + 1
+            Next
 
 
             Dim rows() As DataRow ' Array para almacenar los datos de los registros
@@ -297,6 +300,7 @@ Partial Public Class clsPMTv8
                     row.EndEdit()
 
                     dataset.Tables("PlanTiempos").Rows.Add(row)
+                    UpdateDataSet("PlanTiempos")
 
                 End If
 
@@ -313,8 +317,8 @@ Partial Public Class clsPMTv8
                 ClearDataSet("Conceptos")
                 My.Application.DoEvents()
             Next
-            ' PlanTiempos rows are written only here, once all concepts are done. By then the
-            ' concept changes are already stored.
+            ' PlanTiempos rows are written as each one is added, before its concept is stored,
+            ' and the table is emptied here once all concepts are done.
             UpdateDataSet("PlanTiempos")
             ClearDataSet("PlanTiempos")
 
@@ -518,6 +522,7 @@ Partial Public Class clsPMTv8
     Private Sub NuevoPresupuesto(ByVal ruta_archivo As String)
         Dim cat As New ADOX.Catalog
         cat.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + ruta_archivo + ";")
+        cat.ActiveConnection.Close()
         cnn = New OleDbConnection
         cnn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" + ruta_archivo
         cnn.Open()

@@ -7,6 +7,8 @@ Namespace Global.ADOX
 
     Public Class Catalog
 
+        Public Property ActiveConnection As New Global.ADODB.Connection
+
         ''' <summary>Creates the empty database at the connection string's Data Source.</summary>
         Public Function Create(ByVal ConnectString As String) As Object
             Dim ruta As String = Global.System.Data.OleDb.JetSql.RutaArchivo(ConnectString)

@@ -341,7 +341,7 @@ Partial Public Class clsPMTv8
 
     Public Function ExisteConcepto(ByVal codigo As String) As Boolean
         Dim dv As New DataView(dataset.Tables("Conceptos"))
-        dv.RowFilter = "[codigo]='" & codigo & "'"
+        dv.RowFilter = "[codigo]='" & codigo.Replace("'", "''") & "'"
         ' The cache is checked first and counts as a hit only on exactly one match. Otherwise the
         ' database decides, and any count above 0 means the concept exists.
         If dv.Count = 1 Then

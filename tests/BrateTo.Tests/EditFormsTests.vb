@@ -168,6 +168,13 @@ Public Class EditFormsTests
                      Dim g = Formas.frmGrid1.FlexGrid
                      Assert.Equal("P02", g.GetDataDisplay(g.Row, "codigo"))
                      Assert.False(isOpen("frmGoTo"))
+                     ' A code with an apostrophe is found as well.
+                     pmt.Concepto("P01").SetDataString("codigo", "P'01")
+                     pmt.UpdateDataSet("Conceptos")
+                     Formas.frmMain.mnuEditGoToCodigo.PerformClick()
+                     Formas.frmGoTo.cbCodigo.Text = "P'01"
+                     Formas.frmGoTo.btAceptar.PerformClick()
+                     Assert.Equal("P'01", g.GetDataDisplay(g.Row, "codigo"))
                  Finally
                      Cerrar()
                  End Try

@@ -6,6 +6,7 @@ Partial Public Class clsPMTv8
 
 #Region "Conversion PMT"
     Public Sub ConvertirPMTv5()
+        Dim cnnOLD As New OleDb.OleDbConnection
         Try
             '0. ACTIVACIONES INICIALES
             Dim otherSet As New DataSet
@@ -15,7 +16,6 @@ Partial Public Class clsPMTv8
             frmMain.Cursor = Cursors.WaitCursor
             DesactivarEntorno()
             frmMain.ActivarBarraProgreso()
-            Dim cnnOLD As New OleDb.OleDbConnection
             ' The source file sits beside the new one. For example, "obra.pm7" becomes
             ' "obra.pmt.v5". Every ".pm7" in the path is replaced.
             cnnOLD.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & rutaPresupuesto.Replace(".pm7", ".pmt.v5")
@@ -310,7 +310,7 @@ Partial Public Class clsPMTv8
 
                         ' DT and DC rows are matched by parent code, item code and position, then
                         ' taken in id order.
-                        informacion = "[padre]='" & padre_c & "' AND [partida]='" & hijo_c & "' AND [posicion]=" & id
+                        informacion = "[padre]='" & padre_c.Replace("'", "''") & "' AND [partida]='" & hijo_c.Replace("'", "''") & "' AND [posicion]=" & id
 
                         ' LINEAS M
                         datosM = otherSet.Tables("DT").Select(informacion, "id")
@@ -488,9 +488,14 @@ Partial Public Class clsPMTv8
             ActivarEntorno()
             frmMain.Cursor = Cursors.Default
         Catch ex As Exception
-            ' Any failure not caught above ends the conversion here. Only the log entry is
-            ' written, and the later steps, including the final reactivation, do not run.
+            ' Any failure not caught above ends the conversion here. The old connection is
+            ' closed, the log entry is written and the environment is reactivated; the later
+            ' conversion steps do not run.
+            cnnOLD.Close()
             AddLog(ex.Message & vbNewLine & "Error en ConvertirPMTv5: " & rutaPresupuesto)
+            frmMain.DesactivarBarraProgreso()
+            ActivarEntorno()
+            frmMain.Cursor = Cursors.Default
         End Try
     End Sub
 

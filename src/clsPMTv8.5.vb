@@ -8,12 +8,13 @@ Partial Public Class clsPMTv8
     ''' Convierte un presupuesto PMT de la versión 2003-2005 al formato 2006
     ''' </summary>
     Public Sub ConvertirPMTv3()
-        ' Any exception stops the conversion where it happened. It is only written to the log
-        ' together with the budget path, and the later steps do not run.
+        ' Any exception stops the conversion where it happened. It is written to the log
+        ' together with the budget path, the environment is reactivated, and the later steps do
+        ' not run.
+        Dim cnn_old As OleDbConnection = Nothing
         Try
             'Variables para leer el presupuesto antiguo
             Dim archivo As String
-            Dim cnn_old As OleDbConnection
             Dim da_old As OleDbDataAdapter
             Dim ds_old As DataSet
             Dim dv_old As DataView
@@ -598,6 +599,10 @@ Partial Public Class clsPMTv8
 
         Catch ex As Exception
             AddLog(ex.Message & vbNewLine & "Error en ConvertirPMTv3: " & rutaPresupuesto)
+            If cnn_old IsNot Nothing Then cnn_old.Close()
+            frmMain.DesactivarBarraProgreso()
+            ActivarEntorno()
+            frmMain.Cursor = Cursors.Default
         End Try
 
     End Sub

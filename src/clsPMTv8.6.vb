@@ -46,6 +46,15 @@ Partial Public Class clsPMTv8
                     Exit Sub
                 End If
             Else
+                ' id_padre 0 is the root level, where only chapters are accepted.
+                If id_padre = 0 Then
+                    MessageBox.Show("No puede introducir partidas en el nivel raíz." & vbCrLf & "Cree primero un capítulo (p.e. C01), baje de nivel e inserte la partida.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    frmMain.mnuEditUndo.PerformClick()
+                    NuevoCambio("frmGrid1")
+                    frmMain.mnuEditUndo.PerformClick()
+                    frmGrid1.FlexGrid.Enabled = True
+                    Exit Sub
+                End If
                 'no puede insertar una partida dentro de un supercapítulo
                 If Not (permitir_mezclar) And padre.contieneSubcapitulos Then
                     frmMain.mnuEditUndo.PerformClick()
@@ -76,7 +85,7 @@ Partial Public Class clsPMTv8
                     existe = MessageBox.Show("El código " & nuevo & " es un capítulo de la base de precios." & vbCrLf & "Si contínua insertará todas las partidas del capítulo en su obra" & vbCrLf & "(esta opción no es recomendable para presupuestos) ¿Desea continuar?", "NORNEDOR", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes
                     If existe Then
                         If Not (id_padre = 0) Then
-                            If Not padre.contieneSubcapitulos Then
+                            If Not (permitir_mezclar) AndAlso Not padre.contieneSubcapitulos Then
                                 frmMain.mnuEditUndo.PerformClick()
                                 NuevoCambio("frmGrid1")
                                 frmMain.mnuEditUndo.PerformClick()

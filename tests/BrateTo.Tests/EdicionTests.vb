@@ -139,6 +139,32 @@ Public Class EdicionTests
         End Try
     End Sub
 
+    ' J20: the code of an existing item typed on the append row of the root is refused, also where
+    ' chapters may mix items and subchapters, as items go in chapters; the root keeps its two
+    ' chapters and P03 its one line.
+    <Fact>
+    Public Sub Partida_existente_no_entra_en_la_raiz()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        Try
+            EnUI(Sub()
+                     AbrirObra(dir)
+                     permitir_mezclar = True
+                     Dim g = Formas.frmGrid1.FlexGrid
+                     Mensajes.Clear()
+                     Escribir(g.Rows.Count - 1, "codigo", "P03")
+                     Assert.Contains("nivel raíz", String.Join("|", Mensajes))
+                     Assert.Equal({"C01", "C02"}, Filas.Keys.ToArray)
+                     Dim cuenta = pmt.cnn.CreateCommand()
+                     cuenta.CommandText = "SELECT COUNT(*) FROM Descomposiciones WHERE hijo=" & pmt.Concepto("P03").GetDataLong("idx")
+                     Assert.Equal(1, CInt(cuenta.ExecuteScalar()))
+                 End Sub)
+        Finally
+            permitir_mezclar = False
+            Cerrar()
+        End Try
+    End Sub
+
     ''' <summary>Opens C01 of the open budget in frmGrid1 and makes frmGrid1 the active window.</summary>
     Private Sub EntrarEn(ByVal capitulo As String)
         Dim g = Formas.frmGrid1.FlexGrid

@@ -140,7 +140,7 @@ Partial Public Class clsPMTv8
                     Else
                         idx_hijo_destino = 0
                     End If
-                    idx_partida_origen = subconcepto.data_view(i)("idx")
+                    idx_partida_origen = idx_hijos(i)
                     partida_origen = pmt_origen.Partida(idx_partida_origen)
                     posicion = partida_origen.GetDataPosicion
                     idx_partida_destino = CrearNuevaPartida(idx_concepto_destino, idx_hijo_destino, posicion)
@@ -608,6 +608,7 @@ error_concepto:
         For i6 = 0 To data_view6.Count - 1
             idx_hijo = data_view6(i6)("idx")
             linea = LineaM(idx_hijo)
+            If Not linea.GetDataString("descripcion").Contains("<" & codigo & ">") Then Continue For
             idx_partida = linea.GetDataLong("partida")
             partida_linea = Partida(idx_partida)
             clase = linea.GetDataString("descripcion").Substring(1).TrimStart

@@ -27,6 +27,7 @@ Partial Public Class clsPMTv8
         For n = 0 To dv.Count - 1
             idx = CLng(dv(n)("idx"))
             linea = LineaC(idx)
+            If Not linea.GetDataString("descripcion").Contains("<" & codigo & ">") Then Continue For
             id_partida = linea.GetDataLong("partida")
             part = Partida(id_partida)
             ' The first character of the description is skipped before matching keywords, so the
@@ -166,6 +167,7 @@ Partial Public Class clsPMTv8
             Dim ds As New DataSet
             da.Fill(ds, "Padres")
             dv = New DataView(ds.Tables("Padres"))
+            If dv.Count = 0 Then id = 0
             encontrado = False
             n = 0
             ' Among several parents, the first one that is the root (0) or a chapter whose code is
@@ -213,6 +215,7 @@ Partial Public Class clsPMTv8
                 ds = New DataSet
                 da.Fill(ds, "Padres")
                 dv = New DataView(ds.Tables("Padres"))
+                If dv.Count = 0 Then id = 0
                 encontrado = False
                 n = 0
                 Do While Not encontrado And n < dv.Count
@@ -528,6 +531,7 @@ Partial Public Class clsPMTv8
             My.Forms.frmMain.Cursor = Cursors.Default
         Catch ex As Exception
             modTools.AddLog("clsPMTv8.EnviarNuevosConceptos_a_BaseFuente: " & ex.Message)
+            modVarTypes.grabar_deshacer = True
             My.Forms.frmMain.DesactivarBarraProgreso()
             My.Forms.frmMain.Cursor = Cursors.Default
             MessageBox.Show("Error enviando los conceptos a la base fuente. Consulte al servicio técnico.")
@@ -597,7 +601,10 @@ Partial Public Class clsPMTv8
             My.Application.DoEvents()
         Next
         ' With an empty code the children are attached but the concept's own data stay unset.
-        If codigo = "" Then Exit Sub
+        If codigo = "" Then
+            cnn_anterior.Close()
+            Exit Sub
+        End If
         concep = Concepto(id_concepto)
         sql = "SELECT * FROM Partidas WHERE [codigo]=?"
         cmd = New OleDbCommand(sql, cnn_anterior)
@@ -606,6 +613,7 @@ Partial Public Class clsPMTv8
         ds = New DataSet
         da.Fill(ds, "Partidas")
         dv = New DataView(ds.Tables("Partidas"))
+        cnn_anterior.Close()
         With concep
             .datos.codigo = codigo
             ' A row for this code must exist in the older Partidas table.
@@ -641,13 +649,20 @@ Partial Public Class clsPMTv8
         ' ADO.NET requires a command on a connection with a pending transaction to be enlisted in
         ' that transaction.
         cmd.Transaction = trans
-        cmd.ExecuteNonQuery()
-        ' A failed commit is rolled back and the exception is swallowed, so the caller sees no
-        ' error.
+        Try
+            cmd.ExecuteNonQuery()
+        Catch
+            trans.Rollback()
+            cmd.Dispose()
+            Throw
+        End Try
+        ' A failed commit is rolled back and the exception is passed on to the caller.
         Try
             trans.Commit()
         Catch ex As Exception
             trans.Rollback()
+            cmd.Dispose()
+            Throw
         End Try
         cmd.Dispose()
     End Sub

@@ -70,7 +70,7 @@ Partial Public Class clsPMTv8
                                     ' reference "ABC123$" with parameters "xy".
                                     c_referencia = cod_hijo.Substring(0, 6) & "$"
                                     parametros = cod_hijo.Substring(6).ToLower
-                                    If ExisteConcepto(referencia) = True Then
+                                    If ExisteConcepto(c_referencia) = True Then
                                         GenerarInstanciaPrecioParametricoDLL(c_referencia, parametros)
                                     Else
                                         ' If this file is not the db_pmt library, the child is
@@ -78,7 +78,7 @@ Partial Public Class clsPMTv8
                                         ' db_pmt has a non-empty "descripParamDLL", and then
                                         ' copied into this file.
                                         If rutaOriginal <> db_pmt.rutaOriginal Then
-                                            If db_pmt.ExisteConcepto(referencia) = True Then
+                                            If db_pmt.ExisteConcepto(c_referencia) = True Then
                                                 Dim yacreaInstanciaDLL As Boolean
                                                 yacreaInstanciaDLL = (db_pmt.GetOtrosDatos("descripParamDLL", "") <> "")
                                                 If yacreaInstanciaDLL = True Then
@@ -260,14 +260,19 @@ Partial Public Class clsPMTv8
                         End If
                     End If
 
-                    ' Unlike the first method, this point has no existence check. The child, "%"
-                    ' included, is read as a concept, and the short text of "%" becomes the text
-                    ' of the new %N concept.
-                    hijo_g = Concepto(cod_hijo)
-                    hijo = hijo_g.GetDataLong("idx")
+                    ' A child that still has no concept is skipped, except "%", which is described
+                    ' as indirect costs. The short text of "%" becomes the text of the new %N
+                    ' concept.
+                    If ExisteConcepto(cod_hijo) = True Then
+                        hijo_g = Concepto(cod_hijo)
+                        hijo = hijo_g.GetDataLong("idx")
+                        resumen = hijo_g.GetDataTextoCorto
+                    Else
+                        If cod_hijo <> "%" Then Continue For
+                        resumen = "Costes indirectos"
+                    End If
 
                     If cod_hijo = "%" Then
-                        resumen = hijo_g.GetDataTextoCorto
                         rend = BDC_DesRendimientoBEDEC(referencia, lista_opciones, i)
                         cod_hijo = "%N" & CStr(RoundDec(rend * 10000, 0)).PadLeft(4).Replace(" ", "0")
                         If ExisteConcepto(cod_hijo) = False Then

@@ -89,9 +89,9 @@ Partial Public Class frmConfigCols
         tbPP.Text = GetSetting("NORNEDOR", "Settings", "config_PP", "70")
         tbPR.Text = GetSetting("NORNEDOR", "Settings", "config_PR", "40")
         tbPCR.Text = GetSetting("NORNEDOR", "Settings", "config_PCR", "65")
-        tbPIR.Text = GetSetting("NORNEDOR", "Settings", "config_PIR", "100")
+        tbPIR.Text = GetSetting("NORNEDOR", "Settings", "config_PIR", "110")
         tbPCC.Text = GetSetting("NORNEDOR", "Settings", "config_PCC", "70")
-        tbPIC.Text = GetSetting("NORNEDOR", "Settings", "config_PIC", "110")
+        tbPIC.Text = GetSetting("NORNEDOR", "Settings", "config_PIC", "90")
         tbPCT.Text = GetSetting("NORNEDOR", "Settings", "config_PCT", "65")
         tbPIT.Text = GetSetting("NORNEDOR", "Settings", "config_PIT", "110")
 

@@ -257,6 +257,11 @@ Public Class frmConfigGral
             Else
                 SaveSetting("NORNEDOR", "CfgUser", "EnviarTodosAA", "NO")
             End If
+            If cbUtilizarMaterialesAuxiliares.Checked Then
+                SaveSetting("NORNEDOR", "CfgUser", "confUMA", "SI")
+            Else
+                SaveSetting("NORNEDOR", "CfgUser", "confUMA", "NO")
+            End If
 
             ' A checked box stores "NO". The toolbar Guardar button is only toggled while no
             ' budget grid is open; otherwise the change applies after the budget is closed.
@@ -295,9 +300,9 @@ Public Class frmConfigGral
             End If
 
             SaveSetting("NORNEDOR", "CfgUser", "confFontFamiliy", cbFontFamily.Text)
-            ' Family and size are saved before CSng below checks the size. A non-numeric size
-            ' throws after saving, skipping the row height and every open-grid update.
-            SaveSetting("NORNEDOR", "CfgUser", "confFontSize", tbFontSize.Text)
+            ' Family and size are saved before CSng below. A non-numeric size is not saved and
+            ' CSng then throws, skipping the row height and every open-grid update.
+            If IsNumeric(tbFontSize.Text) Then SaveSetting("NORNEDOR", "CfgUser", "confFontSize", tbFontSize.Text)
 
             ' One Font instance is assigned to every open grid.
             newFont = New Font(cbFontFamily.Text, CSng(tbFontSize.Text), FontStyle.Regular)
@@ -333,8 +338,8 @@ Public Class frmConfigGral
 
             Me.Close()
         Catch ex As Exception
-            Me.Close()
             AddLog("frmConfigGral.btAceptar_Click: " & ex.Message)
+            MessageBox.Show("No se pudo aplicar la configuración: " & ex.Message, "NORNEDOR")
         End Try
     End Sub
 

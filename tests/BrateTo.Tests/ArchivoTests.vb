@@ -403,13 +403,17 @@ Public Class ArchivoTests
 
     ' J14: File > General configuration: the ticked "save on a copy" box stores guardarLive=NO and, with no
     ' budget open, shows the Save button; "Editar columnas" gives the window back when closed, and the unticked
-    ' type column stays hidden in a budget that stores no choice of its own.
+    ' type column stays hidden in a budget that stores no choice of its own. The unticked auxiliary materials box
+    ' is stored; a font size that is no number is not, and the window stays open to correct it.
     <Fact>
     Public Sub Configuracion_general_guarda_modo_diferido()
         IniciarTrasLicencia("/z")
         Dim antes As String = GetSetting("NORNEDOR", "CfgUser", "guardarLive", "SI")
         Dim tipo As String = GetSetting("NORNEDOR", "Settings", "VerColumnaTipo", "SI")
+        Dim uma As String = GetSetting("NORNEDOR", "CfgUser", "confUMA", "SI")
+        Dim letra As String = GetSetting("NORNEDOR", "CfgUser", "confFontSize", "8")
         SaveSetting("NORNEDOR", "CfgUser", "guardarLive", "SI")
+        SaveSetting("NORNEDOR", "CfgUser", "confUMA", "SI")
         Try
             EnUI(Sub()
                      Formas.frmMain.mnuFileConfigGeneral.PerformClick()
@@ -420,6 +424,13 @@ Public Class ArchivoTests
                      Assert.False(Formas.frmConfigGral.cbGuardarLive.Checked)
                      Formas.frmConfigGral.cbGuardarLive.Checked = True
                      Formas.frmConfigGral.cbColumnaTipo.Checked = False
+                     Formas.frmConfigGral.cbUtilizarMaterialesAuxiliares.Checked = False
+                     Dim tamaño As String = Formas.frmConfigGral.tbFontSize.Text
+                     Formas.frmConfigGral.tbFontSize.Text = "grande"
+                     Formas.frmConfigGral.btAceptar.PerformClick()
+                     Assert.True(isOpen("frmConfigGral"))
+                     Assert.Equal(letra, GetSetting("NORNEDOR", "CfgUser", "confFontSize", "8"))
+                     Formas.frmConfigGral.tbFontSize.Text = tamaño
                      Formas.frmConfigGral.btAceptar.PerformClick()
                  End Sub)
             Esperar(300)
@@ -427,6 +438,7 @@ Public Class ArchivoTests
                      Assert.False(isOpen("frmConfigGral"))
                      Assert.True(Formas.frmMain.msMainMenu.Enabled)
                      Assert.Equal("NO", GetSetting("NORNEDOR", "CfgUser", "guardarLive", "SI"))
+                     Assert.Equal("NO", GetSetting("NORNEDOR", "CfgUser", "confUMA", "SI"))
                      Assert.True(Formas.frmMain.tsbGuardar.Visible)
                  End Sub)
             ObraImportada()
@@ -435,6 +447,8 @@ Public Class ArchivoTests
             CerrarTodo()
             SaveSetting("NORNEDOR", "Settings", "VerColumnaTipo", tipo)
             SaveSetting("NORNEDOR", "CfgUser", "guardarLive", antes)
+            SaveSetting("NORNEDOR", "CfgUser", "confUMA", uma)
+            SaveSetting("NORNEDOR", "CfgUser", "confFontSize", letra)
             EnUI(Sub() Formas.frmMain.tsbGuardar.Visible = (antes = "NO"))
         End Try
     End Sub

@@ -31,9 +31,9 @@ Public Class frmDate
         End If
 
 
-        ' If the calendar is never touched, confirming writes the current date with its time of
+        ' If the calendar is never touched, confirming writes the current date without a time of
         ' day.
-        Me.fecha_seleccionada = Now
+        Me.fecha_seleccionada = Today
         ' The extra pixels leave a black Panel1 border showing around the calendar.
         Me.Width = MonthCalendar1.Width + 3
         Me.Panel1.Width = Me.Width - 1

@@ -39,9 +39,10 @@ Public Class frmDeleteDesc
             cod = CStr(dvDataView(i)("codigo"))
             cbDesde.Items.Add(cod)
         Next
-        ' This throws when there are no chapters. The Load handler then catches it and closes the
-        ' form.
-        cbDesde.SelectedIndex = 0
+        ' The first chapter is preselected only when there is at least one chapter.
+        If cbDesde.Items.Count > 0 Then
+            cbDesde.SelectedIndex = 0
+        End If
 
         'Ocultamos el botón de selección / todos
         frmGrid1.FlexGrid.Rows(frmGrid1.FlexGrid.Rows.Count - 1).Selected = False

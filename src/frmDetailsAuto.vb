@@ -61,10 +61,11 @@ Public Class frmDetailsAuto
             ' developer file is read the same way as the server file.
             Dim request As System.Net.WebRequest = _
                 System.Net.WebRequest.Create(ruta)
-            Dim response As System.Net.WebResponse = request.GetResponse
-            datastream = response.GetResponseStream
             Dim datasetPreguntasSuperficie As New DataSet
-            datasetPreguntasSuperficie.ReadXml(datastream)
+            Using response As System.Net.WebResponse = request.GetResponse
+                datastream = response.GetResponseStream
+                datasetPreguntasSuperficie.ReadXml(datastream)
+            End Using
             ' ReadXml leaves every loaded row in the Added state, so this filter sees all rows
             ' from the file. If no row has this campo, view.Item(0) throws and the Catch below
             ' closes the form.
@@ -101,7 +102,11 @@ Public Class frmDetailsAuto
         End Try
 
         Dim datasetPreguntas As New DataSet
-        datasetPreguntas.ReadXml(datastream)
+        Try
+            datasetPreguntas.ReadXml(datastream)
+        Finally
+            datastream.Close()
+        End Try
         view = New DataView(datasetPreguntas.Tables("Preguntas"), "", "codigo", DataViewRowState.Added)
         ' Clearing the strips removes the sample items from the designer, so item index i is
         ' question i and lines up with tbRespuesta(i).
@@ -585,9 +590,8 @@ Public Class frmDetailsAuto
     ''' </summary>
     Private Sub btProbar_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btProbar.Click
         If cbCapitulos.Text <> "" Then
-            ' Text typed by hand without a space makes IndexOf return -1, and Substring then
-            ' throws.
-            codigo_capitulo_pruebas = Me.cbCapitulos.Text.Substring(0, cbCapitulos.Text.IndexOf(" "))
+            ' Text typed by hand without a space is taken whole as the chapter code.
+            codigo_capitulo_pruebas = Me.cbCapitulos.Text.Split(" "c)(0)
             btSiguiente.PerformClick()
         End If
 

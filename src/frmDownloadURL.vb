@@ -49,7 +49,7 @@ Public Class frmDownloadURL
             If texto.StartsWith("http") Or texto.StartsWith("www") Then
                 tbURL.Text = texto
 
-                nombreArchivo = texto.Substring(texto.LastIndexOf("/") + 1)
+                nombreArchivo = texto.Split("?"c, "#"c)(0).Substring(texto.Split("?"c, "#"c)(0).LastIndexOf("/") + 1)
                 cbNombre.Text = nombreArchivo
 
                 Dim i As Integer = 0
@@ -130,7 +130,7 @@ Public Class frmDownloadURL
 
             tbURL.Text = texto
 
-            Dim nombreArchivo As String = texto.Substring(texto.LastIndexOf("/") + 1)
+            Dim nombreArchivo As String = texto.Split("?"c, "#"c)(0).Substring(texto.Split("?"c, "#"c)(0).LastIndexOf("/") + 1)
             cbNombre.Text = nombreArchivo
 
             If nombreArchivo.Contains(".") Then
@@ -163,11 +163,7 @@ Public Class frmDownloadURL
             If url = Nothing Or ruta_destino = Nothing Then
                 Return False
             End If
-            ' A file already at the destination path is replaced.
-            If ExisteArchivo(ruta_destino) Then
-                EliminarArchivo(ruta_destino)
-            End If
-
+            ' A file already at the destination path is replaced once the download completes.
             ProgressBar1.Visible = True
 
             Dim req As System.Net.WebRequest = System.Net.WebRequest.Create(url)
@@ -185,7 +181,7 @@ Public Class frmDownloadURL
 
             Using resp
                 Using stream As System.IO.Stream = resp.GetResponseStream
-                    Using output As System.IO.Stream = System.IO.File.Create(ruta_destino)
+                    Using output As System.IO.Stream = System.IO.File.Create(ruta_destino & ".part")
                         Dim datosArray(8191) As Byte
                         Dim leidos As Integer
                         Dim recibidos As Long = 0
@@ -208,6 +204,10 @@ Public Class frmDownloadURL
                     End Using
                 End Using
             End Using
+            If ExisteArchivo(ruta_destino) Then
+                EliminarArchivo(ruta_destino)
+            End If
+            System.IO.File.Move(ruta_destino & ".part", ruta_destino)
             ' Fills the bar even when the length was unknown and the loop never updated it.
             ProgressBar1.Value = ProgressBar1.Maximum
 

@@ -283,6 +283,13 @@ Public Class EditFormsTests
                                      Return File.ReadAllLines(XdgOpen)
                                  End Function
                      Assert.Equal(esperado, abrir())
+                     ' A download under the same name that fails leaves the attached file as it was.
+                     Formas.frmAA.btAA_URL.PerformClick()
+                     Formas.frmDownloadURL.tbURL.Text = "http://127.0.0.1:9/plano.txt"
+                     Formas.frmDownloadURL.cbNombre.Text = "plano.txt"
+                     Formas.frmDownloadURL.btDescargar.PerformClick()
+                     Formas.frmDownloadURL.Close()
+                     Assert.Equal("plano", File.ReadAllText(esperado(0)))
                      ' Ver > Subir lists C01's (none), Ver > Bajar P01's again, at once.
                      Formas.frmMain.mnuViewSubir.PerformClick()
                      Assert.Equal(0, nodos.Count)

@@ -187,6 +187,10 @@ Public Class frmEnviarAA
 
         Catch ex As Exception
             AddLog("frmEnviarAA.btEnviar_Click: " & ex.Message)
+            'restaurar configuración copiar AA
+            If saveCopiarAA IsNot Nothing Then
+                SaveSetting("NORNEDOR", "CfgUser", "confCopiarAA", saveCopiarAA)
+            End If
             Me.Close()
 
             MessageBox.Show("Se produjo un error al ejecutar la operación. Consulte al servicio técnico.")

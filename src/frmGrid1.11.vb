@@ -94,6 +94,10 @@ Partial Public Class frmGrid1
 	    gConceptoActivo = pmt.Concepto(idlrc)
 	End If
 	
+        If gConceptoActivo Is Nothing And (nombreCampo = "ud" Or nombreCampo = "textocorto" Or nombreCampo = "resumen" Or nombreCampo = "info" Or nombreCampo = "norma") Then
+            FlexGrid.SetData(row_actual, nombreCampo, texto_anterior)
+            Exit Sub
+        End If
         If nombreCampo = "ud" Then
             ' In text fields a single quote becomes a dot, and "|", "\" and "~" are removed. For
             ' example, "m'2" becomes "m.2", which passes the 3-character limit.
@@ -151,10 +155,10 @@ Partial Public Class frmGrid1
                     If intReg > 0 Then
                         'miro si el código del concepto a insertar es el mismo que el de su capítulo
                         Dim cap As clsConcepto = pmt.Concepto(intReg)
-                        ' This comparison runs before case normalization, so it matches the
-                        ' parent's code only in the exact case typed.
+                        ' This comparison runs before case normalization, so it ignores
+                        ' letter case.
                         Dim capCodigo As String = cap.GetDataCodigo()
-                        If codigo = capCodigo Then
+                        If codigo.ToUpper = capCodigo.ToUpper Then
                             MessageBox.Show("Un concepto no puede contenerse a si mismo", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             FlexGrid.SetData(row_actual, nombreCampo, texto_anterior)
                             Exit Sub
@@ -350,6 +354,11 @@ Partial Public Class frmGrid1
                         End If
                     End If
 
+                    'comprobaciones para evitar errores por desbordamiento
+                    If (isOverFlow(nuevoPrecio)) Then
+                        GoTo hecho
+                    End If
+
                     Dim descomp As clsDescomposicion = gConceptoActivo.Descomposicion()
 
                     ' Setting a price directly always deletes the decomposition. Confirmation is
@@ -366,10 +375,6 @@ Partial Public Class frmGrid1
                         descomp.Eliminar()
                     End If
 
-                    'comprobaciones para evitar errores por desbordamiento
-                    If (isOverFlow(nuevoPrecio)) Then
-                        GoTo hecho
-                    End If
                     frmMain.Cursor = Cursors.WaitCursor
 
                     gConceptoActivo.SetPrecio(nuevoPrecio)
@@ -392,6 +397,10 @@ Partial Public Class frmGrid1
 
                     ' The quantity is rounded to decDS decimals before any line is created.
                     cantidad2 = RoundDec(TDec(valor), decDS)
+                    'comprobaciones para evitar errores por desbordamiento
+                    If (isOverFlow(cantidad2)) Then
+                        GoTo hecho
+                    End If
 
                     If nombreCampo = "cant_real" Then
                         Dim lr As clsLineasMedicion = gPartidaActiva.LineasMedicion()
@@ -469,10 +478,6 @@ Partial Public Class frmGrid1
 
                         ActualizarLineasCertificacion()
 
-                    End If
-                    'comprobaciones para evitar errores por desbordamiento
-                    If (isOverFlow(cantidad2)) Then
-                        GoTo hecho
                     End If
 
                     frmMain.Cursor = Cursors.WaitCursor

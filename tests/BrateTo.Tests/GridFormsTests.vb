@@ -92,8 +92,11 @@ Public Class GridFormsTests
                  Escribir(g, 2, "precio", "20")
                  Assert.Equal("MO01", g.GetDataDisplay(2, "codigo"))
                  Assert.Equal("40,00", g.GetDataDisplay(2, "imp_real"))
+                 ' A price too big to store, typed on the item in frmGrid1, is refused and leaves its lines.
+                 Escribir(Formas.frmGrid1.FlexGrid, 2, "precio", "999999999999999")
                  Reabrir()
                  Assert.Equal(40D, pmt.Concepto(ids("P01")).GetDataPrecio)
+                 Assert.Equal(1, pmt.Concepto(ids("P01")).Descomposicion.numeroHijos)
                  Assert.Equal("Oficial", pmt.Concepto("MO01").GetDataTextoCorto)
                  pmt.Cerrar()
              End Sub)

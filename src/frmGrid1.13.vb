@@ -334,9 +334,9 @@ Partial Public Class frmGrid1
                 DeseleccionarFilas()
                 DeseleccionarColumnas()
                 Dim col_visible_final As Integer = 0
-                ' Only columns up to RightCol, the last one on screen, are considered when finding
-                ' the final visible column.
-                For i = 0 To FlexGrid.RightCol
+                ' All columns, including those off screen, are considered when finding the final
+                ' visible column.
+                For i = 0 To FlexGrid.Cols.Count - 1
                     If FlexGrid.Cols.Item(i).Visible Then col_visible_final = i
                 Next
                 If FlexGrid.Col = col_visible_final Then
@@ -366,6 +366,7 @@ Partial Public Class frmGrid1
                 DeseleccionarColumnas()
                 If FlexGrid.Row = 2 Then
                     ' Up from the first data row wraps to the trailing row.
+                    e.Handled = True
                     FlexGrid.Row = FlexGrid.Rows.Count - 1
                 Else
                     ' Scrolls up one row when the cursor is just below TopRow and is not on the

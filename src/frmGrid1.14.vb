@@ -49,7 +49,7 @@ Partial Public Class frmGrid1
                         FlexGrid.FinishEditing()
                     End If
 
-                ElseIf e.KeyCode = Keys.Enter Then
+                ElseIf e.KeyCode = Keys.Enter And lbPredict.SelectedIndex > -1 Then
                     e.Handled = True
                     Dim valor As String = lbPredict.SelectedItem.ToString
                     Dim cod As String = valor.Substring(0, valor.IndexOf(" "))

@@ -131,14 +131,15 @@ Partial Public Class frmGrid1
                     mnuOpcionesRejillaEliminar.Enabled = True
                     mnuOpcionesRejillaSuma.Enabled = True
                     mnuOpcionesRejillaBuscarAps.Visible = False
+                    mnuOpcionesRejilla.Enabled = True
 
                     rectC = FlexGrid.GetCellRect(FlexGrid.Row, FlexGrid.Col)
 
                     anchoCelda = rectC.Height
                     ' The row under the cursor is worked out from the height of the current cell,
                     ' so every row is assumed to share that height. For example, 45 px below the
-                    ' top of row 2 with 20 px rows gives CInt(2.25) = 2, so TopRow + 2.
-                    iFila = CInt((e.Y - FlexGrid.Rows(2).Top) / anchoCelda) + FlexGrid.TopRow
+                    ' top of row 2 with 20 px rows gives Floor(2.25) = 2, so TopRow + 2.
+                    iFila = CInt(Floor((e.Y - FlexGrid.Rows(2).Top) / anchoCelda)) + FlexGrid.TopRow
 
                     ' This walks right from "codigo" to the first column whose right edge reaches
                     ' the cursor. Outside the codigo–uso span, h keeps its initial value of 0.
@@ -203,7 +204,7 @@ Partial Public Class frmGrid1
 
                     rectC = FlexGrid.GetCellRect(FlexGrid.Row, FlexGrid.Col)
                     anchoCelda = rectC.Height
-                    iFila = CInt((e.Y - FlexGrid.Rows(2).Top) / anchoCelda) + FlexGrid.TopRow
+                    iFila = CInt(Floor((e.Y - FlexGrid.Rows(2).Top) / anchoCelda)) + FlexGrid.TopRow
 
                     ' iFila only guards this step. The row itself is taken from MouseRow.
                     If iFila < FlexGrid.Rows.Count Then

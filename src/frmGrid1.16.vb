@@ -283,16 +283,22 @@ Partial Public Class frmGrid1
 
         ' Columns right of the code stay locked until the line has a code.
         If Me.col_actual > FlexGrid.Cols("codigo").Index And strCodigo = "" Then
+            e.Cancel = True
+            Me.editando_celda = False
             Me.FlexGrid.FinishEditing()
             MessageBox.Show("Debe indicar primero un código.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             If Me.col_actual = FlexGrid.Cols("desv_tipo").Index Then
+                e.Cancel = True
+                Me.editando_celda = False
                 Me.FlexGrid.FinishEditing()
                 MessageBox.Show("La desviación tipo no puede modificarse directamente, haga el cambio en la medición real.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Else
                 ' In a price base the three quantity columns cannot be edited.
                 If pmt.esBasePrecios Then
                     If Me.col_actual = FlexGrid.Cols("cant_tipo").Index Or Me.col_actual = FlexGrid.Cols("cant_real").Index Or Me.col_actual = FlexGrid.Cols("cant_cert").Index Then
+                        e.Cancel = True
+                        Me.editando_celda = False
                         Me.FlexGrid.FinishEditing()
                         MessageBox.Show("Al editar una base de precios no puede modificar las mediciones.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     End If

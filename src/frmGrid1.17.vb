@@ -227,8 +227,9 @@ Partial Public Class frmGrid1
 
         frmMain.mnuHelpRecover.Enabled = False
 
-        ' The DALRODEX items are disabled here only when version_super_usuario is set.
-        If version_super_usuario Then
+        ' The DALRODEX items are disabled here only when version_super_usuario or
+        ' version_desarrolladores is set.
+        If version_super_usuario Or version_desarrolladores Then
             frmMain.mnuDALRODEX_ComprobarIntegridadPresupuesto.Enabled = False
             frmMain.mnuDALRODEX_VerPartidas.Enabled = False
             frmMain.mnuDALRODEX_ProbarPresupuesto.Enabled = False

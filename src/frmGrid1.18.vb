@@ -244,7 +244,7 @@ Partial Public Class frmGrid1
         Else
             frmGridC.FlexGrid.Visible = False
             frmGridC.flpSubirNivel.Visible = False
-            frmGridC.Text = "Lineas de medición"
+            frmGridC.Text = "Lineas de certificación"
         End If
     End Sub
 

@@ -23,6 +23,9 @@ Partial Public Class frmGrid1
             Dim modifOriginal As Integer
             Dim Lc As clsLineasCertificacion, Blin As clsLineaC
 
+            ' The last row is deselected so it can never be processed. The loop below also stops
+            ' one row before it.
+            Me.FlexGrid.Rows(Me.FlexGrid.Rows.Count - 1).Selected = False
             If Me.FlexGrid.Rows.Selected.Count > 1 Then
                 porcentaje = InputBox("Introduzca el porcentaje a aplicar a las partidas seleccionadas:")
             Else
@@ -43,9 +46,6 @@ Partial Public Class frmGrid1
             ' The undo point is recorded before the confirmation below, so it is created even if
             ' the user then cancels.
             Call modUndo.NuevoCambio("frmGrid1")
-            ' The last row is deselected so it can never be processed. The loop below also stops
-            ' one row before it.
-            Me.FlexGrid.Rows(Me.FlexGrid.Rows.Count - 1).Selected = False
             ' The warning is shown only once per session, because sesion_certificada stays True
             ' after the first confirmation.
             If num_cert > 0 And Not sesion_certificada Then
@@ -368,6 +368,8 @@ Partial Public Class frmGrid1
                 Me.FlexGrid.SetCellStyle(rc_concepto, columna, "CustomStyle5")
                 columna = Me.FlexGrid.Cols("textocorto").Index
                 Me.FlexGrid.SetCellStyle(rc_concepto, columna, "CustomStyle5")
+                columna = Me.FlexGrid.Cols("resumen").Index
+                Me.FlexGrid.SetCellStyle(rc_concepto, columna, "CustomStyle5")
             End If
         Catch ex As Exception
             Call AddLog("frmGrid1.mnuOpcionesRejillaContienePartidas_Click: " & ex.Message)
@@ -444,6 +446,8 @@ Partial Public Class frmGrid1
                 columna = Me.FlexGrid.Cols("codigo").Index
                 Me.FlexGrid.SetCellStyle(rc_concepto, columna, "Normal")
                 columna = Me.FlexGrid.Cols("textocorto").Index
+                Me.FlexGrid.SetCellStyle(rc_concepto, columna, "Normal")
+                columna = Me.FlexGrid.Cols("resumen").Index
                 Me.FlexGrid.SetCellStyle(rc_concepto, columna, "Normal")
             End If
         Catch ex As Exception

@@ -59,10 +59,10 @@ Partial Public Class frmGrid1
                 ' call cuts them as items.
                 If FlexGrid.Col = FlexGrid.Cols("codigo").Index Then
                     Dim seleccion As C1.Win.C1FlexGrid.CellRange = FlexGrid.Selection
-                    For i As Integer = seleccion.r1 To seleccion.r2
+                    For i As Integer = seleccion.r1 To Math.Min(seleccion.r2, FlexGrid.Rows.Count - 2)
                         FlexGrid.Rows(i).Selected = True
                     Next
-                    Cortar()
+                    If FlexGrid.Rows.Selected.Count > 0 Then Cortar()
                 Else
                     ' Copies while the selection is intact, then clears each visible cell through
                     ' ActualizarCampo.

@@ -220,6 +220,10 @@ Public Class EdicionTests
                      AbrirObra(dir)
                      EntrarEn("C01")
                      Dim g = Formas.frmGrid1.FlexGrid
+                     ' Cut on the empty entry row's code, with no row selected, cuts nothing.
+                     g.Select(g.Rows.Count - 1, g.Cols("codigo").Index, True)
+                     Formas.frmMain.mnuEditCut.PerformClick()
+                     Assert.Equal({"P01", "P02"}, Filas.Keys.ToArray)
                      g.Rows(Filas("P01")).Selected = True
                      Formas.frmMain.mnuEditCopy.PerformClick()
                      Formas.frmGrid1.SubirNivel()

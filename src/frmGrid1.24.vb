@@ -40,7 +40,7 @@ Partial Public Class frmGrid1
         ' The base styles get their fonts before any derived style is added. Every Atenuado style
         ' below is created from one of these bases and starts from the configured family and size.
         ' Whether it is bold comes from its base style, not from the derived one.
-        FlexGrid.Styles.Item("Normal").Font = New Font(dFontFamily, dFontSize)
+        FlexGrid.Styles.Item("Normal").Font = dFont
         FlexGrid.Styles.Item("CustomStyle1").Font = New Font(dFontFamily, dFontSize, FontStyle.Bold)
         FlexGrid.Styles.Item("CustomStyle2").Font = New Font(dFontFamily, dFontSize, FontStyle.Bold)
         FlexGrid.Styles.Item("CustomStyle3").Font = New Font(dFontFamily, dFontSize)
@@ -423,10 +423,10 @@ Partial Public Class frmGrid1
                 codigo = dv(i)("codigo").ToString.PadRight(10)
                 textocorto = dv(i)("textocorto").ToString.PadRight(46)
 
-                ' Rows where TInt gives 0 for the price are listed without a price. This path
+                ' Rows with no price or a price of exactly 0 are listed without a price. This path
                 ' never shows units, so its lines are laid out differently from the
                 ' chapter-children lines above.
-                If TInt(dv(i)("precio").ToString) = 0 Then
+                If IsDBNull(dv(i)("precio")) OrElse CDbl(dv(i)("precio")) = 0 Then
                     Me.lbPredict.Items.Add(codigo + "  " + textocorto)
                 Else
                     precio = Format2D(dv(i)("precio").ToString).PadLeft(15)

@@ -8,6 +8,7 @@ Partial Public Class frmGrid1
             Dim id_partida_subir, id_partida_bajar, id_concepto As Long
             ' Holds columns 2 to 29 of one row, so the grid must have no more than 30 columns.
             Dim ctmp(29) As Object
+            Dim stmp(29) As C1.Win.C1FlexGrid.CellStyle
             Dim pm As clsPartida
 
             If FlexGrid.Rows.Selected.Count = 0 Then
@@ -85,6 +86,7 @@ Partial Public Class frmGrid1
                             ' SetData writes.
                             For j = 2 To FlexGrid.Cols.Count - 1
                                 ctmp(j) = FlexGrid.GetData(i - 1, j)
+                                stmp(j) = FlexGrid.GetCellStyle(i - 1, j)
                             Next
                             FlexGrid.Rows(i - 1).Clear(C1.Win.C1FlexGrid.ClearFlags.All)
                             FlexGrid.SetData(i - 1, "idx", id_partida_bajar)
@@ -93,12 +95,14 @@ Partial Public Class frmGrid1
                             FlexGrid.SetData(i - 1, "posicion", pos_partida_abajo)
                             For j = 2 To FlexGrid.Cols.Count - 1
                                 FlexGrid.SetData(i - 1, j, FlexGrid.GetData(i, j))
+                                FlexGrid.SetCellStyle(i - 1, j, FlexGrid.GetCellStyle(i, j))
                             Next
                             FlexGrid.Rows(i).Clear(C1.Win.C1FlexGrid.ClearFlags.All)
                             FlexGrid.SetData(i, "idx", id_partida_subir)
                             FlexGrid.SetData(i, "posicion", pos_partida_arriba)
                             For j = 2 To FlexGrid.Cols.Count - 1
                                 FlexGrid.SetData(i, j, ctmp(j))
+                                FlexGrid.SetCellStyle(i, j, stmp(j))
                             Next
                         Else
                             ' The lower row is blank (idx 0), so only the upper line's position
@@ -112,6 +116,7 @@ Partial Public Class frmGrid1
                             FlexGrid.SetData(i, "posicion", pos_partida_abajo + 1)
                             For j = 2 To FlexGrid.Cols.Count - 1
                                 FlexGrid.SetData(i, j, FlexGrid.GetData(i - 1, j))
+                                FlexGrid.SetCellStyle(i, j, FlexGrid.GetCellStyle(i - 1, j))
                             Next
                             FlexGrid.Rows(i - 1).Clear(C1.Win.C1FlexGrid.ClearFlags.All)
                             FlexGrid.SetData(i - 1, "idx", 0)
@@ -130,6 +135,7 @@ Partial Public Class frmGrid1
                             FlexGrid.SetData(i - 1, "posicion", pos_partida_arriba - 1)
                             For j = 2 To FlexGrid.Cols.Count - 1
                                 FlexGrid.SetData(i - 1, j, FlexGrid.GetData(i, j))
+                                FlexGrid.SetCellStyle(i - 1, j, FlexGrid.GetCellStyle(i, j))
                             Next
 
                             FlexGrid.Rows(i).Clear(C1.Win.C1FlexGrid.ClearFlags.All)
@@ -248,7 +254,7 @@ Partial Public Class frmGrid1
             For fila = FlexGrid.Selection.r1 To FlexGrid.Selection.r2
                 id_linea_actual = FlexGrid.GetData(fila, "idx")
                 ' The column comes from col_actual, not from the selection. Columns cc1 to cc4 map
-                ' to cg1 to cg4; any other column leaves cg empty and col at 0.
+                ' to cg1 to cg4; with any other column the row is skipped.
                 c = FlexGrid.Cols(col_actual).Name
 
                 ' Rows with idx 0 are blank and are skipped.
@@ -268,6 +274,8 @@ Partial Public Class frmGrid1
                         Case "cc4"
                             cg = "cg4"
                             col = FlexGrid.Cols.Item("cc4").Index
+                        Case Else
+                            Continue For
                     End Select
                     p.SetDataInteger(cg, 0)
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle13")
@@ -311,6 +319,8 @@ Partial Public Class frmGrid1
                         Case "cc4"
                             cg = "cg4"
                             col = FlexGrid.Cols.Item("cc4").Index
+                        Case Else
+                            Continue For
                     End Select
                     p.SetDataInteger(cg, 1)
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle14")
@@ -355,6 +365,8 @@ Partial Public Class frmGrid1
                         Case "cc4"
                             cg = "cg4"
                             col = FlexGrid.Cols.Item("cc4").Index
+                        Case Else
+                            Continue For
                     End Select
                     p.SetDataInteger(cg, 2)
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle15")
@@ -398,6 +410,8 @@ Partial Public Class frmGrid1
                         Case "cc4"
                             cg = "cg4"
                             col = FlexGrid.Cols.Item("cc4").Index
+                        Case Else
+                            Continue For
                     End Select
                     p.SetDataInteger(cg, 3)
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle16")
@@ -441,6 +455,8 @@ Partial Public Class frmGrid1
                         Case "cc4"
                             cg = "cg4"
                             col = FlexGrid.Cols.Item("cc4").Index
+                        Case Else
+                            Continue For
                     End Select
                     p.SetDataInteger(cg, 4)
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle17")

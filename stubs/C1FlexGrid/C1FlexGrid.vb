@@ -515,6 +515,13 @@ Namespace Global.C1.Win.C1FlexGrid
             SetCellStyle(row, col, s)
         End Sub
 
+        ''' <summary>The cell's own style, Nothing when it has none.</summary>
+        Public Function GetCellStyle(ByVal row As Integer, ByVal col As Integer) As CellStyle
+            Dim s As CellStyle = Nothing
+            _rows(row).estilos.TryGetValue(_cols(col), s)
+            Return s
+        End Function
+
         ''' <summary>The look the cell is painted with, every value resolved, as a new style.</summary>
         Public Function GetCellStyleDisplay(ByVal row As Integer, ByVal col As Integer) As CellStyle
             Dim s As New CellStyle(Me, "", Nothing)

@@ -47,6 +47,8 @@ Partial Public Class frmGrid1
                         Case "cc4"
                             col_pmt = "cg4"
                             col_idx = FlexGrid.Cols("cc4").Index
+                        Case Else
+                            Continue For
                     End Select
                     ' The code is stored on the line before the cell is restyled, so the line
                     ' keeps the colour apart from this grid's styling.
@@ -102,6 +104,8 @@ Partial Public Class frmGrid1
                         Case "cc4"
                             col_pmt = "cg4"
                             col_idx = FlexGrid.Cols("cc4").Index
+                        Case Else
+                            Continue For
                     End Select
                     p.SetDataInteger(col_pmt, 6)
 
@@ -148,6 +152,8 @@ Partial Public Class frmGrid1
                         Case "cc4"
                             col_pmt = "cg4"
                             col_idx = FlexGrid.Cols("cc4").Index
+                        Case Else
+                            Continue For
                     End Select
                     p.SetDataInteger(col_pmt, 7)
 
@@ -194,6 +200,8 @@ Partial Public Class frmGrid1
                         Case "cc4"
                             col_pmt = "cg4"
                             col_idx = FlexGrid.Cols("cc4").Index
+                        Case Else
+                            Continue For
                     End Select
                     p.SetDataInteger(col_pmt, 8)
 
@@ -240,6 +248,8 @@ Partial Public Class frmGrid1
                         Case "cc4"
                             col_pmt = "cg4"
                             col_idx = FlexGrid.Cols("cc4").Index
+                        Case Else
+                            Continue For
                     End Select
                     p.SetDataInteger(col_pmt, 9)
 
@@ -286,6 +296,8 @@ Partial Public Class frmGrid1
                         Case "cc4"
                             col_pmt = "cg4"
                             col_idx = FlexGrid.Cols("cc4").Index
+                        Case Else
+                            Continue For
                     End Select
                     p.SetDataInteger(col_pmt, 10)
 

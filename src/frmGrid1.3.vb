@@ -11,11 +11,11 @@ Partial Public Class frmGrid1
     End Sub
 
     ''' <summary>
-    ''' Each time the form itself takes focus it drops to the bottom of the z-order, so focusing it
-    ''' puts it behind the other windows instead of in front. Showing or activating it later puts it
-    ''' on top again only until it next gets focus.
+    ''' Each time the form itself takes focus it is brought to the top of the z-order, so focusing it
+    ''' puts it in front of the other windows. It stays on top until another window is
+    ''' brought in front of it.
     ''' </summary>
     Private Sub frmGrid1_GotFocus(sender As Object, e As EventArgs) Handles Me.GotFocus
-        Me.SendToBack()
+        Me.BringToFront()
     End Sub
 End Class

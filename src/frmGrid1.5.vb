@@ -110,10 +110,10 @@ Partial Public Class frmGrid1
             FlexGrid.Cols("desv_tipo").Style.ForeColor = Color.White
             FlexGrid.Cols("desv_tipo").Style.Border.Color = Color.DimGray
             ' "Tipo" and "Presupuesto" both show desv_tipo; any other value shows porcentaje.
-            If GetSetting("NORNEDOR", "CfgUser", "confColumna%Resumen", "Presupuesto") = "Tipo" Then
+            If conc = "Tipo" Then
                 FlexGrid.Cols("porcentaje").Visible = False
                 FlexGrid.Cols("desv_tipo").Visible = True
-            ElseIf GetSetting("NORNEDOR", "CfgUser", "confColumna%Resumen", "Presupuesto") = "Presupuesto" Then
+            ElseIf conc = "Presupuesto" Then
                 FlexGrid.Cols("porcentaje").Visible = False
                 FlexGrid.Cols("desv_tipo").Visible = True
             Else

@@ -93,12 +93,12 @@ Partial Public Class frmGrid1
             FlexGrid.Cols("desv_tipo").Style.Border.Color = System.Drawing.Color.DimGray
 
 
-            ' A missing setting reads as "Presupuesto". Both "Tipo" and "Presupuesto" show
+            ' A missing setting reads as "Certificado". Both "Tipo" and "Presupuesto" show
             ' desv_tipo; any other value shows porcentaje.
-            If GetSetting("NORNEDOR", "CfgUser", "confColumna%Partidas", "Presupuesto") = "Tipo" Then
+            If GetSetting("NORNEDOR", "CfgUser", "confColumna%Partidas", "Certificado") = "Tipo" Then
                 FlexGrid.Cols("porcentaje").Visible = False
                 FlexGrid.Cols("desv_tipo").Visible = True
-            ElseIf GetSetting("NORNEDOR", "CfgUser", "confColumna%Partidas", "Presupuesto") = "Presupuesto" Then
+            ElseIf GetSetting("NORNEDOR", "CfgUser", "confColumna%Partidas", "Certificado") = "Presupuesto" Then
                 FlexGrid.Cols("porcentaje").Visible = False
                 FlexGrid.Cols("desv_tipo").Visible = True
             Else

@@ -68,7 +68,7 @@ Partial Public Class frmGrid1
 
             Else
                 'Para el grid de arriba
-                ancho_codigo = modTools.TInt(pmt.GetOtrosDatos("cfg1c_ancho_codigo", GetSetting("NORNEDOR", "Settings", "config_PC2", "76")))
+                ancho_codigo = modTools.TInt(pmt.GetOtrosDatos("cfg1c_ancho_codigo", GetSetting("NORNEDOR", "Settings", "config_PC", "76")))
                 ancho_textocorto = modTools.TInt(pmt.GetOtrosDatos("cfg1c_ancho_textocorto", 300))
                 ancho_imp_tipo = modTools.TInt(pmt.GetOtrosDatos("cfg1c_ancho_imp_tipo", 125))
                 ancho_imp_real = modTools.TInt(pmt.GetOtrosDatos("cfg1c_ancho_imp_real", 125))

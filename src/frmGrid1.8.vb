@@ -1,6 +1,9 @@
 Partial Public Class frmGrid1
     Inherits System.Windows.Forms.Form
 
+    ' Font last created by InicializarFormatoRejilla for the grid.
+    Private fuenteRejilla As Font
+
     ''' <summary>
     ''' Builds a two-row header: most columns merge rows 0 and 1 into one caption, while the control
     ''' columns get their own titles in row 1 under a shared caption in row 0. Formats depend on the
@@ -264,5 +267,7 @@ Partial Public Class frmGrid1
         ' The grid and its focus style share the same Font object.
         Me.FlexGrid.Font = fnt
         Me.FlexGrid.Styles.Focus.Font = fnt
+        If fuenteRejilla IsNot Nothing Then fuenteRejilla.Dispose()
+        fuenteRejilla = fnt
     End Sub
 End Class

@@ -106,7 +106,7 @@ Partial Public Class frmGrid1
                     ' shown as "+20%".
                     cr.Data = "+" & RoundDec((1 - (total_tipo / total_real)) * 100, 0) & "%"
                 Else
-                    cr.Data = "-" & RoundDec((1 - (total_tipo / total_real)) * 100, 0) & "%"
+                    cr.Data = "-" & RoundDec(((total_tipo / total_real) - 1) * 100, 0) & "%"
                 End If
 
             ElseIf vista = "Presupuesto" Then
@@ -370,6 +370,7 @@ Partial Public Class frmGrid1
             End If
 
             If ruta_grid1 = "" And ruta_pos1 = "" Then
+                frmMain.Cursor = Cursors.Default
                 MessageBox.Show("Error al subir")
                 Exit Sub
             End If

@@ -66,7 +66,7 @@ Partial Public Class frmGrid2
                             FlexGrid.Editor.Text = codigo
                             Me.FlexGrid.FinishEditing()
                         End If
-                    ElseIf e.KeyCode = Keys.Enter Then
+                    ElseIf e.KeyCode = Keys.Enter And .SelectedIndex > -1 Then
                         e.Handled = True
                         Dim textoitem As String = .SelectedItem.ToString()
                         Dim codigo As String = textoitem.Substring(0, textoitem.IndexOf(" "))
@@ -212,7 +212,7 @@ Partial Public Class frmGrid2
                 Dim h As Integer = r.Height
                 ' This assumes all rows are as tall as the current cell. It only checks that the
                 ' click falls inside the row count; the row actually chosen is MouseRow.
-                Dim fila_cursor As Integer = CInt((e.Y - Me.FlexGrid.Rows(2).Top) / h) + FlexGrid.TopRow
+                Dim fila_cursor As Integer = (e.Y - Me.FlexGrid.Rows(2).Top) \ h + FlexGrid.TopRow
                 If fila_cursor < Me.FlexGrid.Rows.Count Then
                     Me.FlexGrid.Row = FlexGrid.MouseRow
                 End If
@@ -422,6 +422,8 @@ Partial Public Class frmGrid2
         ' While the row has no code, editing is refused in any column to the right of "codigo", so
         ' a line cannot get values before it has a code.
         If col_actual > FlexGrid.Cols("codigo").Index And codigo = "" Then 'si está editando el código y no tiene texto
+            e.Cancel = True
+            editando_celda = False
             FlexGrid.FinishEditing()
             MessageBox.Show("Debe indicar primero un código", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If

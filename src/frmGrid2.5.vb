@@ -252,8 +252,9 @@ Partial Public Class frmGrid2
                 For i = FlexGrid.Selection.r1 To FlexGrid.Selection.r2
                     FlexGrid.Rows(i).Selected = True
                 Next
+                FlexGrid.Rows(FlexGrid.Rows.Count - 1).Selected = False
                 ' The rows are now selected, so this call takes the row path below.
-                Cortar()
+                If FlexGrid.Rows.Selected.Count > 0 Then Cortar()
             Else
                 'copiar la celda y borrar su contenido:
                 Copiar()

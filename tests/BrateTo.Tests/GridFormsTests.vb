@@ -90,6 +90,9 @@ Public Class GridFormsTests
                  Escribir(g, 2, "textocorto", "Oficial")
                  Escribir(g, 2, "cant_real", "2")
                  Escribir(g, 2, "precio", "20")
+                 ' Cut on the empty entry row's code, with no line selected, cuts nothing.
+                 g.Select(g.Rows.Count - 1, g.Cols("codigo").Index, True)
+                 Formas.frmGrid2.Cortar()
                  Assert.Equal("MO01", g.GetDataDisplay(2, "codigo"))
                  Assert.Equal("40,00", g.GetDataDisplay(2, "imp_real"))
                  ' A price too big to store, typed on the item in frmGrid1, is refused and leaves its lines.

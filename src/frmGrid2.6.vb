@@ -376,10 +376,9 @@ Partial Public Class frmGrid2
     Private Sub lbPredict_MouseMove(sender As Object, e As MouseEventArgs) Handles lbPredict.MouseMove
         Try
             lbPredict.BackColor = Color.Beige
-            ' Items are taken as 16 pixels high, and CInt rounds to the nearest value. Example: at
-            ' e.Y = 10, 10 / 16 = 0.625 rounds to 1, so the next item is highlighted from halfway
-            ' down each item.
-            lbPredict.SelectedIndex = CInt(e.Y / 16) + lbPredict.TopIndex
+            ' Items are taken as 16 pixels high, and integer division truncates. Example: at
+            ' e.Y = 10, 10 \ 16 = 0, so the item under the pointer is highlighted.
+            lbPredict.SelectedIndex = e.Y \ 16 + lbPredict.TopIndex
         Catch ex As Exception
             ' A pointer below the last item gives an index out of range. The selection is then
             ' cleared instead.

@@ -64,7 +64,7 @@ Partial Public Class frmGrid2
                         SendKeys.Send("{End}")
                         Call ActualizarDesplegable()
                     Else
-                        Call NuevoCambio("frmGrid1")
+                        Call NuevoCambio("frmGrid2")
                         Call ActualizarCampo(codigo)
                     End If
 
@@ -76,7 +76,7 @@ Partial Public Class frmGrid2
                         SendKeys.Send("{End}")
                         Call ActualizarDesplegable()
                     Else
-                        Call NuevoCambio("frmGrid1")
+                        Call NuevoCambio("frmGrid2")
                         Call ActualizarCampo(codigo)
                     End If
 

@@ -245,7 +245,7 @@ Partial Public Class frmGrid2
                     Exit Sub
                 End If
                 'comprobacion si el codigo introducido es igual al padre
-                If strCodigo = pmt.Concepto(lngActual).GetDataCodigo Then
+                If strCodigo.ToUpper = pmt.Concepto(lngActual).GetDataCodigo.ToUpper Then
                     MessageBox.Show("Un concepto no puede contenerse a si mismo.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     FlexGrid.SetData(row_actual, strCampo, texto_anterior)
                     Exit Sub
@@ -321,7 +321,7 @@ Partial Public Class frmGrid2
                         Exit Sub
                     End If
                     'comprobacion si el codigo introducido es igual al padre
-                    If strCodigo = pmt.Concepto(lngActual).GetDataCodigo Then
+                    If strCodigo.ToUpper = pmt.Concepto(lngActual).GetDataCodigo.ToUpper Then
                         MessageBox.Show("Un concepto no puede contenerse a si mismo.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         FlexGrid.SetData(row_actual, strCampo, texto_anterior)
                         Exit Sub
@@ -395,7 +395,6 @@ Partial Public Class frmGrid2
                             Exit Sub
                         End If
                         valorDec = RoundDec(TDec(valor), decDEC)
-                        concepto.Descomposicion.Eliminar()
                     Else
                         valorDec = RoundDec(TDec(valor), decDES)
                     End If
@@ -403,6 +402,7 @@ Partial Public Class frmGrid2
                     ' value again.
                     If Not isOverFlow(valorDec) Then
                         frmMain.Cursor = Cursors.WaitCursor
+                        If concepto.Descomposicion.numeroHijos > 0 Then concepto.Descomposicion.Eliminar()
                         concepto.SetPrecio(valorDec)
                         pmt.ActualizarIncidenciasConceptoPC(lngHijo, valorDec)
                         frmMain.Cursor = Cursors.Default

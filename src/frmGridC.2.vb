@@ -83,6 +83,7 @@ Partial Public Class frmGridC
             Dim l As clsLineaC = pmt.LineaC(id_linea_actual)
 
             Dim nombre_col As String = FlexGrid.Cols(col_actual).Name
+            Dim guardado As Boolean = False
             Select Case nombre_col
                 Case "descripcion"
                     ' This cleanup applies to every description, not only formulas, so plain text
@@ -100,6 +101,7 @@ Partial Public Class frmGridC
                         Dim aux As String = s.Substring(1).TrimStart
 
                         Dim referencia_fija As Boolean = False
+                        Dim ud_fija As Decimal = 0
                         ' Keywords match in any case but are stored in upper case, which the
                         ' case-sensitive StartsWith checks on the dimension columns depend on. The
                         ' Substring lengths (5, 5, 6, 9, 2) must match the keyword lengths. For
@@ -108,22 +110,22 @@ Partial Public Class frmGridC
                             aux = aux.Substring(5).TrimStart
                             s = "= IGUAL " & aux
                             referencia_fija = True
-                            l.SetDataDecimal("ud", 1)
+                            ud_fija = 1
                         ElseIf aux.ToUpper.StartsWith("DOBLE") Then
                             aux = aux.Substring(5).TrimStart
                             s = "= DOBLE " & aux
                             referencia_fija = True
-                            l.SetDataDecimal("ud", 2)
+                            ud_fija = 2
                         ElseIf aux.ToUpper.StartsWith("TRIPLE") Then
                             aux = aux.Substring(6).TrimStart
                             s = "= TRIPLE " & aux
                             referencia_fija = True
-                            l.SetDataDecimal("ud", 3)
+                            ud_fija = 3
                         ElseIf aux.ToUpper.StartsWith("A DEDUCIR") Then
                             aux = aux.Substring(9).TrimStart
                             s = "= A DEDUCIR " & aux
                             referencia_fija = True
-                            l.SetDataDecimal("ud", -1)
+                            ud_fija = -1
                         ElseIf aux.ToUpper.StartsWith("DE") Then
                             aux = aux.Substring(2).TrimStart
                             s = "= DE " & aux
@@ -164,6 +166,7 @@ Partial Public Class frmGridC
                                                 "(p.e. '= DOBLE <D02EP250>')", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 Exit Select
                             Else
+                                If ud_fija <> 0 Then l.SetDataDecimal("ud", ud_fija)
                                 l.SetDataDecimal("anchura", 0)
                                 l.SetDataDecimal("altura", 0)
                                 l.SetDataDecimal("longitud", importe)
@@ -222,6 +225,7 @@ Partial Public Class frmGridC
                     End If
 
                     l.SetDataString(nombre_col, s)
+                    guardado = True
                 Case "ud", "longitud", "altura", "anchura"
                     Dim dec As Decimal
                     Dim ref As String = l.GetDataString("descripcion")
@@ -266,14 +270,15 @@ Partial Public Class frmGridC
                     End If
 
                     l.SetDataDecimal(nombre_col, dec)
+                    guardado = True
             End Select
 
-            ' With no certification open the line is marked ACTUALIZADO; otherwise it is stamped
-            ' with the current certification number.
-            If num_cert = 0 Then
+            ' When a value was saved and no certification is open the line is marked ACTUALIZADO;
+            ' otherwise a saved line is stamped with the current certification number.
+            If guardado And num_cert = 0 Then
                 SetToolTip("Certificar")
                 l.SetDataInteger("modificado", STATE.ACTUALIZADO)
-            Else
+            ElseIf guardado Then
                 l.SetDataInteger("modificado", num_cert)
             End If
 

@@ -211,6 +211,8 @@ Public Class GridFormsTests
                  Escribir(g, 2, "anchura", "5")
                  Assert.Equal({"No puede modificar este campo, la fórmula no contiene la variable 'c'"}, Mensajes.ToArray)
                  Assert.Equal(6D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_cert"))
+                 Escribir(g, 2, "descripcion", "=doble 2*(3")
+                 Assert.Equal(6D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_cert"))
                  Reabrir()
                  pmt.Cerrar()
              End Sub)

@@ -331,7 +331,7 @@ Partial Public Class frmGridC
     ''' </summary>
     Private Sub FlexGrid_KeyDownEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.KeyEditEventArgs) Handles FlexGrid.KeyDownEdit
         Try
-            If e.KeyCode = Keys.Tab Then
+            If e.KeyCode = Keys.Tab And Not My.Computer.Keyboard.ShiftKeyDown Then
                 If FlexGrid.Col = FlexGrid.Cols("altura").Index Then
                     If FlexGrid.Row < FlexGrid.Rows.Count - 1 Then
                         e.Handled = True

@@ -296,6 +296,8 @@ Partial Public Class frmGridC
             End If
             FlexGrid.Refresh() : FlexGrid.Focus()
         Catch ex As Exception
+            frmMain.Cursor = Cursors.Default
+            frmMain.DesactivarBarraProgreso()
             Call AddLogReload("frmGridC", "EliminarSeleccion", ex.Message)
         End Try
     End Sub

@@ -196,7 +196,7 @@ Partial Public Class frmGridC
                 other_row = row1
                 idx = 0
                 Dim k As Integer = FlexGrid.Cols("parcial").Index
-                Do While idx < filas.Length
+                Do While idx < filas.Length AndAlso other_row < FlexGrid.Rows.Count
                     FlexGrid.Row = other_row
                     columnas = filas(idx).Split(vbTab)
                     other_col = col1
@@ -240,13 +240,16 @@ Partial Public Class frmGridC
             Dim columna As Integer = FlexGrid.Col
             DesactivarEntorno()
             frmMain.Cursor = Cursors.WaitCursor
-            ActivarEntorno()
 
             ' Lines are inserted after grid row fila - 1. With the cursor on row 5, linea_ins is 4
             ' and the pasted lines fill rows 5 to 4 + numero_lineas_pegadas.
             Dim linea_ins As Integer = fila - 1
-            pmt.Partida(idx_partida).LineasCertificacion.PegarLineas(linea_ins)
-            frmMain.Cursor = Cursors.Default
+            Try
+                pmt.Partida(idx_partida).LineasCertificacion.PegarLineas(linea_ins)
+            Finally
+                ActivarEntorno()
+                frmMain.Cursor = Cursors.Default
+            End Try
             If version_estudiantes = True Then ComprobarMaximoRegistros()
 
             ' cant_cert of the item is recomputed from the sum of its lines after the paste.

@@ -84,6 +84,7 @@ Partial Public Class frmGridM
                         'extraer codigo formula
                         Dim codigo_formula As String = formula.Substring(1).TrimStart
                         Dim es_comando_formula As Boolean = False
+                        Dim ud_fijo As Nullable(Of Decimal) = Nothing
 
                         ' The prefix is matched in uppercase and rewritten in a single form. For
                         ' example "=doble<X>" is stored as "= DOBLE <X>". The Substring lengths
@@ -94,22 +95,22 @@ Partial Public Class frmGridM
                             es_comando_formula = True
                             ' IGUAL, DOBLE, TRIPLE and A DEDUCIR fix ud at 1, 2, 3 and -1. DE
                             ' leaves ud alone, so ud stays editable for DE lines.
-                            linea_actual.SetDataDecimal("ud", 1)
+                            ud_fijo = 1
                         ElseIf codigo_formula.ToUpper.StartsWith("DOBLE") Then
                             codigo_formula = codigo_formula.Substring(5).TrimStart
                             formula = "= DOBLE " & codigo_formula
                             es_comando_formula = True
-                            linea_actual.SetDataDecimal("ud", 2)
+                            ud_fijo = 2
                         ElseIf codigo_formula.ToUpper.StartsWith("TRIPLE") Then
                             codigo_formula = codigo_formula.Substring(6).TrimStart
                             formula = "= TRIPLE " & codigo_formula
                             es_comando_formula = True
-                            linea_actual.SetDataDecimal("ud", 3)
+                            ud_fijo = 3
                         ElseIf codigo_formula.ToUpper.StartsWith("A DEDUCIR") Then
                             codigo_formula = codigo_formula.Substring(9).TrimStart
                             formula = "= A DEDUCIR " & codigo_formula
                             es_comando_formula = True
-                            linea_actual.SetDataDecimal("ud", -1)
+                            ud_fijo = -1
                         ElseIf codigo_formula.ToUpper.StartsWith("DE") Then
                             codigo_formula = codigo_formula.Substring(2).TrimStart
                             formula = "= DE " & codigo_formula
@@ -142,6 +143,7 @@ Partial Public Class frmGridM
                                                 "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 Exit Select
                             End If
+                            If ud_fijo.HasValue Then linea_actual.SetDataDecimal("ud", ud_fijo.Value)
                             ' The referenced value is stored in longitud alone, with anchura and
                             ' altura set to zero.
                             linea_actual.SetDataDecimal("anchura", 0)

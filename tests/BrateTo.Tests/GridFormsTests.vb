@@ -199,6 +199,11 @@ Public Class GridFormsTests
                  Assert.Single(Mensajes)
                  Assert.StartsWith("La expresión algebraica no es válida", Mensajes(0))
                  Assert.Equal(0D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_real"))
+                 ' A refused fixed reference leaves the line's units as they were.
+                 Escribir(g, 2, "ud", "4")
+                 Escribir(g, 2, "longitud", "3")
+                 Escribir(g, 2, "descripcion", "=doble 2*(3")
+                 Assert.Equal(12D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_real"))
                  Formas.frmGridM.Close()
                  Dim rejilla = Formas.frmGrid1
                  rejilla.FlexGrid.Select(2, rejilla.FlexGrid.Cols("cant_cert").Index, True)

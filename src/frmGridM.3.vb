@@ -372,7 +372,7 @@ Partial Public Class frmGridM
     ''' </summary>
     Private Sub FlexGrid_KeyDownEdit(ByVal sender As Object, ByVal e As C1.Win.C1FlexGrid.KeyEditEventArgs) Handles FlexGrid.KeyDownEdit
         Try
-            If e.KeyCode = Keys.Tab Then
+            If e.KeyCode = Keys.Tab And Not My.Computer.Keyboard.ShiftKeyDown Then
                 If FlexGrid.Col = FlexGrid.Cols("altura").Index Then
                     If FlexGrid.Row < FlexGrid.Rows.Count - 1 Then
                         e.Handled = True
@@ -399,14 +399,15 @@ Partial Public Class frmGridM
                     End If
                 End If
             End If
-            ' Reset the edit flag and re-enable cut, copy and paste once the editor closes. If
-            ' TDec throws, these steps are skipped.
+        Catch ex As Exception
+            AddLogReload("frmGridM", "FlexGrid_LeaveEdit", ex.Message)
+        Finally
+            ' Reset the edit flag and re-enable cut, copy and paste once the editor closes, even
+            ' if TDec throws.
             editando_celda = False
             frmMain.mnuEditCut.Enabled = True
             frmMain.mnuEditCopy.Enabled = True
             frmMain.mnuEditPaste.Enabled = True
-        Catch ex As Exception
-            AddLogReload("frmGridM", "FlexGrid_LeaveEdit", ex.Message)
         End Try
     End Sub
 

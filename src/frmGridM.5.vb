@@ -134,6 +134,7 @@ Partial Public Class frmGridM
                     End While
                     Dim ir_a_fila As Integer = fila_ini
                     For e As Integer = 0 To datos_array.Length - 1
+                        If ir_a_fila >= Me.FlexGrid.Rows.Count Then Exit For
                         Me.FlexGrid.Row = ir_a_fila
                         Dim arreglo() As String = datos_array(e).Split(vbTab)
                         Dim m As Integer = col_ini
@@ -175,12 +176,15 @@ Partial Public Class frmGridM
                 Dim columna As Integer = Me.FlexGrid.Col
                 DesactivarEntorno()
                 frmMain.Cursor = Cursors.WaitCursor
-                ActivarEntorno()
                 ' Grid row f corresponds to position f - 1, so pasted lines are inserted at the
                 ' current row.
                 Dim posicion_origen As Integer = fila - 1
-                pmt.Partida(partida_id).LineasMedicion.PegarLineas(posicion_origen)
-                frmMain.Cursor = Cursors.Default
+                Try
+                    pmt.Partida(partida_id).LineasMedicion.PegarLineas(posicion_origen)
+                Finally
+                    ActivarEntorno()
+                    frmMain.Cursor = Cursors.Default
+                End Try
                 If version_estudiantes Then ComprobarMaximoRegistros()
                 ' The item's real quantity is recomputed from the sum of its lines after the
                 ' paste.

@@ -260,9 +260,9 @@ Public Class frmHitos
         '
         FlexGrid.Enabled = True
         btAñadir.Enabled = True
-        ' Nothing is saved; Modify and Delete come back on for any data row, even a filler row.
-        btModificar.Enabled = FlexGrid.Row > 0
-        btEliminar.Enabled = FlexGrid.Row > 0
+        ' Nothing is saved; Modify and Delete come back on only for a data row that holds a milestone.
+        btModificar.Enabled = FlexGrid.Row > 0 AndAlso TLng(FlexGrid.GetDataDisplay(FlexGrid.Row, "num")) <> 0
+        btEliminar.Enabled = btModificar.Enabled
     End Sub
 
     Private Sub btAsignarFechaHito_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAsignarFechaHito.Click

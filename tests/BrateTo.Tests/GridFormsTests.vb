@@ -248,6 +248,12 @@ Public Class GridFormsTests
                  Next
                  Assert.Equal("Cimentación", hitos.FlexGrid.GetDataDisplay(1, "descripcion"))
                  Assert.Equal("Estructura", hitos.FlexGrid.GetDataDisplay(2, "descripcion"))
+                 ' Add cancelled on an empty row: Modify stays off there and the form stays open.
+                 hitos.FlexGrid.Row = 5
+                 hitos.btAñadir.PerformClick()
+                 hitos.btCancelar.PerformClick()
+                 hitos.btModificar.PerformClick()
+                 Assert.True(isOpen("frmHitos"))
                  hitos.Close()
                  plan.Close()
                  Reabrir()

@@ -70,6 +70,7 @@ Public Class frmIncidencias
             dv.Sort = "[posicion]"
 
             ' One extra row for the header. Entries fill rows 1 to dv.Count.
+            Me.FlexGrid.Rows.Count = 1
             Me.FlexGrid.Rows.Count = dv.Count + 1
 
             Dim idx_hijo As Long
@@ -204,6 +205,7 @@ Public Class frmIncidencias
     Private Sub ActualizarDatos()
 
         leyendo_incidencias = True
+        Try
 
         Dim id_partida As Long
         Dim id_padre As Long
@@ -268,7 +270,9 @@ Public Class frmIncidencias
 
         Me.tbImporte.Text = CStr(Me.FlexGrid.GetDataDisplay(Me.FlexGrid.Row, "importe"))
 
-        leyendo_incidencias = False
+        Finally
+            leyendo_incidencias = False
+        End Try
 
     End Sub
 

@@ -273,6 +273,13 @@ Public Class ListadosTests
                              Formas.frmIncidencias.cbPartida.SelectedItem = "(1) P02"
                              Formas.frmIncidencias.tbCantidad.Text = "-4"
                              Formas.frmIncidencias.btAplicar.PerformClick()
+                             ' Its quantity emptied and saved, the grid shows no quantity any more, then -4 again.
+                             Formas.frmIncidencias.btModificar.PerformClick()
+                             Formas.frmIncidencias.tbCantidad.Text = ""
+                             Formas.frmIncidencias.btAplicar.PerformClick()
+                             Assert.Equal("", Formas.frmIncidencias.FlexGrid.GetDataDisplay(1, "cantidad"))
+                             Formas.frmIncidencias.tbCantidad.Text = "-4"
+                             Formas.frmIncidencias.btAplicar.PerformClick()
                              Formas.frmIncidencias.Close()
                          End Sub)
                 End If

@@ -45,7 +45,7 @@ Public Class frmIndexAuto
             frmMain.txtInfo.Text = ""
             frmMain.DesactivarBarraProgreso()
 
-            Me.Show()
+            If Not Me.IsDisposed Then Me.Show()
         Catch ex As Exception
             modTools.AddLog("frmIndexAuto.btCancelar_Click: " & ex.Message)
         End Try
@@ -70,8 +70,8 @@ Public Class frmIndexAuto
         tsOpciones3.Items.Clear()
 
         Dim RequestServ As WebRequest
-        Dim RespServ As WebResponse
-        Dim ServStream As IO.Stream
+        Dim RespServ As WebResponse = Nothing
+        Dim ServStream As IO.Stream = Nothing
         Dim mydata As DataSet
 
         Try
@@ -96,6 +96,9 @@ Public Class frmIndexAuto
             MessageBox.Show("Error de conexión con el servidor (INDICE.xml)")
             Exit Sub
 
+        Finally
+            If ServStream IsNot Nothing Then ServStream.Close()
+            If RespServ IsNot Nothing Then RespServ.Close()
         End Try
 
         Dim MyView As DataView

@@ -86,6 +86,7 @@ Public Class frmLogo
             Else
                 pmt.SetOtrosDatos("imgLogoAlign", "")
                 pmt.SetOtrosDatos("imagenLogo", "")
+                pmt.SetOtrosDatos("nombreImagenLogo", "")
                 pmt.SetOtrosDatos("imgLogoHeight", "")
                 pmt.SetOtrosDatos("imgLogoWidth", "")
                 pmt.SetOtrosDatos("imgLogoEscala", "")
@@ -129,6 +130,7 @@ Public Class frmLogo
                 ' The image is copied into the attachments folder, subfolder 0, and that copy, not
                 ' the picked file, becomes the logo.
                 imagen_nueva = pmt.rutaAdjuntos & "\0\" & frmMain.ofdAbrir.SafeFileName
+                LiberarLogo()
                 CopiarArchivo(frmMain.ofdAbrir.FileName, imagen_nueva)
                 Me.imagen = imagen_nueva
                 Me.pbLogo.Image = Image.FromFile(RutaLocal(Me.imagen))
@@ -146,6 +148,7 @@ Public Class frmLogo
 
     Private Sub btEliminarLogo_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btEliminarLogo.Click
         'ELIMINAMOS EL LOGO
+        LiberarLogo()
         Me.imagen = ""
         Me.logotipo_definido = False
         Me.pbLogo.Visible = False
@@ -168,5 +171,17 @@ Public Class frmLogo
 
     Private Sub tbEscala_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles tbEscala.TextChanged
         If Not isOpening Then Me.guardar = True
+    End Sub
+
+    Private Sub frmLogo_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
+        LiberarLogo()
+    End Sub
+
+    Private Sub LiberarLogo()
+        If Me.pbLogo.Image IsNot Nothing Then
+            Dim anterior As Image = Me.pbLogo.Image
+            Me.pbLogo.Image = Nothing
+            anterior.Dispose()
+        End If
     End Sub
 End Class

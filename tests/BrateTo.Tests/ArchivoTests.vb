@@ -490,6 +490,19 @@ Public Class ArchivoTests
                 Assert.Equal(Path.GetDirectoryName(pm7) & vbLf, File.ReadAllText(XdgOpen))
                 Assert.Contains("máximo permitido de decimales es 4", Mensajes.Single)
             Next
+            ' A logo accepted and then removed stays removed when the dialog opens again.
+            EnUI(Sub()
+                     RutaDialogo = bmp
+                     Formas.frmLogo.Show()
+                     Formas.frmLogo.btDefinirLogo.PerformClick()
+                     Formas.frmLogo.btAceptar.PerformClick()
+                     Formas.frmLogo.Show()
+                     Formas.frmLogo.btEliminarLogo.PerformClick()
+                     Formas.frmLogo.btAceptar.PerformClick()
+                     Formas.frmLogo.Show()
+                     Assert.True(Formas.frmLogo.btDefinirLogo.Visible)
+                     Formas.frmLogo.btCancelar.PerformClick()
+                 End Sub)
         Finally
             CerrarTodo()
         End Try

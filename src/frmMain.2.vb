@@ -26,7 +26,7 @@ Partial Public Class frmMain
                 file = files(0).ToString
                 If isOpen("frmGrid1") Then
                     'si el presupuesto esta abierto
-                    bonito = My.Computer.FileSystem.GetFileInfo(file).Extension
+                    bonito = My.Computer.FileSystem.GetFileInfo(file).Extension.ToLowerInvariant()
                     If bonito = ".bc3" Then
                         ' The flag is raised only for the duration of the import into the open
                         ' budget.
@@ -58,12 +58,12 @@ Partial Public Class frmMain
                 dataString = e.Data.GetData(System.Windows.Forms.DataFormats.Text).ToString()
                 If dataString.Contains("http://") Or dataString.Contains("https://") Then
 
-                    If dataString.EndsWith(".bc3") Then
+                    If dataString.ToLowerInvariant().EndsWith(".bc3") Then
                         Dim filename As String
                         Dim urlfichero As String
                         ' The local file name is the text after the last slash, e.g.
                         ' ".../obras/p.bc3" gives "p.bc3".
-                        filename = dataString.Substring(dataString.LastIndexOf("/") + 1)
+                        filename = System.IO.Path.GetFileName(dataString.Substring(dataString.LastIndexOf("/") + 1))
                         If isOpen("frmGrid1") Then
                             'si el presupuesto esta abierto
                             agregando_bc3 = True
@@ -101,6 +101,7 @@ Partial Public Class frmMain
             DesactivarBarraProgreso()
             ActivarEntorno()
             Cursor = Cursors.Default
+            agregando_bc3 = False
             AddLog("frmMain.DragDrop: " & ex.Message)
             MessageBox.Show("Se produjo un error durante la operación. Consulte al servicio técnico.")
         End Try
@@ -150,18 +151,20 @@ Partial Public Class frmMain
 
         streamFichWeb = response.GetResponseStream()
 
-        Using acaDestino As System.IO.Stream = System.IO.File.Create(ruta_destino)
-            leidosFichWeb = streamFichWeb.Read(bytesFichWeb, 0, bytesFichWeb.Length)
-            Do While leidosFichWeb > 0
-                acaDestino.Write(bytesFichWeb, 0, leidosFichWeb)
-                ' Keeps the window responsive while a large file is copied.
-                Application.DoEvents()
+        Try
+            Using acaDestino As System.IO.Stream = System.IO.File.Create(ruta_destino)
                 leidosFichWeb = streamFichWeb.Read(bytesFichWeb, 0, bytesFichWeb.Length)
-            Loop
-        End Using
-
-        streamFichWeb.Close()
-        response.Close()
+                Do While leidosFichWeb > 0
+                    acaDestino.Write(bytesFichWeb, 0, leidosFichWeb)
+                    ' Keeps the window responsive while a large file is copied.
+                    Application.DoEvents()
+                    leidosFichWeb = streamFichWeb.Read(bytesFichWeb, 0, bytesFichWeb.Length)
+                Loop
+            End Using
+        Finally
+            streamFichWeb.Close()
+            response.Close()
+        End Try
 
         Cursor = Cursors.Default
         Return True

@@ -539,10 +539,11 @@ Partial Public Class frmMain
                 Case "frmGridC"
                     frmGridC.InsertarRegistro()
             End Select
-            insertandoF8 = False
         Catch ex As Exception
             AddLog("frmMain.mnuEditInsert_Click: " + ex.Message)
             MessageBox.Show("Error realizando la operación. Consulte al servicio técnico.")
+        Finally
+            insertandoF8 = False
         End Try
     End Sub
 

@@ -139,6 +139,7 @@ Partial Public Class frmMain
                 pegado_especial = False
             End If
         Catch ex As Exception
+            pegado_especial = False
             AddLog("frmMain.mnuEditSpecialPaste_Click: " & ex.Message)
             MessageBox.Show("No se pudo completar la operación. Consulte al servicio técnico.")
         End Try
@@ -451,7 +452,7 @@ Partial Public Class frmMain
         '
         panelInfo.Visible = False
 
-        If IsNothing(MdiChildren) Then Exit Sub
+        If ActiveMdiChild Is Nothing Then Exit Sub
 
         Select Case ActiveMdiChild.Name
             Case "frmGrid2"
@@ -469,7 +470,7 @@ Partial Public Class frmMain
     End Sub
 
     Public Sub mnuViewBajar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuViewBajar.Click
-        If IsNothing(MdiChildren) Then Exit Sub
+        If ActiveMdiChild Is Nothing Then Exit Sub
 
         Select Case ActiveMdiChild.Name
             Case "frmGrid2"

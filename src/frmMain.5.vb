@@ -6,8 +6,9 @@ Partial Public Class frmMain
 
     'Menu Ventana
     Public Sub mnuViewSiguiente_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuViewSiguiente.Click
-        ' An active MDI child is required. With none, ActiveMdiChild is Nothing and .Name throws
-        ' outside any Try.
+        ' An active MDI child is required. With none, there is nothing to navigate and the
+        ' handler returns.
+        If ActiveMdiChild Is Nothing Then Exit Sub
         Dim formactivo As String = ActiveMdiChild.Name
 
         Select Case formactivo
@@ -31,6 +32,7 @@ Partial Public Class frmMain
 
     Public Sub mnuViewAnterior_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuViewAnterior.Click
         ' Same precondition as VerSiguiente: an active MDI child must exist.
+        If ActiveMdiChild Is Nothing Then Exit Sub
         Dim formactivo As String = ActiveMdiChild.Name
 
         Select Case formactivo
@@ -155,6 +157,7 @@ Partial Public Class frmMain
         Try
             frmAdjust.Show()
         Catch ex As Exception
+            AddLog("frmMain.mnuToolsAjustarPresupuesto_Click: " & ex.Message)
         End Try
     End Sub
 
@@ -222,7 +225,7 @@ Partial Public Class frmMain
             Dim archivo_recuperado As String = pmt.rutaAdjuntos & "[original].pm7"
             ' If that name is taken, a millisecond suffix is added instead of overwriting, for
             ' example "[original-437].pm7".
-            If ExisteArchivo(archivo_recuperado) Then archivo_recuperado = pmt.rutaAdjuntos & "[original-" & TimeOfDay.Millisecond & "].pm7"
+            If ExisteArchivo(archivo_recuperado) Then archivo_recuperado = pmt.rutaAdjuntos & "[original-" & Now.Millisecond & "].pm7"
 
             If MessageBox.Show("A continuación se recuperará la versión del presupuesto con la que" & vbCrLf & _
                                "inició la sesión actual. Se abrirá en otra ventana grabándose en" & vbCrLf & _
@@ -322,7 +325,7 @@ Partial Public Class frmMain
                         ' rutaA is a "/"-separated list of the codes already handled, so a code
                         ' selected in several rows is processed once. It also records whether
                         ' anything was handled at all.
-                        If codigo.StartsWith("N") And Not rutaA.Contains(codigo) Then
+                        If codigo.StartsWith("N") And Not rutaA.Contains("/" & codigo & "/") Then
                             rutaA = rutaA & codigo & "/"
                             actual_concepto = pmt.Concepto(codigo)
                             If actual_concepto.esCapitulo() Then
@@ -366,7 +369,7 @@ Partial Public Class frmMain
                         AsignarPorcentajeProgreso(num_envia_cpos * 100)
                         codigo = frmGrid1.FlexGrid.GetDataDisplay(fila, "codigo")
 
-                        If codigo.StartsWith("N") And Not rutaA.Contains(codigo) Then
+                        If codigo.StartsWith("N") And Not rutaA.Contains("/" & codigo & "/") Then
                             rutaA = rutaA & codigo & "/"
                             actual_concepto = pmt.Concepto(codigo)
                             If actual_concepto.esCapitulo() Then
@@ -412,6 +415,7 @@ Partial Public Class frmMain
 
         Catch ex As Exception
             AddLog("frmMain.mnuBaseEnviarSeleccion_Click: " & ex.Message)
+            grabar_deshacer = True
             DesactivarBarraProgreso()
             Me.Cursor = Cursors.Default
             MessageBox.Show("Error realizando la operación. Consulte al servicio técnico.")
@@ -499,6 +503,7 @@ Partial Public Class frmMain
             End If
         Catch ex As Exception
             AddLog("frmMain.mnuBaseEnviarTodo_Click: " & ex.Message)
+            grabar_deshacer = True
             DesactivarBarraProgreso()
             Me.Cursor = Cursors.Default
             MessageBox.Show("Error realizando la operación. Consulte al servicio técnico.")

@@ -79,10 +79,12 @@ Partial Public Class frmMain
                     archivo = pmt.rutaAdjuntos & "\" & CStr(id_referencia) & "\" & archivoadjunto
                     If ExisteArchivo(archivo) Then
                         db_pmt.Concepto(codigo_concepto).AñadirArchivoAdjunto(0, archivo, 0, "", "")
+                    Else
+                        GoTo siguiente
                     End If
                 End If
                 ' The counter and the list of updated concepts move on for every row whose concept
-                ' exists in the base, whichever branch ran above.
+                ' exists in the base and whose attachment was sent above.
                 num_archivos_enviados += 1
                 If Not conceptos_enviados.Contains("<" & codigo_concepto & ">") Then
                     conceptos_enviados &= "<" & codigo_concepto & ">"
@@ -115,6 +117,7 @@ siguiente:
             ' Logs the error, then hides the progress bar and restores the cursor before the
             ' message.
             AddLog("frmMain.mnuBaseEnviarAA_Click: " & ex.Message)
+            grabar_deshacer = True
             Me.DesactivarBarraProgreso()
             Cursor = System.Windows.Forms.Cursors.Default
             MessageBox.Show("Error realizando la operación. Consulte al servicio técnico.")

@@ -42,7 +42,7 @@ Public Class frmOptionsAuto
         ' cargar tabla de opciones:
         CargarTablaOpciones()
         frmMain.Cursor = Cursors.Default
-        Me.Show()
+        If Not Me.IsDisposed Then Me.Show()
 
     End Sub
 
@@ -132,13 +132,15 @@ Public Class frmOptionsAuto
             Dim fileRequest As WebRequest = _
                 HttpWebRequest.Create(My.Application.Info.DirectoryPath + "\Temp\opciones_" + base_tipo + ".xml")
             ' get a WebResponse object for the request.
-            Dim fileResponse As WebResponse = fileRequest.GetResponse
-            ' create a stream to receive the file, this stream is dynamically handled
-            ' by the WebResponse object, so we do not need to know the exact 
-            ' content-length of the file.
-            Dim responseStream As Stream = fileResponse.GetResponseStream
-            laTabla = New DataSet
-            laTabla.ReadXml(responseStream)
+            Using fileResponse As WebResponse = fileRequest.GetResponse
+                ' create a stream to receive the file, this stream is dynamically handled
+                ' by the WebResponse object, so we do not need to know the exact 
+                ' content-length of the file.
+                Using responseStream As Stream = fileResponse.GetResponseStream
+                    laTabla = New DataSet
+                    laTabla.ReadXml(responseStream)
+                End Using
+            End Using
 
         Catch ex As Exception
             ' Exit Sub follows so the views below never run without a table.
@@ -212,13 +214,15 @@ Public Class frmOptionsAuto
         Dim fileRequest As WebRequest = _
             HttpWebRequest.Create(My.Application.Info.DirectoryPath + "\Temp\opciones_" + base_tipo + ".xml")
         ' get a WebResponse object for the request.
-        Dim fileResponse As WebResponse = fileRequest.GetResponse
-        ' create a stream to receive the file, this stream is dynamically handled
-        ' by the WebResponse object, so we do not need to know the exact 
-        ' content-length of the file.
-        Dim responseStream As Stream = fileResponse.GetResponseStream
         Dim laTabla As DataSet = New DataSet
-        laTabla.ReadXml(responseStream)
+        Using fileResponse As WebResponse = fileRequest.GetResponse
+            ' create a stream to receive the file, this stream is dynamically handled
+            ' by the WebResponse object, so we do not need to know the exact 
+            ' content-length of the file.
+            Using responseStream As Stream = fileResponse.GetResponseStream
+                laTabla.ReadXml(responseStream)
+            End Using
+        End Using
 
         Dim vista As DataView
         vista = New DataView(laTabla.Tables(base_tipo), "[codigo]='" + base_tipo + codigo_opciones + "' AND [destino]='Label'", "destino", DataViewRowState.Added)

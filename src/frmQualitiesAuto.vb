@@ -37,7 +37,12 @@ Public Class frmQualitiesAuto
         End Try
 
         ds = New System.Data.DataSet
-        ds.ReadXml(rs)
+        Try
+            ds.ReadXml(rs)
+        Finally
+            rs.Close()
+            resp.Close()
+        End Try
 
         ' One 'Label' row per quality gives the count. Qualities must be numbered 1 to that count,
         ' or dv.Item(0) below fails.

@@ -51,7 +51,7 @@ Public Class frmQuestionsAuto
         ' With no tasks or no surfaces, the step is skipped by continuing at once. A failed load
         ' also returns 0 here.
         If trab = 0 Or sup = 0 Then
-            btSiguiente.PerformClick()
+            btSiguiente_Click(btSiguiente, EventArgs.Empty)
         End If
     End Sub
 
@@ -68,10 +68,12 @@ Public Class frmQuestionsAuto
                 request = System.Net.WebRequest.Create("http://www.budget-data.example/v9/2017/" & codigo_indice & "/" & base_tipo & "/" & codigo_opciones & "/Superficies.xml")
             End If
 
-            Dim response As System.Net.WebResponse = request.GetResponse()
-            Dim reader As System.IO.Stream = response.GetResponseStream()
-            ds = New DataSet
-            ds.ReadXml(reader)
+            Using response As System.Net.WebResponse = request.GetResponse()
+                Using reader As System.IO.Stream = response.GetResponseStream()
+                    ds = New DataSet
+                    ds.ReadXml(reader)
+                End Using
+            End Using
         Catch ex As Exception
             Me.Close()
             frmMain.Cursor = Cursors.Default
@@ -146,10 +148,12 @@ Public Class frmQuestionsAuto
                 request = System.Net.WebRequest.Create("http://www.budget-data.example/v9/2017/" & codigo_indice & "/" & base_tipo & "/" & codigo_opciones & "/Trabajos.xml")
             End If
 
-            Dim response As System.Net.WebResponse = request.GetResponse()
-            Dim reader As System.IO.Stream = response.GetResponseStream()
-            ds = New DataSet
-            ds.ReadXml(reader)
+            Using response As System.Net.WebResponse = request.GetResponse()
+                Using reader As System.IO.Stream = response.GetResponseStream()
+                    ds = New DataSet
+                    ds.ReadXml(reader)
+                End Using
+            End Using
         Catch ex As Exception
             AddLog("frmQuestionsAuto.LeerTareas: " & ex.Message)
             MessageBox.Show("Error de conexión con el servidor (Trabajos.xml)")
@@ -181,7 +185,7 @@ Public Class frmQuestionsAuto
         Dim c As Integer
         For i As Integer = 0 To dv.Count - 1
             cod = dv(i)("codigo")
-            If Not cod.Contains("@") Then
+            If IsNumeric(cod) Then
                 If trabajos(cod) <> "" Then
                     c += 1
                     FlexGrid.SetData(c, "codigo", cod)

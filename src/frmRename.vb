@@ -17,6 +17,7 @@ Public Class frmRename
     End Sub
 
     Private Sub btAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btAceptar.Click
+        Dim reabrir As String = ""
         Try
             Dim invalidos As String = "\/:*?""<>|"
             Dim extension As String
@@ -72,6 +73,7 @@ Public Class frmRename
             ' Load disabled it, and Mono ignores Close on a disabled form. Answered Cancel, it stays open.
             modTools.ActivarGrids()
             frmGrid1.Close()
+            reabrir = pmtVersionAntigua
             If isOpen("frmGrid1") Then Exit Sub
 
             ' Drops the last four characters, so the extension is assumed to be ".pm7" or ".tdb";
@@ -100,6 +102,7 @@ Public Class frmRename
                 Exit Sub
             End If
 
+            reabrir = nombreAbsolutoPMT
             Dim ac As String = pmt.rutaAdjuntos
             If ExisteCarpeta(ac) Then
                 ' The attachments folder takes the name without its extension, e.g. "obra.pm7"
@@ -108,12 +111,17 @@ Public Class frmRename
                 RenombrarCarpeta(ac, nAdjuntos)
             End If
 
+            reabrir = ""
             Me.Close()
             modKernel.AbrirPresupuesto(nombreAbsolutoPMT)
 
         Catch ex As Exception
             Me.Close()
             AddLog("frmRename.btAceptar_Click: " & ex.Message)
+            MessageBox.Show("No es posible renombrar el presupuesto.", _
+                            "Error al renombrar el presupuesto", _
+                            MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If reabrir <> "" Then modKernel.AbrirPresupuesto(reabrir)
 
         End Try
     End Sub

@@ -25,6 +25,7 @@ Public Class frmReportCDCC
             ' CargarCapitulos would throw. Loading stops before that.
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
 
@@ -448,11 +449,10 @@ Public Class frmReportCDCC
         SaveSetting("NORNEDOR", "Variables", "UltFecha", fecha)
         pmt.UpdateOtrosDatos("fecha", fecha)
 
-        ' Any non-numeric text becomes page 1, e.g. "abc" gives 1. A number outside the Integer
-        ' range still passes IsNumeric and makes CInt throw. The text is stored as typed while
-        ' pagina_listado gets the CInt result.
+        ' Any non-numeric text, or a number outside the Integer range, becomes page 1, e.g. "abc"
+        ' gives 1. The text is stored as typed while pagina_listado gets the CInt result.
         Dim pag As String = tbPag.Text
-        If Not IsNumeric(pag) Then pag = "1"
+        If Not IsNumeric(pag) OrElse Math.Abs(Math.Round(CDbl(pag))) > Integer.MaxValue Then pag = "1"
         pagina_listado(numero_listado) = CInt(pag)
         pmt.UpdateOtrosDatos("pagina", pag)
 

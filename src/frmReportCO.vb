@@ -14,6 +14,7 @@ Public Class frmReportCO
             numero_listado = 18
             If pmt.numeroCapitulos() = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
             DesactivarEntorno()

@@ -32,6 +32,7 @@ Public Class frmReportCPCT
             ' calls ActivarEntorno.
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
 
@@ -326,7 +327,7 @@ Public Class frmReportCPCT
         pmt.UpdateOtrosDatos("fecha", tbFecha.Text)
 
         'guardar página
-        If tbPag.Text = "" Then tbPag.Text = "1"
+        If tbPag.Text = "" OrElse Not IsNumeric(tbPag.Text) OrElse Math.Abs(Math.Round(CDbl(tbPag.Text))) > Integer.MaxValue Then tbPag.Text = "1"
         pagina_listado(numero_listado) = CInt(tbPag.Text)
         pmt.UpdateOtrosDatos("pagina", tbPag.Text)
 

@@ -23,7 +23,7 @@ Public Class frmReportMDMC
     Private Sub frmReportMDMC_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Hidden while the options are filled in and shown at the end of Load. When Load
-            ' returns early for an empty budget the form stays hidden.
+            ' returns early for an empty budget the form is closed.
             Me.Visible = False
 
 
@@ -39,6 +39,7 @@ Public Class frmReportMDMC
                 ' Returns before DesactivarEntorno, so the environment is not disabled in this
                 ' case.
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
 
@@ -48,11 +49,11 @@ Public Class frmReportMDMC
 
             ' Real amounts are the default. Standard amounts are used only when the real total is
             ' zero and the standard total is not. For example, real 0 and standard 1500 gives
-            ' TIPO; real 0 and standard 0 gives REAL and stores conConceptosNulos = SI.
+            ' TIPO; real 0 and standard 0 gives REAL and stores con_conceptosNulos = SI.
             If pmt.totalReal() <> 0 Or pmt.totalTipo() = 0 Then
                 tipo_listado = "REAL"
                 rbReal.Checked = True
-                If pmt.totalReal() = 0 And pmt.totalTipo() = 0 Then pmt.SetOtrosDatos("conConceptosNulos", "SI")
+                If pmt.totalReal() = 0 And pmt.totalTipo() = 0 Then pmt.SetOtrosDatos("con_conceptosNulos", "SI")
             Else
                 tipo_listado = "TIPO"
                 rbTipo.Checked = True
@@ -563,7 +564,7 @@ Public Class frmReportMDMC
         sPag = tbPag.Text
         ' Text that is not numeric becomes "1", for example "abc" gives "1". IsNumeric also
         ' accepts values such as "0" or "-3", which are stored as typed.
-        If Not IsNumeric(sPag) Then
+        If Not IsNumeric(sPag) OrElse Math.Abs(Math.Round(CDbl(sPag))) > Integer.MaxValue Then
             sPag = "1"
         End If
         pagina_listado(numero_listado) = sPag
@@ -700,16 +701,20 @@ Public Class frmReportMDMC
     Private Sub rbCC3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbCC3.CheckedChanged
         If rbCC3.Checked Then
             cbTCC3.Visible = True
+            btCCC3.Visible = True
         Else
             cbTCC3.Visible = False
+            btCCC3.Visible = False
         End If
     End Sub
 
     Private Sub rbCC4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbCC4.CheckedChanged
         If rbCC4.Checked Then
             cbTCC4.Visible = True
+            btCCC4.Visible = True
         Else
             cbTCC4.Visible = False
+            btCCC4.Visible = False
         End If
     End Sub
 

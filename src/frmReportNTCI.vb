@@ -404,6 +404,8 @@ Public Class frmReportNTCI
             frmMain.Cursor = Cursors.Default
             MessageBox.Show("Se produjo un error al cargar el listado. Consulte al servicio técnico.")
             AddLog("modReports.CargarListado_Mediciones: " & ex.Message)
+        Finally
+            informe_cnn.Close()
         End Try
     End Sub
 
@@ -491,6 +493,11 @@ Public Class frmReportNTCI
                 If codigo_capitulo_hijo.Contains("@") Then
 
                     Dim nombre As String = c.GetDataTextoCorto
+                    If tipo_listado = "REAL" Then
+                        importe = p.GetDataDecimal("imp_real")
+                    Else
+                        importe = p.GetDataDecimal("imp_tipo")
+                    End If
                     Dim cadena_tabla As String = "INSERT INTO PartidasCapitulos(idCap, capitulo, partida, textocorto, importe, esCap, ud, prof, id) VALUES('-', ?" & _
                     ", ?, ?, '" & importe & "', True, 'tit', " & prof & ", " & id & ")"
                     Dim cmd As New OleDb.OleDbCommand(cadena_tabla, informe_cnn)
@@ -581,9 +588,9 @@ Public Class frmReportNTCI
 
         partidaCap = pos_cap_padre & "." & pos
 
-        ' pos is compared with the child count of capitulo_padre, the top-level chapter, not the
-        ' immediate sub-chapter. Only an item whose position equals that count is marked "last".
-        If pos = c_padre.Descomposicion.numeroHijos Then
+        ' pos is compared with the child count of capitulo_hijo, the immediate chapter. Only an
+        ' item whose position equals that count is marked "last".
+        If pos = pmt.Concepto(capitulo_hijo).Descomposicion.numeroHijos Then
             numero = "last"
         End If
 

@@ -21,9 +21,11 @@ Public Class frmReportPC
 
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             ElseIf (pmt.totalReal = 0) Then
                 MessageBox.Show("El presupuesto real es igual a cero.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
 
@@ -199,7 +201,7 @@ Public Class frmReportPC
         
         cPag = tbPag.Text
         ' Anything that is not numeric restarts numbering at 1.
-        If Not IsNumeric(cPag) Then
+        If Not IsNumeric(cPag) OrElse Math.Abs(Math.Round(CDbl(cPag))) > Integer.MaxValue Then
             cPag = "1"
         End If
         pagina_listado(numero_listado) = CInt(cPag)

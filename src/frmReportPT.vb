@@ -28,6 +28,7 @@ Public Class frmReportPT
 
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
 
@@ -110,6 +111,7 @@ Public Class frmReportPT
             ' 2.5, which becomes 2. When both dates are missing they both read as Date.MinValue,
             ' which gives 1 month.
             duracion_meses = CInt(fecha2.Subtract(fecha1).TotalDays / 30 + 1)
+            If duracion_meses < 1 Then duracion_meses = 1
             tbDuracionProyecto.Text = CStr(duracion_meses)
 
             cbTamañoPlanning.Items.Add("6")
@@ -229,7 +231,7 @@ Public Class frmReportPT
         pmt.UpdateOtrosDatos("fecha", fch)
         Dim pgn As String = tbPag.Text
         ' Anything that is not a number becomes page 1 for both the budget and pagina_listado.
-        If Not IsNumeric(pgn) Then pgn = "1"
+        If Not IsNumeric(pgn) OrElse Math.Abs(Math.Round(CDbl(pgn))) > Integer.MaxValue Then pgn = "1"
         pagina_listado(numero_listado) = CInt(pgn)
         pmt.UpdateOtrosDatos("pagina", pgn)
         SaveSetting("NORNEDOR", "Variables", "pagina9", tbPag.Text)
@@ -338,11 +340,13 @@ Public Class frmReportPT
     End Sub
 
     Private Sub tbBI_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles tbBI.KeyPress
-        ' Here '.' is swallowed and a ',' is sent in its place. A ',' typed directly passes
-        ' through unchanged.
-        If e.KeyChar = "." Then
-            e.Handled = True
-            SendKeys.Send(",")
+        ' Both '.' and ',' turn into simbolo_decimal, and a second separator is rejected.
+        If e.KeyChar = "." Or e.KeyChar = "," Then
+            If tbBI.Text.Contains(simbolo_decimal) Then
+                e.Handled = True
+            Else
+                e.KeyChar = CChar(simbolo_decimal)
+            End If
         End If
     End Sub
 
@@ -487,8 +491,12 @@ Public Class frmReportPT
     Private Sub tbDuracionProyecto_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbDuracionProyecto.TextChanged
         If isOpening Then Exit Sub
 
+        Dim meses As Integer
+        If Not Integer.TryParse(tbDuracionProyecto.Text, meses) OrElse meses < 1 Then Exit Sub
+        duracion_meses = meses
+
         cbMes.Items.Clear()
-        For i As Integer = 1 To CInt(tbDuracionProyecto.Text)
+        For i As Integer = 1 To duracion_meses
             cbMes.Items.Add(i)
         Next
         cbMes.SelectedIndex = 0

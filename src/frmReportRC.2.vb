@@ -19,6 +19,7 @@ Partial Public Class frmReportRC
             ' DesactivarEntorno and before Show.
             If pmt.numeroCapitulos() = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
 
@@ -111,10 +112,10 @@ Partial Public Class frmReportRC
             pieDerTop = pmt.GetOtrosDatos("firmaDTop", "")
             pieDerBot = pmt.GetOtrosDatos("firmaDBottom", "")
             ' Top and bottom lines are joined with a space. "EL ARQUITECTO," with an empty bottom
-            ' gives "EL ARQUITECTO, ", and two empty lines give a single space.
-            cbPieIzquierdo.Text = pieIzqTop & " " & pieIzqBot
-            cbPieCentral.Text = pieCenTop & " " & pieCenBot
-            cbPieDerecho.Text = pieDerTop & " " & pieDerBot
+            ' gives "EL ARQUITECTO,", and two empty lines give an empty box.
+            cbPieIzquierdo.Text = (pieIzqTop & " " & pieIzqBot.TrimStart()).TrimEnd()
+            cbPieCentral.Text = (pieCenTop & " " & pieCenBot.TrimStart()).TrimEnd()
+            cbPieDerecho.Text = (pieDerTop & " " & pieDerBot.TrimStart()).TrimEnd()
 
             ' A stored date wins. The default is "day de Month de year", with the month name in
             ' the current culture and in proper case.

@@ -33,6 +33,7 @@ Partial Public Class frmReportRM
             ' Exits before DesactivarEntorno, so an empty budget never disables the environment.
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
 
@@ -79,15 +80,19 @@ Partial Public Class frmReportRM
             Me.cbImporteLetra.Checked = (GetSetting("NORNEDOR", "Variables", "con_total_letra1", "NO") = "SI")
 
 
-            ' If the stored image file cannot be loaded, Image.FromFile throws and the Catch
-            ' closes the whole form.
+            ' If the stored image file cannot be loaded, the project image option is left
+            ' unchecked and the form stays open.
             If pmt.GetOtrosDatos("con_imagen", "NO") = "SI" Then
 
                 Me.cbImagenProyecto.Checked = True
                 imagen = GetSetting("NORNEDOR", "Variables", "imgName", "")
-                Me.pbImagenProyecto.Image = Image.FromFile(Me.imagen)
-                Me.pbImagenProyecto.Tag = Me.imagen
-                Me.pbImagenProyecto.Visible = True
+                Try
+                    Me.pbImagenProyecto.Image = Image.FromFile(Me.imagen)
+                    Me.pbImagenProyecto.Tag = Me.imagen
+                    Me.pbImagenProyecto.Visible = True
+                Catch
+                    Me.cbImagenProyecto.Checked = False
+                End Try
 
             Else
                 Me.cbImagenProyecto.Checked = False
@@ -122,9 +127,9 @@ Partial Public Class frmReportRM
             Me.pieDerBot = pmt.GetOtrosDatos("firmaDBottom", "")
 
             ' Top and bottom caption parts are joined with a space. When both are empty, the box
-            ' text is a single space rather than empty.
-            Me.cbPieIzquierdo.Text = Me.pieIzqTop & " " & Me.pieIzqBot
-            Me.cbPieDerecho.Text = Me.pieDerTop & " " & Me.pieDerBot
+            ' is empty.
+            Me.cbPieIzquierdo.Text = (Me.pieIzqTop & " " & Me.pieIzqBot.TrimStart()).TrimEnd()
+            Me.cbPieDerecho.Text = (Me.pieDerTop & " " & Me.pieDerBot.TrimStart()).TrimEnd()
 
             '-----------------------------------------------------------------------------
             Me.tbFecha.Text = pmt.GetOtrosDatos("fecha", Now.Day & " de " & StrConv(MonthName(Now.Month), VbStrConv.ProperCase) & " de " & Now.Year)

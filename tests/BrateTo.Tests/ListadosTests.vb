@@ -121,6 +121,16 @@ Public Class ListadosTests
         IniciarTrasLicencia()
         Try
             For Each par As String() In {New String() {"mnuListadoRM", "frmReportRM"}, New String() {"mnuListadoRC", "frmReportRC"}, New String() {"mnuListadoRP", "frmReportRP"}}
+                ' An empty budget: the message, and the dialog closes, so that the next opening fills it again.
+                EnUI(Sub()
+                         Dim vacio As String = Path.Combine(CarpetaTemporal(), "Vacio.pm7")
+                         pmt = New clsPMTv8(vacio, vacio)
+                         Formas.frmGrid1.Show()
+                         CType(Formas.frmMain.GetType().GetProperty(par(0), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(Formas.frmMain), ToolStripMenuItem).PerformClick()
+                     End Sub)
+                Esperar(300)
+                EnUI(Sub() Assert.False(isOpen(par(1)), par(1)))
+                Cerrar()
                 EnUI(Sub()
                          NuevoPresupuesto()
                          pmt.UpdateOtrosDatos("firmaITop", "EL ARQUITECTO,")

@@ -318,7 +318,7 @@ Partial Public Class frmReportRM
     ''' three must match.
     ''' </summary>
     Private Sub cbDesde_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbDesde.SelectedIndexChanged
-        If isOpening Then Exit Sub
+        If isOpening OrElse cbDesde.SelectedIndex < 0 OrElse cbHasta.SelectedIndex < 0 Then Exit Sub
 
         Dim t As Decimal = 0
         Dim f As Decimal = 0
@@ -337,7 +337,7 @@ Partial Public Class frmReportRM
     End Sub
 
     Private Sub cbHasta_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbHasta.SelectedIndexChanged
-        If isOpening Then Exit Sub
+        If isOpening OrElse cbDesde.SelectedIndex < 0 OrElse cbHasta.SelectedIndex < 0 Then Exit Sub
 
         Dim t As Decimal = 0
         Dim f As Decimal = 0

@@ -231,7 +231,9 @@ Partial Public Class frmReportRM
             Else
                 imagen = .FileName
                 ' Image.FromFile keeps the file locked while the image is loaded.
+                Dim imagenAnterior As Image = pbImagenProyecto.Image
                 pbImagenProyecto.Image = Image.FromFile(imagen)
+                If imagenAnterior IsNot Nothing Then imagenAnterior.Dispose()
                 ' The path is kept in Tag as well as in imagen.
                 pbImagenProyecto.Tag = .FileName
                 pbImagenProyecto.Visible = True

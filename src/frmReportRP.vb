@@ -38,6 +38,7 @@ Public Class frmReportRP
             ' has not run yet.
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
 
@@ -113,9 +114,9 @@ Public Class frmReportRP
             pieDerBot = pmt.GetOtrosDatos("firmaDBottom", "")
             ' Top and bottom lines are rejoined with a space for editing. GuardarOpciones splits
             ' them again at the first comma.
-            cbPieIzquierdo.Text = pieIzqTop & " " & pieIzqBot
-            cbPieCentral.Text = pieCenTop & " " & pieCenBot
-            cbPieDerecho.Text = pieDerTop & " " & pieDerBot
+            cbPieIzquierdo.Text = (pieIzqTop & " " & pieIzqBot.TrimStart()).TrimEnd()
+            cbPieCentral.Text = (pieCenTop & " " & pieCenBot.TrimStart()).TrimEnd()
+            cbPieDerecho.Text = (pieDerTop & " " & pieDerBot.TrimStart()).TrimEnd()
 
 
 
@@ -312,7 +313,7 @@ Public Class frmReportRP
 
         'Página de inicio
         Pagina = tbPag.Text
-        If Not IsNumeric(Pagina) Then Pagina = "1"
+        If Not IsNumeric(Pagina) OrElse Math.Abs(Math.Round(CDbl(Pagina))) > Integer.MaxValue Then Pagina = "1"
         ' Non-numeric page text becomes page 1.
         pagina_listado(numero_listado) = CInt(Pagina)
         pmt.UpdateOtrosDatos("pagina", Pagina)
@@ -352,7 +353,7 @@ Public Class frmReportRP
             ' Note text is saved only when its box is ticked; unticking saves only the "NO" flag
             ' and keeps the old text.
             NotaSup = tbNotaSuperior.Text.Replace("'", ".")
-            pmt.UpdateOtrosDatos("nota_superior1", NotaSup)
+            pmt.UpdateOtrosDatos("nota_superior5", NotaSup)
             SaveSetting("NORNEDOR", "Variables", "NotaSuperior", NotaSup)
             SaveSetting("NORNEDOR", "Variables", "con_nota_sup5", "SI")
             pmt.UpdateOtrosDatos("con_nota_sup5", "SI")

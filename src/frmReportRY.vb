@@ -88,6 +88,7 @@ Public Class frmReportRY
         For Each file As String In My.Computer.FileSystem.GetFiles(directorio, FileIO.SearchOption.SearchTopLevelOnly)
             If file.EndsWith(".pm7") And Not file.Contains("~") Then
                 Dim pmt As New clsPMTv8(file, file)
+                Try
                 ggp = pmt.GetOtrosDatos("GG", "0")
                 If ggp = "" Then ggp = "0"
                 ' An empty reference means no file has been read yet, so this file's value becomes
@@ -126,7 +127,7 @@ Public Class frmReportRY
                     Exit For
                 End If
 
-                hpp = pmt.GetOtrosDatos("BAJA", "0")
+                hpp = pmt.GetOtrosDatos("HP", "0")
                 If hpp = "" Then hpp = "0"
                 If hp = "" Then
                     hp = hpp
@@ -161,7 +162,9 @@ Public Class frmReportRY
                     difPorc = True
                     Exit For
                 End If
-                pmt.Cerrar()
+                Finally
+                    pmt.Cerrar()
+                End Try
             End If
         Next
         Return difPorc
@@ -251,7 +254,7 @@ Public Class frmReportRY
         SaveSetting("NORNEDOR", "Variables", "fecha18", fecha18)
         Dim pagina18 As String = tbPag.Text
         ' A start page that is not numeric is saved as "1".
-        If Not IsNumeric(pagina18) Then pagina18 = "1"
+        If Not IsNumeric(pagina18) OrElse Math.Abs(Math.Round(CDbl(pagina18))) > Integer.MaxValue Then pagina18 = "1"
 
         SaveSetting("NORNEDOR", "Variables", "pagina18", pagina18)
         pmt.UpdateOtrosDatos("titulo_proyecto", tbTitulo.Text)

@@ -426,13 +426,17 @@ Public Class ListadosTests
             EnUI(Sub()
                      Dim dir As String = CarpetaTemporal()
                      NuevoPresupuesto("15", "", Path.Combine(dir, "Obra2.pm7"))
+                     pmt.UpdateOtrosDatos("HP", "3")
                      Formas.frmGrid1.Close()
                      pmt.Cerrar()
                      NuevoPresupuesto("12.5", "", Path.Combine(dir, "Obra.pm7"))
+                     pmt.UpdateOtrosDatos("HP", "3")
                      Formas.frmMain.mnuListadoRM.PerformClick()
                  End Sub)
             Listar("frmReportRM.btResumenPP", "frmReportRY")
             Assert.Equal({245D, 270D}, informe_ds.Tables("Capitulos").Rows.Cast(Of DataRow).OrderBy(Function(r) r("nombre")).Select(Function(r) CDec(r("importe"))))
+            ' The budgets' common percentages are carried, the HP one among them.
+            Assert.Equal(3D, CDec(informe_ds.Tables("Coeficientes").Rows(0)("hp")))
             ' One row of options with the page number for the viewer, one without for the export.
             Assert.Equal({True, False}, {"Preferencias", "PreferenciasSP"}.Select(Function(t) CBool(informe_ds.Tables(t).Rows.Cast(Of DataRow).Single()("con_numero_pagina"))))
         Finally

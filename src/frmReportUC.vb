@@ -20,9 +20,11 @@ Public Class frmReportUC
 
             If pmt.numeroCapitulos = 0 Then
                 MessageBox.Show("No hay nada que imprimir, el presupuesto está vacío.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             ElseIf pmt.totalReal = 0 Then
                 MessageBox.Show("El presupuesto real es igual a cero.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close)) ' Mono can't close an MDI child inside its Load
                 Exit Sub
             End If
 
@@ -228,7 +230,7 @@ Public Class frmReportUC
 
         Dim sPag As String = tbPag.Text
         ' A page that is not numeric, such as "abc", becomes 1.
-        If Not IsNumeric(sPag) Then sPag = "1"
+        If Not IsNumeric(sPag) OrElse Math.Abs(Math.Round(CDbl(sPag))) > Integer.MaxValue Then sPag = "1"
         pagina_listado(numero_listado) = CInt(sPag)
         pmt.UpdateOtrosDatos("pagina", sPag)
 

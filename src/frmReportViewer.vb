@@ -23,6 +23,7 @@ Public Class frmReportViewer
     Private margen_superior As Decimal
     Private margen_izquierdo As Decimal
     Private margen_derecho As Decimal
+    Private error_carga As Boolean
 
     ''' <summary>
     ''' Undoes the lockout done in Load by re-enabling every main menu item, then restores the
@@ -52,6 +53,7 @@ Public Class frmReportViewer
         ' Cargamos el listado indicado
         '
         CargarListado()
+        If error_carga Then Exit Sub
         My.Application.DoEvents()
         '
         ' Tamaños
@@ -119,6 +121,7 @@ Public Class frmReportViewer
                     Me.Text = " Listado de mediciones y presupuestos"
                 Case "CO"
                     ruta = codigo_ruta + "nornedor.mediciones_compacto.rpt"
+                    Me.Text = " Listado de mediciones y presupuestos (formato compacto)"
                 Case "MC"
                     ' numero_listado -2 selects the preoc layout instead of the nornedor one; DD
                     ' does the same for -3 and -4.
@@ -237,6 +240,7 @@ Public Class frmReportViewer
             ' Si la informacion esta separada en varios XML, externalizamos los orígenes de datos
             If codigo_listado = "LC1" Then
                 report_document.SetDataSource(informe_ds)
+                rd_export.SetDataSource(informe_ds)
             ElseIf codigo_listado = "NTCI" Then
                 ' If the XML file is missing, the NTCI tables keep the locations stored in the
                 ' layout.
@@ -319,6 +323,7 @@ Public Class frmReportViewer
             End If
         Catch ex As Exception
             ' Closes the form first, then logs and tells the user. Only ex.Message is kept.
+            error_carga = True
             Me.Close()
             AddLog("frmReportViewer.CargarListado: " + ex.Message)
             MessageBox.Show("Error cargando la vista previa. Consulte al servicio técnico.")
@@ -377,12 +382,14 @@ Public Class frmReportViewer
         resumen = report_document.OpenSubreport("nornedor.resumen_complejo.lc1.rpt")
         resumen.SetDataSource(informe_ds)
         resumen.VerifyDatabase()
+        rd_export.OpenSubreport("nornedor.resumen_complejo.lc1.rpt").SetDataSource(informe_ds)
 
         CargarListado_MedicionesLC()
 
         mediciones = report_document.OpenSubreport("nornedor.mediciones.lc1.rpt")
         mediciones.SetDataSource(informe_ds)
         mediciones.VerifyDatabase()
+        rd_export.OpenSubreport("nornedor.mediciones.lc1.rpt").SetDataSource(informe_ds)
     End Sub
 
     Public Sub ConfigurarMargenes()
@@ -468,7 +475,7 @@ Public Class frmReportViewer
                     ' The setting is a percentage: "100" gives a scale of 1 and "150" gives 1.5.
                     escala = CDec(GetSetting("NORNEDOR", "Variables", "imgLogoEscala", "100")) / 100
                 Else
-                    align = pmt.GetOtrosDatos("imgLogoAlign", "Izqierda")
+                    align = pmt.GetOtrosDatos("imgLogoAlign", "Izquierda")
                     alto_logo = pmt.GetOtrosDatos("imgLogoHeight", "0")
                     ancho_logo = pmt.GetOtrosDatos("imgLogoWidth", "0")
                     escala = CDec(pmt.GetOtrosDatos("imgLogoEscala", "100")) / 100
@@ -580,7 +587,7 @@ Public Class frmReportViewer
             '
             ' Coeficiente de calidad aplicado en Crystal Reports a las imágenes
             '
-            If ruta.EndsWith(".jpg") Then
+            If ruta.EndsWith(".jpg") Or ruta.EndsWith(".jpeg") Then
                 factor = 5
             ElseIf ruta.EndsWith(".bmp") Then
                 factor = 18
@@ -681,6 +688,7 @@ Public Class frmReportViewer
             dialogo = Nothing
         Catch ex As Exception
             AddLog("frmReportViewer.mnuExportPDF_Click: " + ex.Message)
+            MessageBox.Show("Error al exportar el listado.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -733,6 +741,7 @@ Public Class frmReportViewer
             dialogo = Nothing
         Catch ex As Exception
             AddLog("frmReportViewer.mnuExportHTML_Click: " + ex.Message)
+            MessageBox.Show("Error al exportar el listado.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -784,6 +793,7 @@ Public Class frmReportViewer
             dialogo = Nothing
         Catch ex As Exception
             AddLog("frmReportViewer.mnuExportWord_Click: " + ex.Message)
+            MessageBox.Show("Error al exportar el listado.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -853,8 +863,8 @@ Public Class frmReportViewer
                     SaveSetting("NORNEDOR", "CfgXLS", "ruta_excel", ruta_excel)
                     SaveSetting("NORNEDOR", "CfgXLS", "codigo_listado", codigo_listado)
                     AbrirPlantillaEXCEL()
-                ElseIf codigo_listado = "LC1" Then
-                    MessageBox.Show("Le recomendamos que exporte directamente el listado de mediciones a Excel para un resultado mejor", "NORNEDOR")
+                Else
+                    If codigo_listado = "LC1" Then MessageBox.Show("Le recomendamos que exporte directamente el listado de mediciones a Excel para un resultado mejor", "NORNEDOR")
                     frmMain.Cursor = Cursors.WaitCursor
                     report_document.ExportToDisk(ExportFormatType.Excel, ruta_excel)
                     frmMain.Cursor = Cursors.Default
@@ -870,6 +880,7 @@ Public Class frmReportViewer
             End If
         Catch ex As Exception
             AddLog("frmReportViewer.mnuExportExcel_Click: " + ex.Message)
+            MessageBox.Show("Error al exportar el listado.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -4,6 +4,7 @@ Imports CrystalDecisions.Shared
 
 Imports BrateTo.clsConcepto
 Imports System.Data.OleDb
+Imports System.Text.RegularExpressions
 
 Public Class frmSearch
 
@@ -319,7 +320,10 @@ Public Class frmSearch
             ' concept texts below, so "hormigón" and "hormigon" compare equal.
             txt_desc_2 = DeltaCase(txt_buscar.Replace("*", "%").Replace("?", "_").Trim)
 
-            If txt_desc_2 = "" Then Exit Sub
+            If txt_desc_2 = "" Then
+                SinResultados(txt_buscar)
+                Exit Sub
+            End If
 
             ' A text in double quotes is searched as one term, spaces included.
             If txt_desc_2.StartsWith("""") And txt_desc_2.EndsWith("""") Then
@@ -340,7 +344,10 @@ Public Class frmSearch
                     Next
 
                     ' Every word is in the list, so nothing is searched.
-                    If palabras_vacias = 0 Then Exit Sub
+                    If palabras_vacias = 0 Then
+                        SinResultados(txt_buscar)
+                        Exit Sub
+                    End If
                 Else
                     ReDim frase(0)
                     frase(0) = txt_desc_2
@@ -396,9 +403,9 @@ Public Class frmSearch
 
                         If Not resultado_ok Then
                             If coincidir_mayusculas_minusculas Then
-                                resultado_ok = txt_desc_1.Contains(p) Or txt_desc_2.Contains(p)
+                                resultado_ok = ContienePatron(txt_desc_1, p) Or ContienePatron(txt_desc_2, p)
                             Else
-                                resultado_ok = txt_desc_1.ToUpper.Contains(p.ToUpper) Or txt_desc_2.ToUpper.Contains(p.ToUpper)
+                                resultado_ok = ContienePatron(txt_desc_1.ToUpper, p.ToUpper) Or ContienePatron(txt_desc_2.ToUpper, p.ToUpper)
                             End If
                         End If
 
@@ -532,7 +539,10 @@ Public Class frmSearch
             txt_buscar = tbBusqueda.Text
             txt_patron = txt_buscar.Replace("*", "%").Replace("?", "_").Trim
 
-            If txt_patron = "" Then Exit Sub
+            If txt_patron = "" Then
+                SinResultados(txt_buscar)
+                Exit Sub
+            End If
 
             ' Several unquoted words: each non-stop word adds a group of three LIKE tests, joined
             ' with AND. The code is tested against the bare word and the texts against %word%.
@@ -561,7 +571,10 @@ Public Class frmSearch
                     End If
                 Next
 
-                If palabras_vacias = 0 Then Exit Sub
+                If palabras_vacias = 0 Then
+                    SinResultados(txt_buscar)
+                    Exit Sub
+                End If
                 consulta = "SELECT idx FROM Conceptos WHERE " & consulta_nombre
 
 
@@ -608,17 +621,25 @@ Public Class frmSearch
                 ' With case matching, the SQL result is checked again with case-sensitive
                 ' Contains. Without it, the SQL result is kept unless whole-word matching applies.
                 If coincidir_mayusculas_minusculas Then
-                    concepto_ok = txt_codigo.Contains(txt_patron.ToUpper) Or txt_desc_1.Contains(txt_patron) Or txt_desc_2.Contains(txt_patron)
+                    If frase Is Nothing Then
+                        concepto_ok = ContienePatron(txt_codigo, txt_patron.ToUpper) Or ContienePatron(txt_desc_1, DeltaCase(txt_patron)) Or ContienePatron(txt_desc_2, DeltaCase(txt_patron))
+                    Else
+                        For Each p In frase
+                            If concepto_ok And Not "<un><uno><una><unos><unas><de><del><con><al><no><si><y><o><en><este><el><la><los><las><mi><tu><su><mis><tus><sus><desde><hasta><que><como>".Contains("<" & p & ">") Then
+                                concepto_ok = ContienePatron(txt_codigo, p.ToUpper) Or ContienePatron(txt_desc_1, DeltaCase(p)) Or ContienePatron(txt_desc_2, DeltaCase(p))
+                            End If
+                        Next
+                    End If
 
                     If concepto_ok And solo_palabras_completas And Not txt_patron.Contains("%") Then
                         concepto_ok = txt_codigo = txt_patron.ToUpper
 
                         If Not concepto_ok Then
-                            concepto_ok = ContienePalabraCompleta(txt_desc_1, txt_patron)
+                            concepto_ok = ContienePalabraCompleta(txt_desc_1, DeltaCase(txt_patron))
                         End If
 
                         If Not concepto_ok Then
-                            concepto_ok = ContienePalabraCompleta(txt_desc_2, txt_patron)
+                            concepto_ok = ContienePalabraCompleta(txt_desc_2, DeltaCase(txt_patron))
                         End If
 
                     End If
@@ -627,11 +648,11 @@ Public Class frmSearch
                         concepto_ok = txt_codigo = txt_patron.ToUpper
 
                         If Not concepto_ok Then
-                            concepto_ok = ContienePalabraCompleta(txt_desc_1.ToLower, txt_patron.ToLower)
+                            concepto_ok = ContienePalabraCompleta(txt_desc_1.ToLower, DeltaCase(txt_patron).ToLower)
                         End If
 
                         If Not concepto_ok Then
-                            concepto_ok = ContienePalabraCompleta(txt_desc_2.ToLower, txt_patron.ToLower)
+                            concepto_ok = ContienePalabraCompleta(txt_desc_2.ToLower, DeltaCase(txt_patron).ToLower)
                         End If
 
                     End If
@@ -665,7 +686,7 @@ Public Class frmSearch
 
                         concepto_ok = True
                         If coincidir_mayusculas_minusculas Then
-                            concepto_ok = txt_nombre.Contains(txt_patron)
+                            concepto_ok = ContienePatron(txt_nombre, txt_patron)
                             If concepto_ok And solo_palabras_completas And Not txt_patron.Contains("%") Then
                                 concepto_ok = ContienePalabraCompleta(txt_nombre, txt_patron)
                             End If
@@ -1086,6 +1107,23 @@ Public Class frmSearch
         DeltaCase = DeltaCase.Replace("ü", "u")
 
     End Function
+
+    ''' <summary>
+    ''' Case-sensitive substring test where % stands for any run of characters and _ for one.
+    ''' </summary>
+    Private Function ContienePatron(ByVal texto As String, ByVal patron As String) As Boolean
+        Return Regex.IsMatch(texto, Regex.Escape(patron).Replace("%", ".*").Replace("_", "."), RegexOptions.Singleline)
+    End Function
+
+    ''' <summary>
+    ''' Leaves the form showing an empty result for a search with nothing to look for.
+    ''' </summary>
+    Private Sub SinResultados(ByVal txt_buscar As String)
+        total_conceptos = 0
+        tvConceptos.Nodes.Clear()
+        Me.Text = " Resultados de la búsqueda de '" & txt_buscar & "'  (0 apariciones)"
+        tvBusqueda.Enabled = True
+    End Sub
 
     ''' <summary>
     ''' Builds the budget route for a result node and opens it. Route tags are used as they are. For

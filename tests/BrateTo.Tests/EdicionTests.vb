@@ -352,7 +352,7 @@ Public Class EdicionTests
         Return String.Join(",", n.Cast(Of TreeNode).Select(Function(x) x.Text.Trim.Split(" "c)(0) & If(x.Nodes.Count > 0, "(" & Nodos(x.Nodes) & ")", "")))
     End Function
 
-    ' J28: "tres" searched from the toolbar box lists P03 under C02; clicking it opens C02 at P03.
+    ' J28: "tres" searched from the toolbar box lists P03 under C02, and so does "tr*s"; clicking it opens C02 at P03.
     ' In a price base the same search goes through BuscarTextoBase.
     <Fact>
     Public Sub Buscar_en_presupuesto_y_base()
@@ -370,6 +370,9 @@ Public Class EdicionTests
                      Formas.frmMain.tbBusqueda.Text = "tres"
                      Formas.frmMain.mnuEditSearch.PerformClick()
                      Dim arbol As TreeView = Formas.frmSearch.tvBusqueda
+                     Assert.Equal("Obra.pm7(C02(P03))", Nodos(arbol.Nodes))
+                     Formas.frmMain.tbBusqueda.Text = "tr*s"
+                     Formas.frmMain.mnuEditSearch.PerformClick()
                      Assert.Equal("Obra.pm7(C02(P03))", Nodos(arbol.Nodes))
                      Dim p03 As TreeNode = arbol.Nodes(0).Nodes(0).Nodes(0)
                      GetType(TreeView).GetMethod("OnNodeMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(arbol, {New TreeNodeMouseClickEventArgs(p03, MouseButtons.Left, 1, 0, 0)})

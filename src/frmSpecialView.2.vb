@@ -46,7 +46,7 @@ Partial Public Class frmSpecialView
 
             End If
 
-            If e.Y < FlexGrid.Rows(1).Top Then
+            If e.Y < FlexGrid.Rows(0).Bottom Then
 
                 click_out = True
 
@@ -193,7 +193,7 @@ Partial Public Class frmSpecialView
                 DeseleccionarColumnas()
 
                 ' The row set here is only a placeholder until MouseUp finds the remembered code.
-                FlexGrid.Row = 1
+                If FlexGrid.Rows.Count > 1 Then FlexGrid.Row = 1
                 FlexGrid.Col = nuevo_col_sel
 
                 Exit Sub
@@ -263,12 +263,12 @@ Partial Public Class frmSpecialView
 
         ElseIf e.Button = Windows.Forms.MouseButtons.Right Then
 
-            If e.Y < FlexGrid.Rows(1).Top Then Exit Sub
+            If e.Y < FlexGrid.Rows(0).Bottom Or FlexGrid.Rows.Count < 2 Then Exit Sub
 
             Dim height As Integer = FlexGrid.GetCellRect(FlexGrid.Row, FlexGrid.Col).Height
             ' The computed row is used only as a guard. If the click falls below the last row, the
             ' current row is kept instead of taking MouseRow.
-            Dim row As Integer = CInt(((e.Y - FlexGrid.Rows(2).Top) / height)) + FlexGrid.TopRow
+            Dim row As Integer = CInt(((e.Y - FlexGrid.Rows(1).Bottom) / height)) + FlexGrid.TopRow
 
             If row < FlexGrid.Rows.Count Then
                 FlexGrid.Row = FlexGrid.MouseRow

@@ -36,7 +36,8 @@ Public Class ViewFormsTests
         Return lista
     End Function
 
-    ' J30: the special view lists the budget's concepts and its filter keeps one nature.
+    ' J30: the special view lists the budget's concepts and its filter keeps one nature; clicks on
+    ' a list of one row or none don't fail.
     <Fact>
     Public Sub Listado_de_conceptos_filtra_por_naturaleza()
         IniciarTrasLicencia("/z")
@@ -50,9 +51,24 @@ Public Class ViewFormsTests
                  vista.tsbFiltrar.PerformClick()
                  Assert.Equal(New String() {"MT01", "MT02"}, Codigos(vista.FlexGrid).ToArray)
                  vista.cbNaturaleza.SelectedIndex = 2 ' Mano de obra
+                 vista.tsbFiltrar.PerformClick()
+                 Assert.Equal(New String() {"MO01"}, Codigos(vista.FlexGrid).ToArray)
+                 ' A right-click on the only row selects it; on the empty list a click does nothing.
+                 Dim g = vista.FlexGrid
+                 Dim x As Integer = g.Cols("codigo").Left + 5, y As Integer = g.Rows(0).Bottom + 3
+                 Dim raton = Sub(metodo As String, boton As MouseButtons) GetType(Control).GetMethod(metodo, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(g, {New MouseEventArgs(boton, If(metodo = "OnMouseMove", 0, 1), x, y, 0)})
+                 raton("OnMouseMove", MouseButtons.None)
+                 raton("OnMouseDown", MouseButtons.Right)
+                 raton("OnMouseUp", MouseButtons.Right)
+                 Assert.Equal(1, g.Row)
+                 Assert.True(g.Rows(1).Selected)
                  vista.cbPadre.Text = "C02"
                  vista.tsbFiltrar.PerformClick()
                  Assert.Empty(Codigos(vista.FlexGrid))
+                 raton("OnMouseDown", MouseButtons.Left)
+                 raton("OnMouseUp", MouseButtons.Left)
+                 raton("OnMouseDown", MouseButtons.Right)
+                 raton("OnMouseUp", MouseButtons.Right)
                  vista.Close()
                  pmt.Cerrar()
              End Sub)

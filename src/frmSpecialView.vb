@@ -132,7 +132,7 @@ Partial Public Class frmSpecialView
 
                         Dim i As Integer
                         i = row_actual - 1
-                        While (i > 1 And FlexGrid.Rows(i).Selected)
+                        While (i > 0 And FlexGrid.Rows(i).Selected)
                             i = i - 1
                         End While
 
@@ -332,7 +332,7 @@ Partial Public Class frmSpecialView
                 ' Tab from precio wraps to codigo on the next row. Tab in other columns is left to
                 ' the grid.
                 If FlexGrid.Col = FlexGrid.Cols("precio").Index Then
-                    If FlexGrid.Row < FlexGrid.Rows.Count Then
+                    If FlexGrid.Row < FlexGrid.Rows.Count - 1 Then
                         e.Handled = True
                         FlexGrid.Row = (FlexGrid.Row + 1)
                         FlexGrid.Col = FlexGrid.Cols("codigo").Index
@@ -373,7 +373,7 @@ Partial Public Class frmSpecialView
 
                 DeseleccionarFilas() : DeseleccionarColumnas()
                 If FlexGrid.Col = FlexGrid.Cols("precio").Index Then
-                    If FlexGrid.Row < FlexGrid.Rows.Count Then
+                    If FlexGrid.Row < FlexGrid.Rows.Count - 1 Then
                         e.Handled = True
                         FlexGrid.Row = (FlexGrid.Row + 1)
                         FlexGrid.Col = FlexGrid.Cols("codigo").Index

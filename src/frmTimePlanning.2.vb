@@ -309,7 +309,7 @@ Partial Public Class frmTimePlanning
                     dtpFinalCapitulo.Visible = False
                     tbFinalCapitulo.Visible = False
                     btAsignarFinalCapitulo.Text = "Asignar"
-                    btAsignarFinalCapitulo.Top = 46
+                    btAsignarFinalCapitulo.Top = 18
 
                     readingFechas = False
                     Exit Sub

@@ -7,6 +7,8 @@ Imports System.Data.OleDb
 ''' </summary>
 Public Class frmTransferFiles
 
+    Private transfiriendo As Boolean = False
+
     ''' <summary>
     ''' This must undo everything Load disables. Load's Catch closes the form, so this also runs
     ''' after a failed load.
@@ -17,6 +19,10 @@ Public Class frmTransferFiles
         frmMain.mnuEditPaste.Enabled = True
         ActivarEntorno()
         frmGrid1.FlexGrid.Focus()
+    End Sub
+
+    Private Sub frmTransferFiles_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If transfiriendo Then e.Cancel = True
     End Sub
 
     Private Sub frmTransferFiles_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -89,6 +95,7 @@ Public Class frmTransferFiles
     End Sub
 
     Private Sub btTrasmitir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btTrasmitir.Click
+        If transfiriendo Then Exit Sub
         Try
             Dim idx_ca As Long
             Dim idx_ca_str As String
@@ -113,7 +120,7 @@ Public Class frmTransferFiles
                 posicion = 0
             End If
             ' Wildcards become SQL LIKE wildcards, for example "mur*" becomes "MUR%". Outside the
-            ' LIKE query the mask is used as a plain substring of the upper-cased short text.
+            ' LIKE query the mask is matched with the same wildcards against the upper-cased short text.
             mascara = tbMascara.Text.ToUpper.Replace("*", "%").Replace("?", "_")
 
             ' This runs once, before any attachment is added by this click.
@@ -130,7 +137,7 @@ Public Class frmTransferFiles
                     ' An empty mask accepts every target. Otherwise, for example, "MURO" matches a
                     ' short text of "Muro de ladrillo".
                     If mascara <> "" Then
-                        ok = textocorto.Contains(mascara)
+                        ok = CumpleMascara(textocorto)
                     Else
                         ok = True
                     End If
@@ -183,7 +190,7 @@ Public Class frmTransferFiles
                     idxConcepto = pmtConcepto.GetDataLong("idx")
                     textocorto = pmtConcepto.GetDataTextoCorto.ToUpper
                     If mascara <> "" Then
-                        ok = textocorto.Contains(mascara)
+                        ok = CumpleMascara(textocorto)
                     Else
                         ok = True
                     End If
@@ -226,7 +233,7 @@ Public Class frmTransferFiles
                 idxConcepto = pmtConcepto.GetDataLong("idx")
                 textocorto = pmtConcepto.GetDataTextoCorto.ToUpper
                 If mascara <> "" Then
-                    ok = textocorto.Contains(mascara)
+                    ok = CumpleMascara(textocorto)
                 Else
                     ok = True
                 End If
@@ -265,7 +272,7 @@ Public Class frmTransferFiles
                 ' '?' is looked up exactly as typed.
                 If codigo_aux.Contains("%") Then
                     If mascara <> "" Then
-                        ' The mask is applied here by the database, not by the in-memory substring
+                        ' The mask is applied here by the database, not by the in-memory
                         ' check used elsewhere.
                         sql = "SELECT idx FROM Conceptos WHERE ([codigo] LIKE ?) AND ([textocorto] LIKE ?) ORDER BY codigo"
                     Else
@@ -284,6 +291,7 @@ Public Class frmTransferFiles
                     da.Fill(ds, "Conceptos")
                     dtvLista = New DataView(ds.Tables("Conceptos"))
                     frmMain.Cursor = Cursors.WaitCursor
+                    transfiriendo = True
                     ' Matches are processed in code order, because of ORDER BY codigo.
                     For i = 0 To dtvLista.Count - 1
                         idxConcepto = CLng(dtvLista.Item(i).Item("idx"))
@@ -316,6 +324,7 @@ Public Class frmTransferFiles
                         ' UI events run while the loop is still going.
                         My.Application.DoEvents()
                     Next
+                    transfiriendo = False
                     frmMain.Cursor = Cursors.Default
                 Else
                     ' If no item has this code, nothing is attached and no message is shown.
@@ -324,7 +333,7 @@ Public Class frmTransferFiles
                         idxConcepto = pmtConcepto.GetDataLong("idx")
                         textocorto = pmtConcepto.GetDataTextoCorto.ToUpper
                         If mascara <> "" Then
-                            ok = textocorto.Contains(mascara)
+                            ok = CumpleMascara(textocorto)
                         Else
                             ok = True
                         End If
@@ -364,11 +373,18 @@ Public Class frmTransferFiles
             Me.Close()
 
         Catch ex As Exception
+            transfiriendo = False
+            frmMain.Cursor = Cursors.Default
             Me.Close()
             AddLog("frmMultiply.btTrasmitir_Click: " & ex.Message)
             MessageBox.Show("Error realizando la operación. Consulte al servicio técnico.")
         End Try
     End Sub
+
+    Private Function CumpleMascara(ByVal texto As String) As Boolean
+        Dim patron As String = tbMascara.Text.ToUpper.Replace("[", "[[]").Replace("#", "[#]")
+        Return texto Like "*" & patron & "*"
+    End Function
 
 
     Private Sub tvHermanos_AfterSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles tvHermanos.AfterSelect

@@ -60,6 +60,7 @@ Partial Public Class frmViewBase
         Dim nodo1 As TreeNode
         Dim fuente_1 As New Drawing.Font("Arial", 10, FontStyle.Bold)
 
+        Try
         frmMain.Cursor = Cursors.WaitCursor
         frmMain.ActivarBarraProgreso()
 
@@ -96,8 +97,10 @@ Partial Public Class frmViewBase
             End If
         Next
 
-        frmMain.DesactivarBarraProgreso()
-        frmMain.Cursor = Cursors.Default
+        Finally
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+        End Try
     End Sub
 
     ''' <summary>
@@ -566,8 +569,8 @@ Partial Public Class frmViewBase
             If ofDatos.tieneAdjuntos() Then
                 ' If the user setting is "NO" and the budget's confEnviarAA is "SI", the
                 ' attachments dialog opens instead of inserting here. If the user setting is "SI",
-                ' confCopiarAA is forced to "SI" for this one insert and then put back. The
-                ' restore runs only if Insertar1 returns normally.
+                ' confCopiarAA is forced to "SI" for this one insert and then put back, by the
+                ' Catch too when Insertar1 throws.
                 If GetSetting("NORNEDOR", "CfgUser", "EnviarTodosAA", "NO") = "NO" And pmt.GetOtrosDatos("confEnviarAA", "SI") = "SI" Then
                     frmEnviarAA.Show()
                 ElseIf GetSetting("NORNEDOR", "CfgUser", "EnviarTodosAA", "NO") = "SI" Then
@@ -587,6 +590,9 @@ Partial Public Class frmViewBase
             End If
         Catch ex As Exception
             frmMain.Cursor = Cursors.Default
+            If confirmar_adjs IsNot Nothing Then
+                SaveSetting("NORNEDOR", "CfgUser", "confCopiarAA", confirmar_adjs)
+            End If
             AddLog("frmViewBase.btInsertar1a_Click: " & ex.Message)
             MessageBox.Show("No se pudo completar la operación. Consulte al servicio técnico.")
         End Try

@@ -55,7 +55,7 @@ Partial Public Class frmViewBase
             id_concepto = GetFirstNode(pending_route)
             ' posicion is stored per parent and child pair, because an item can sit under several
             ' parents. The padre used here is therefore the node matched in the previous step.
-            sql = "SELECT posicion FROM Descomposiciones WHERE [padre]=" & current_node & "AND [hijo]=" & id_concepto
+            sql = "SELECT posicion FROM Descomposiciones WHERE [padre]=" & current_node & " AND [hijo]=" & id_concepto
             sqlcmd = New OleDbCommand(sql, db_pmt.cnn)
             posicion = CInt(sqlcmd.ExecuteScalar) - 1
             temp_node = temp_node.Nodes(posicion)
@@ -130,13 +130,14 @@ Partial Public Class frmViewBase
 
         tvBusqueda.Nodes.Clear()
         tvBusqueda.Enabled = False
+        total_conceptos = 0
 
         Dim texto_completo As String = tbBusqueda.Text
         ' The user wildcards * and ? become the LIKE wildcards % and _, so "E0*" is searched as
         ' "E0%".
         Dim texto_codigo As String = texto_completo.Replace("*", "%").Replace("?", "_").Trim
 
-        ' A blank term returns with the results tree cleared and disabled.
+        ' A blank term returns with no results, so btBuscar_Click hides the results tree.
         If texto_codigo = "" Then
             Exit Sub
         End If
@@ -175,7 +176,10 @@ Partial Public Class frmViewBase
             Next
 
             ' When only dropped words remain, the search returns before any query is run.
-            If word_count = 0 Then Exit Sub
+            If word_count = 0 Then
+                tslEspacio.Text = ""
+                Exit Sub
+            End If
 
             listado_conceptos = "SELECT idx FROM Conceptos WHERE " & filter
         Else
@@ -219,8 +223,6 @@ Partial Public Class frmViewBase
         Dim textocorto As String
         Dim textolargo As String
 
-        total_conceptos = 0
-
         tvConceptos.Nodes.Clear()
 
         ' The SQL hits are filtered again here according to the case and whole-word options.
@@ -235,8 +237,9 @@ Partial Public Class frmViewBase
 
             If coincidir_mayusculas_minusculas Then
                 ' The code is compared with the upper-cased term, and the texts are compared with
-                ' the term exactly as typed.
-                condicion_satisfecha = codigo.Contains(texto_codigo.ToUpper) Or textocorto.Contains(texto_codigo) Or textolargo.Contains(texto_codigo)
+                ' the term exactly as typed. A term with wildcards or several words keeps the
+                ' database hit.
+                condicion_satisfecha = texto_codigo.Contains("%") Or texto_codigo.Contains("_") Or texto_codigo.Contains(" ") Or codigo.Contains(texto_codigo.ToUpper) Or textocorto.Contains(texto_codigo) Or textolargo.Contains(texto_codigo)
 
                 ' Whole-word checks are skipped when the term holds the % wildcard.
                 If condicion_satisfecha And solo_palabras_completas And Not texto_codigo.Contains("%") Then
@@ -353,6 +356,8 @@ Partial Public Class frmViewBase
             If Not mostrar_capitulos Then
                 Exit Sub
             End If
+
+            id_padre = New OleDbCommand("SELECT padre FROM Descomposiciones WHERE [hijo]=" & id_concepto, db_pmt.cnn).ExecuteScalar
 
             If id_padre = 0 Then
                 'Es un capítulo del PMT.

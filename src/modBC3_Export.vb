@@ -216,7 +216,7 @@ Module modBC3_Export
         c = pmt.GetOtrosDatos("GG", "0").Replace(",", ".").Replace("0.00", "0")
         d = pmt.GetOtrosDatos("BI", "0").Replace(",", ".").Replace("0.00", "0")
         ' BAJA is written negated. Example: a stored 5 is written as -5.
-        unidad = CStr(-1D * TDec(pmt.GetOtrosDatos("BAJA", "0")))
+        unidad = CStr(-1D * TDec(pmt.GetOtrosDatos("BAJA", "0"))).Replace(",", ".")
         e = pmt.GetOtrosDatos("IVA", "0").Replace(",", ".").Replace("0.00", "0")
 
         ' When decDRS is 3, a fixed 4 goes in the two places where decDRS is written otherwise.
@@ -360,7 +360,12 @@ Module modBC3_Export
         For conta = 0 To d.data_view.Count - 1
             id_hijo = d.data_view(conta).Item("hijo")
             c3 = pmt.Concepto(id_hijo)
-            codigo_hijo = c3.GetDataCodigo.Replace("@", "_")
+            codigo_hijo = c3.GetDataCodigo
+            If codigo_hijo.Contains("@") Then
+                codigo_hijo = codigo_hijo.Replace("@", "_") + "#"
+            ElseIf c3.esCapitulo AndAlso Not codigo_hijo.Contains("#") Then
+                codigo_hijo = codigo_hijo + "#"
+            End If
             p = pmt.Partida(d.data_view(conta).Item("idx"))
             cantidad = p.GetDataDecimal("factor")
             If cantidad = 0 Then cantidad = 1

@@ -575,12 +575,16 @@ Public Class ArchivoTests
             EnUI(Sub()
                      Respuesta = DialogResult.Yes
                      Mensajes.Clear()
+                     pmt.SetOtrosDatos("BAJA", CStr(5.5D))
                      Formas.frmMain.mnuFileExpMedReal.PerformClick()
                  End Sub)
             Esperar(300)
             Assert.Contains("Generación correcta", Mensajes.Last)
             File.Copy(bc3, otra)
             Assert.Contains("~M|", File.ReadAllText(otra))
+            ' The chapters are referred to by the codes of their ~C records, and the discount is written with a dot.
+            Assert.Contains("~D|RAIZ##|C01#\1\1\C02#\1\1\|", File.ReadAllText(otra))
+            Assert.Contains("\-5.5\", File.ReadAllText(otra).Split({vbCrLf, vbLf}, StringSplitOptions.None)(1))
             Dim ansi As String = Text.Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(otra))
             Assert.Contains("|Cimentación|", ansi)
             Assert.Contains("|Albañilería|", ansi)

@@ -303,6 +303,7 @@ Module modBC3_Import
         numero_registro = 0
         registros_leidos = 1
 
+        Try
         cadena = "~" & tipo
         cadena_aux = sr.ReadLine
         numero_linea += 1
@@ -361,8 +362,10 @@ Module modBC3_Import
             Loop Until cadena_aux = ""
         End If
 
-        sr.Close()
-        fs.Close()
+        Finally
+            sr.Close()
+            fs.Close()
+        End Try
     End Sub
 
     Public Sub NuevoRegistro(ByVal tipo As String, ByVal registro As String)
@@ -717,7 +720,7 @@ Module modBC3_Import
             decDS = decimales : pmt.SetOtrosDatos("DS", decimales.ToString)
 
             ' NO SE PROCESA SI ES ANTERIOR A FIEBDC-3/2007
-            If version_bc3 >= "FIEBDC-3/2007" Then
+            If AnioVersionBC3(version_bc3) >= 2007 Then
                 cadena_campo_D = GetRestoSubcampos(cadena_campo_D)
                 cadena_subcampo = GetSubcampo(cadena_campo_D)
                 If cadena_subcampo = "" Then                                        ' DSP
@@ -1938,9 +1941,11 @@ Module modBC3_Import
             ' 4. Crear la partida
             If es_capitulo Then
                 AddLogBC3("Error de jerarquía (padre/hijo): (" & cadena_padre & "/" & codigo_concepto & ")")
+                If pmt.GetOtrosDatos("descripParamDLL", "") <> "" Then CloseDLL()
                 Exit Sub
             ElseIf codigo_concepto = cadena_padre Then
                 AddLogBC3("Error cíclico (padre/hijo): (" & cadena_padre & "/" & codigo_concepto & ")")
+                If pmt.GetOtrosDatos("descripParamDLL", "") <> "" Then CloseDLL()
                 Exit Sub
             ElseIf concepto.esPorcentaje Then
 
@@ -2916,6 +2921,17 @@ Module modBC3_Import
         Return Nothing
     End Function
 
+    Private Function AnioVersionBC3(ByVal version As String) As Integer
+        If version Is Nothing Then Return 0
+        Dim texto As String = version
+        If texto.Contains("\") Then texto = texto.Substring(0, texto.IndexOf("\"))
+        texto = texto.Substring(texto.LastIndexOf("/") + 1).Trim
+        Dim anio As Integer
+        If Not Integer.TryParse(texto, anio) Then Return 0
+        If anio < 100 Then anio += 1900
+        Return anio
+    End Function
+
     Private Function EsUnidadObra(ByVal codigo As String) As Boolean
 
         ' Comprobar si un concepto es una unidad de obra, es decir, si aparece
@@ -3160,7 +3176,7 @@ Module modBC3_Import
 
                 concepto_bc3 = pmt.Concepto(cadena_campo)
                 Dim id_ As String = concepto_bc3.GetDataLong("idx")
-                Dim fs As FileStream
+                Dim fs As FileStream = Nothing
 
                 nombre_fichero = pmt.rutaAdjuntos & "\" & id_ & "\" & cadena_campo & ".pliego.txt"
                 CrearCarpeta(pmt.rutaAdjuntos & "\" & id_)
@@ -3172,12 +3188,14 @@ Module modBC3_Import
                     cadena_regimen_economico = GetRestoCampos(campos)
                     Do Until cadena_regimen_economico = ""
                         Dim titulo_actual As String = GetSubcampo(cadena_regimen_economico)
-                        For i As Integer = 0 To titulos_secciones.Length - 1
-                            If titulo_actual = codigos_secciones(i) Then
-                                sw.WriteLine(titulos_secciones(i))
-                                Exit For
-                            End If
-                        Next
+                        If titulos_secciones IsNot Nothing Then
+                            For i As Integer = 0 To titulos_secciones.Length - 1
+                                If titulo_actual = codigos_secciones(i) Then
+                                    sw.WriteLine(titulos_secciones(i))
+                                    Exit For
+                                End If
+                            Next
+                        End If
                         cadena_regimen_economico = GetRestoSubcampos(cadena_regimen_economico)
                         texto_seccion = GetSubcampo(cadena_regimen_economico)
                         sw.Write(texto_seccion)
@@ -3186,6 +3204,9 @@ Module modBC3_Import
                     fs.Close()
                     concepto_bc3.AñadirArchivoAdjunto(CLng(id_), nombre_fichero, BC3_Ficheros_Adjuntos.AdPliegosCondiciones, "", "")
                 Catch ex As Exception
+                    AddLogBC3("Error en registro L (" & cadena_campo & "): " & ex.Message)
+                Finally
+                    If fs IsNot Nothing Then fs.Close()
                 End Try
             End If
         End If
@@ -3292,7 +3313,7 @@ Module modBC3_Import
         Select Case campo
             Case "DN", "DD" : Return TotalDecimalesRegistroM(campo, campos)
             Case "DS", "DR", "DRS", "DRC", "DFS" : Return TotalDecimalesRegistroD(campo, campos)
-            Case "DC", "DUO", "DIC" : Return TotalDecimalesRegistroC(campo, campos)
+            Case "DC", "DUO", "DES", "DI", "DIC" : Return TotalDecimalesRegistroC(campo, campos)
         End Select
 
         Return 0

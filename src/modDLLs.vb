@@ -260,13 +260,17 @@ Module modDLLs
             Marshal.Copy(lista_opciones, 0, ptrOpcL, lista_opciones.Count)
             Dim res As Integer = CInt(API_Function("BdcCalcula", GetType(SelfBdcCalcula), args))
             If res = -1 Then
+                Marshal.FreeHGlobal(ptrOpcL)
+                Marshal.FreeHGlobal(ptrCodigo)
                 Return ""
             End If
             Dim ptrCod As IntPtr
             args = New Object() {ptrOrden}
             ptrCod = API_Function("BdcCodigo", GetType(SelfBdcCodigo), args)
+            Marshal.FreeHGlobal(ptrOpcL)
             ptrOpcL = ptrCod
             BDC_CodigoBEDEC = Marshal.PtrToStringAnsi(ptrOpcL)
+            Marshal.FreeHGlobal(ptrCodigo)
 
         Catch ex As Exception
             BDC_CodigoBEDEC = ""
@@ -296,7 +300,7 @@ Module modDLLs
 
             args = New Object() {ptrOrden, ptrErr}
             err = CInt(API_Function("BdcError", GetType(SelfBdcError), args))
-            BDC_Error = Marshal.PtrToStringAnsi(ptrErr)
+            BDC_Error = Marshal.PtrToStringAnsi(CType(args(1), IntPtr))
         Catch ex As Exception
             BDC_Error = ""
         End Try
@@ -317,7 +321,7 @@ Module modDLLs
             API_Function("BdcCalcula", GetType(SelfBdcCalcula), args)
             args = New Object() {ptrOrden, ptrOpcL}
             err = CStr(API_Function("BdcError", GetType(SelfBdcError), args))
-            BDC_ErrorBEDEC = Marshal.PtrToStringAnsi(ptrOpcL)
+            BDC_ErrorBEDEC = Marshal.PtrToStringAnsi(CType(args(1), IntPtr))
         Catch ex As Exception
             BDC_ErrorBEDEC = ""
         End Try
@@ -327,7 +331,7 @@ Module modDLLs
         Try
             Dim args() As Object = Nothing
             Dim ptrCodigo As IntPtr = Marshal.StringToHGlobalAnsi(codigo)
-            Dim opcl As IntPtr = Marshal.AllocHGlobal(12)
+            Dim opcl As IntPtr = Marshal.AllocHGlobal(24)
             args = New Object() {ptrCodigo, opcl}
             Dim ptrOrden As IntPtr = API_Function("BdcDecodifica", GetType(SelfBdcDecodifica), args)
 
@@ -361,7 +365,7 @@ Module modDLLs
         Try
             Dim args() As Object = Nothing
             Dim ptrCodigo As IntPtr = Marshal.StringToHGlobalAnsi(codigo)
-            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(12)
+            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(24)
             args = New Object() {ptrCodigo, ptrOpcL}
             Dim ptrOrden As IntPtr = API_Function("BdcDecodifica", GetType(SelfBdcDecodifica), args)
 
@@ -410,7 +414,7 @@ Module modDLLs
         Try
             Dim args() As Object = Nothing
             Dim ptrCodigo As IntPtr = Marshal.StringToHGlobalAnsi(codigo)
-            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(12)
+            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(24)
             args = New Object() {ptrCodigo, ptrOpcL}
             Dim ptrOrden As IntPtr = API_Function("BdcDecodifica", GetType(SelfBdcDecodifica), args)
             Dim ptrUni As IntPtr
@@ -449,7 +453,7 @@ Module modDLLs
         Try
             Dim args() As Object = Nothing
             Dim ptrCodigo As IntPtr = Marshal.StringToHGlobalAnsi(codigo)
-            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(12)
+            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(24)
             args = New Object() {ptrCodigo, ptrOpcL}
             Dim ptrOrden As IntPtr = API_Function("BdcDecodifica", GetType(SelfBdcDecodifica), args)
 
@@ -487,7 +491,7 @@ Module modDLLs
         Try
             Dim args() As Object = Nothing
             Dim ptrCodigo As IntPtr = Marshal.StringToHGlobalAnsi(codigo)
-            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(12)
+            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(24)
             args = New Object() {ptrCodigo, ptrOpcL}
             Dim ptrOrden As IntPtr = API_Function("BdcDecodifica", GetType(SelfBdcDecodifica), args)
 
@@ -525,7 +529,7 @@ Module modDLLs
         Try
             Dim args() As Object = Nothing
             Dim ptrCodigo As IntPtr = Marshal.StringToHGlobalAnsi(codigo)
-            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(12)
+            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(24)
             args = New Object() {ptrCodigo, ptrOpcL}
             Dim ptrOrden As IntPtr = API_Function("BdcDecodifica", GetType(SelfBdcDecodifica), args)
 
@@ -612,7 +616,7 @@ Module modDLLs
         Try
             Dim args() As Object = Nothing
             Dim ptrCodigo As IntPtr = Marshal.StringToHGlobalAnsi(codigo)
-            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(12)
+            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(24)
             args = New Object() {ptrCodigo, ptrOpcL}
             Dim ptrOrden As IntPtr = API_Function("BdcDecodifica", GetType(SelfBdcDecodifica), args)
 
@@ -660,7 +664,7 @@ Module modDLLs
         Try
             Dim args() As Object = Nothing
             Dim ptrCodigo As IntPtr = Marshal.StringToHGlobalAnsi(codigo)
-            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(12)
+            Dim ptrOpcL As IntPtr = Marshal.AllocHGlobal(24)
             args = New Object() {ptrCodigo, ptrOpcL}
             Dim ptrOrden As IntPtr = API_Function("BdcDecodifica", GetType(SelfBdcDecodifica), args)
 
@@ -859,6 +863,7 @@ Module modDLLs
                 End While
             End While
         Catch ex As Exception
+            AddLog("modDLLs.GenerarCombinaciones: " & ex.Message)
         End Try
     End Sub
 
@@ -921,6 +926,7 @@ Module modDLLs
 
             sw.Close()
             fs.Close()
+            CloseDLL()
 
             frmMain.DesactivarBarraProgreso()
             frmMain.Cursor = Windows.Forms.Cursors.Default

@@ -244,6 +244,19 @@ Partial Module modExpressions
                 ElseIf lista_tokens(pos).tipo = 1 AndAlso lista_tokens(pos).subtipo = 1 Then
                     '-
                     If pos = 0 Or pos = total_tokens - 1 Then error_en_expresion = True : Exit Function
+                    If lista_tokens(pos - 1).tipo = 1 AndAlso lista_tokens(pos - 1).subtipo >= 5 Then
+                        'Signo negativo tras un operador de comparación
+                        If lista_tokens(pos + 1).tipo <> 3 Then
+                            error_en_expresion = True : Exit Function
+                        End If
+                        lista_tokens(pos + 1).valor = -lista_tokens(pos + 1).valor
+                        'Eliminación del signo
+                        For i = pos + 1 To total_tokens - 1
+                            lista_tokens(i - 1) = lista_tokens(i)
+                        Next
+                        total_tokens -= 1
+                        Continue Do
+                    End If
                     If lista_tokens(pos - 1).tipo <> 3 Or (lista_tokens(pos + 1).tipo <> 3 And lista_tokens(pos + 1).tipo <> 1) Then
                         error_en_expresion = True : Exit Function
                     End If
@@ -454,10 +467,14 @@ Partial Module modExpressions
                                 If modo = "REAL" Then
                                     consulta = "SELECT descripcion FROM LineasMedicion WHERE [tipo]=3 AND [partida]=" & idx_partida_padre
                                     dta = New System.Data.OleDb.OleDbDataAdapter(consulta, pmt.cnn)
+                                    If dts.Tables.Contains("LineasMedicion") Then dts.Tables("LineasMedicion").Clear()
+                                    dta.Fill(dts, "LineasMedicion")
                                     dv_descomposicion_hijo = New System.Data.DataView(dts.Tables("LineasMedicion"))
                                 Else
                                     consulta = "SELECT descripcion FROM LineasCertificacion WHERE [tipo]=3 AND [partida]=" & idx_partida_padre
                                     dta = New System.Data.OleDb.OleDbDataAdapter(consulta, pmt.cnn)
+                                    If dts.Tables.Contains("LineasCertificacion") Then dts.Tables("LineasCertificacion").Clear()
+                                    dta.Fill(dts, "LineasCertificacion")
                                     dv_descomposicion_hijo = New System.Data.DataView(dts.Tables("LineasCertificacion"))
                                 End If
 

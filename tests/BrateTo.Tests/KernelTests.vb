@@ -29,6 +29,7 @@ Public Class KernelTests
         Assert.True(modExpressions.EvaluarExpresionBooleana("[S>100]&[T<5]", 150D, 3D))
         Assert.False(modExpressions.EvaluarExpresionBooleana("[S>100]&[T<5]", 150D, 7D))
         Assert.True(modExpressions.EvaluarExpresionBooleana("[S>100]|[T<5]", 50D, 3D))
+        Assert.True(modExpressions.EvaluarExpresionBooleana("[S>-1]&[T<-2]", 5D, -3D))
         Assert.False(modVarTypes.error_en_expresion)
     End Sub
 

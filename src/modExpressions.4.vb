@@ -69,6 +69,9 @@ Partial Module modExpressions
                     ' Bracketed text is a numeric condition; its True/False result is stored like
                     ' any other value.
                     lista_tokenBools(pos).valor = EvaluarExpresionCondicional(lista_tokenBools(pos).codigo, superficie, medicion_tipo)
+                    If error_en_expresion Then
+                        Return False
+                    End If
 
                 End If
 
@@ -226,6 +229,10 @@ Partial Module modExpressions
                             pos_tokenActual += 1
                             token = New TokenBool
                             estado = 0
+                        ElseIf CStr(car) = " " Then
+                            '(ignoramos todos los espacios)
+                        Else
+                            estado = 9
                         End If
                         intermedio = intermedio.Substring(1)
                     Case 3
@@ -272,7 +279,7 @@ Partial Module modExpressions
                             lista_tokenBools(pos_tokenActual) = token
                             pos_tokenActual += 1
                             token = New TokenBool
-                            estado = 0
+                            estado = 2
                         Else
                             token.codigo &= car
                         End If

@@ -39,6 +39,8 @@ Public Class KernelTests
         Assert.True(modVarTypes.error_en_expresion)
         Assert.False(modExpressions.EvaluarExpresionCondicional("(S>1)", 5D, 0D))
         Assert.True(modVarTypes.error_en_expresion)
+        Assert.False(modExpressions.EvaluarExpresionBooleana("[S>100][T<5]", 150D, 7D))
+        Assert.True(modVarTypes.error_en_expresion)
     End Sub
 
     ' J10: the budget as opened is kept and Help - Recover copies it back after later changes.

@@ -415,8 +415,9 @@ Partial Module modExpressions
             Next
 
         Catch ex As Exception
-            ' The exception is only logged. Tokens already resolved keep their values.
+            ' The exception is logged and flags the expression as erroneous. Tokens already resolved keep their values.
             AddLog("modExpressions.ProcesarVariablesParametricas: " & ex.Message)
+            error_en_expresion = True
         End Try
 
 

@@ -168,9 +168,10 @@ Partial Module modExpressions
             Next
 
         Catch exc As Exception
-            ' Only the message is logged. Tokens before the failing one are already rewritten;
-            ' later ones keep their original type.
+            ' The message is logged and the expression is flagged as erroneous. Tokens before
+            ' the failing one are already rewritten; later ones keep their original type.
             AddLog("modExpressions.ProcesarVariablesTextoSustitucion: " & exc.Message)
+            error_en_expresion = True
         End Try
 
     End Sub

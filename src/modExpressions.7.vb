@@ -124,7 +124,7 @@ Partial Module modExpressions
                     ElseIf expresionaux.StartsWith("PI") Then
                         token_aux.tipo = 6
                         token_aux.subtipo = 0
-                        lectura_numero = 3.1415926
+                        lectura_numero = PI
                         token_aux.valor_decimal = TDec(lectura_numero.ToString)
                         ' The array grows by one slot for each token, so ind_tok is always both
                         ' the next free index and the running count.
@@ -361,8 +361,8 @@ Partial Module modExpressions
                             expresionaux = expresionaux.Substring(1)
                         ' The character that ends a number is not consumed here. State 0 reads it
                         ' again on the next pass and emits it as its own token. Any other
-                        ' follower, such as a comma or a comparison, switches to the error state.
-                        Case "(", ")", "+", "-", "*", "/", "^", " "
+                        ' follower, such as a letter or a quote, switches to the error state.
+                        Case "(", ")", "+", "-", "*", "/", "^", " ", ",", "@", "&", "!", "<", ">", "=", "«", "»", "±"
                             token_aux.valor_decimal = TDec(token_aux.codigo)
                             ReDim Preserve lista_tokens(ind_tok)
                             lista_tokens(ind_tok) = token_aux
@@ -377,7 +377,7 @@ Partial Module modExpressions
                         Case "0", "1", "2", "3", "4", "5", "6", "7", "8", "9"
                             token_aux.codigo = token_aux.codigo & intcaracteracual
                             expresionaux = expresionaux.Substring(1)
-                        Case "(", ")", "+", "-", "*", "/", "^", " "
+                        Case "(", ")", "+", "-", "*", "/", "^", " ", ",", "@", "&", "!", "<", ">", "=", "«", "»", "±"
                             token_aux.valor_decimal = TDec(token_aux.codigo)
                             ReDim Preserve lista_tokens(ind_tok)
                             lista_tokens(ind_tok) = token_aux
@@ -416,10 +416,10 @@ Partial Module modExpressions
                     expresionaux = expresionaux.Substring(1)
                 End If
             End While
-            ' States 1, 2 and 9 at the end of input mean a dangling % or $, an unclosed quote, or
-            ' an earlier error. States 3 and 4 mean the text ended in the middle of a number,
-            ' which has had no terminator to emit it yet.
-            If estado = 1 Or estado = 2 Or estado = 9 Then
+            ' States 1, 2, 5 and 9 at the end of input mean a dangling % or $, an unclosed quote,
+            ' an unclosed function call, or an earlier error. States 3 and 4 mean the text ended
+            ' in the middle of a number, which has had no terminator to emit it yet.
+            If estado = 1 Or estado = 2 Or estado = 5 Or estado = 9 Then
                 error_en_expresion = True
             ElseIf estado = 3 Or estado = 4 Then
                 ' The number is flushed here, so the count returned includes it.

@@ -70,9 +70,8 @@ Partial Module modExpressions
                             'plantilla la constante de modelo estaría dentro de una cadena.
                             estado = 0
                         Else
-                            resultado = resultado & "+" & """"
-                            temp_exp = temp_exp.Substring(1)
-                            estado = 0 'si no se encuentra una letra inmediatamente despues del % entonces se asume que es un error
+                            resultado = resultado & "%"
+                            estado = 0 'si no se encuentra una letra inmediatamente despues del % entonces se copia el % como texto
                         End If
                     End If
                 ElseIf estado = 3 Then

@@ -63,7 +63,9 @@ Partial Module modExpressions
 
                             ' With no matching row ExecuteScalar returns Nothing, which converts
                             ' to 0 here; with several rows only the first idx is used.
-                            idxPartida = cmd.ExecuteScalar
+                            Using cmd
+                                idxPartida = cmd.ExecuteScalar
+                            End Using
 
                             If idxPartida = 0 Then
                                 lista_tokens(i).valor = Nothing

@@ -292,7 +292,7 @@ Public Class clsLineasCertificacion
                                 linea_c.SetDataDecimal("longitud", longitudRef)
                             End If
                         End If
-                        If contieneReferenciaCiclica(rutaRef, codigo_partida, "REAL") Then
+                        If contieneReferenciaCiclica(rutaRef, codigo_partida, "CERT") Then
                             linea_c.SetDataString("descripcion", "_error_en_referencia_")
                             linea_c.SetDataInteger("tipo", 0)
                             parcial = 0

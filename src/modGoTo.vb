@@ -80,6 +80,7 @@ Module modGoTo
         ' Routes are rebuilt from scratch: ids and positions, both in "/a/b/" form.
         ruta_grid1 = "/"
         ruta_pos1 = "/"
+        ruta_grid2 = ruta_concepto
 
         ' Leading chapters are placed in grid1; the walk stops at the first node that is not a
         ' chapter.
@@ -242,7 +243,7 @@ Module modGoTo
         Dim historia_goto, ruta_goto As String
         Dim cpt As clsConcepto
         Dim id_concepto As Long
-        Dim mnu As ToolStripLabel
+        Dim mnu As ToolStripMenuItem
 
         historia_goto = pmt.GetOtrosDatos("historicoGoto", "/")
 
@@ -251,7 +252,7 @@ Module modGoTo
 
         Do Until historia_goto = "/"
 
-            mnu = New ToolStripLabel
+            mnu = New ToolStripMenuItem
             ruta_goto = GetFirstNode(historia_goto)
 
             ' Codes that no longer exist are dropped on load.
@@ -260,7 +261,7 @@ Module modGoTo
                 id_concepto = cpt.GetDataLong("idx")
                 mnu.Tag = id_concepto
                 mnu.Text = ruta_goto
-                mnu.Visible = False
+                mnu.Visible = True
                 ' Inserting at the top reverses the saved order back to A,B,C.
                 frmMain.mnuEditGoToHistory.DropDownItems.Insert(0, mnu)
             End If

@@ -110,7 +110,7 @@ Partial Module modReports
             da.Fill(ds, "CapitulosUnitarios")
             dv = New DataView(ds.Tables("CapitulosUnitarios"))
         Catch ex As Exception
-            sqlW = "SELECT codigo FROM Conceptos WHERE [tipo] LIKE '%U%' ORDER BY codigo"
+            sqlW = "SELECT idx FROM Conceptos WHERE [tipo] LIKE '%U%' ORDER BY codigo"
             cmd = New OleDbCommand(sqlW, db_pmt.cnn)
             da = New OleDbDataAdapter(cmd)
             ds = New DataSet

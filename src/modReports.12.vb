@@ -167,7 +167,7 @@ Partial Module modReports
 
                 concepto = pmt.Concepto(order_id)
                 codigo = concepto.GetDataCodigo()
-                nombre = concepto.GetDataTextoCorto()
+                nombre = TLeft(concepto.GetDataTextoCorto(), 100)
                 If tipo_listado = "REAL" Then
                     precio = partida.GetDataDecimal("imp_real")
                 Else
@@ -432,7 +432,7 @@ Partial Module modReports
                 End If
 
                 If esta_seleccionando Then
-                    nombre = concepto.GetDataTextoCorto
+                    nombre = TLeft(concepto.GetDataTextoCorto, 100)
                     sql = "INSERT INTO PartidasCapitulos(idCap, capitulo, partida, textocorto, esCap, ud, prof, id) VALUES(" & _
                         "'-', ?, ?, ?, True, 'tit', " & CStr(prof) & ", " & _
                         CStr(id) & _

@@ -225,7 +225,7 @@ Partial Module modReports
             Next i
 
             ' terminamos la barra de progreso
-            frmMain.AsignarPorcentajeProgreso((capitulo_final - capitulo_inicial) + 1)
+            frmMain.AsignarPorcentajeProgreso(data_view.Count * 100)
             frmMain.txtInfo.Text = ""
             My.Application.DoEvents()
 
@@ -388,7 +388,7 @@ Partial Module modReports
                     & 0 & ", " & id & ", '" & "', '')"
             cmd = New System.Data.OleDb.OleDbCommand(sqlquery, informe_cnn)
             cmd.Parameters.AddWithValue("@idCap", aux)
-            cmd.Parameters.AddWithValue("@capitulo", If(capitulo_hijo, ""))
+            cmd.Parameters.AddWithValue("@capitulo", If(capitulo_padre, ""))
             cmd.ExecuteNonQuery()
         End If
 

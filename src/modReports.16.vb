@@ -110,7 +110,7 @@ Partial Module modReports
 							' chapters, not from A's partida.
 							Dim sql_con As String = "SELECT idx FROM Descomposiciones WHERE [padre]=" & pmtB_idx_conc & " AND [hijo]=" & idx_conc_pmtB
 							Dim cmd_con As New OleDb.OleDbCommand(sql_con, pmtB.cnn)
-							Dim idx_partida As Long = TLng(cmd_con.ExecuteScalar.ToString)
+							Dim idx_partida As Long = TLng(If(cmd_con.ExecuteScalar, 0).ToString)
 							' A non-positive index is treated as the link being absent, so B
 							' contributes 0.
 							If idx_partida > 0 Then
@@ -142,7 +142,7 @@ Partial Module modReports
 								
 								Dim sql_con As String = "SELECT idx FROM Descomposiciones WHERE [padre]=" & pmtC_idx_conc & " AND [hijo]=" & idx_conc_pmtC
 								Dim cmd_con As New OleDb.OleDbCommand(sql_con, pmtC.cnn)
-								Dim idx_partida As Long = TLng(cmd_con.ExecuteScalar.ToString)
+								Dim idx_partida As Long = TLng(If(cmd_con.ExecuteScalar, 0).ToString)
 								If idx_partida > 0 Then
 									
 									Dim partidaEnC As clsPartida = pmtC.Partida(idx_partida)
@@ -269,7 +269,7 @@ Partial Module modReports
 										
 										Dim sql_con As String = "SELECT idx FROM Descomposiciones WHERE [padre]=" & pmtC_idx_conc & " AND [hijo]=" & idx_conc_pmtC
 										Dim cmd_con As New OleDb.OleDbCommand(sql_con, pmtC.cnn)
-										Dim idx_partida As Long = TLng(cmd_con.ExecuteScalar.ToString)
+										Dim idx_partida As Long = TLng(If(cmd_con.ExecuteScalar, 0).ToString)
 										If idx_partida > 0 Then
 											
 											Dim partidaEnC As clsPartida = pmtC.Partida(idx_partida)

@@ -211,7 +211,7 @@ Partial Module modReports
 
                 If a Then
 
-                    texto_corto = c.GetDataTextoCorto()
+                    texto_corto = TLeft(c.GetDataTextoCorto(), 100)
                     Dim StrSQL As String
                     ' Chapter rows use '-' as idCap and 'tit' as ud. The end row uses 'tot'.
                     StrSQL = "INSERT INTO PartidasCapitulos(idCap, capitulo, partida, textocorto, importe, esCap, ud, prof, id) VALUES('-', ?, ?, ?, '" & m & "', True, 'tit', " & prof & ", " & id & ")"
@@ -285,6 +285,7 @@ Partial Module modReports
                 ' they do not advance sub_id.
                 If codigo.Contains("@") Then
                     a = False
+                    If tipo_listado = "REAL" Then m = partida.GetDataDecimal("imp_real") Else m = partida.GetDataDecimal("imp_tipo")
                     texto_corto = c.GetDataTextoCorto()
                     Dim StrSQL As String
                     StrSQL = "INSERT INTO PartidasCapitulos(idCap, capitulo, partida, textocorto, importe, esCap, ud, prof, id) VALUES('-', ?, ?, ?, '" & m & "', True, 'tit', " & prof & ", " & id & ")"

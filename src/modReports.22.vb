@@ -10,7 +10,7 @@ Partial Module modReports
     ''' Recursively builds one HTML table with the pictures attached to the children of
     ''' capitulo_hijo. Sub-chapters are descended into through the same function. sub_id and id are
     ''' shared counters that advance for every child, across the whole recursion. Returns "" when
-    ''' this level emitted no picture.
+    ''' neither this level nor any sub-chapter emitted a picture.
     ''' </summary>
     Private Function Listado_Imagenes_Capitulo(ByVal capitulo_padre As String, ByVal capitulo_hijo As String, ByVal pos_cap_padre As Long, ByRef sub_id As Integer, ByVal prof As Integer, ByRef id As Long, ByVal inicio_progreso As Integer, ByVal fin_progreso As Integer) As String
         Dim c_hijo As clsConcepto
@@ -31,6 +31,7 @@ Partial Module modReports
         Dim i As Integer
         Dim s As String
         Dim num_img As Integer = 0
+        Dim con_anidados As Boolean = False
 
         Listado_Imagenes_Capitulo = ""
 
@@ -352,6 +353,7 @@ Partial Module modReports
                     Listado_Imagenes_Capitulo &= "<FONT style=[']font-family:tahoma;font-size:14;font-weight:bold[']>[=]"
                     Listado_Imagenes_Capitulo &= codigo_hijo & " " & texto_imagen & "</FONT><BR><BR>[=]"
                     Listado_Imagenes_Capitulo &= s
+                    con_anidados = True
                 End If
 
             End If
@@ -370,9 +372,9 @@ Partial Module modReports
             Listado_Imagenes_Capitulo &= "</TABLE>[=]"
         End If
 
-        ' Only pictures found at this level count. A chapter whose pictures are all in
-        ' sub-chapters returns empty, and the nested blocks appended above are dropped with it.
-        If num_img = 0 Then Return ""
+        ' Pictures at this level and nested blocks appended above both count. A chapter whose
+        ' pictures are all in sub-chapters keeps those nested blocks.
+        If num_img = 0 AndAlso Not con_anidados Then Return ""
 
         Return Listado_Imagenes_Capitulo
 

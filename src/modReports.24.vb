@@ -92,7 +92,7 @@ Partial Module modReports
                 ' A sub-chapter gets its own slice, from its start up to the next child's start;
                 ' 40 to 50 in the example above.
                 Dim to_sub As Integer = from_progreso + Floor((i + 1) * progreso_linea)
-                sub_capitulo = Listado_Imagenes_Capitulo(capitulo_padre, codigo_concepto, pos_cap_padre, sub_id, prof + 1, id, posicion, to_sub)
+                sub_capitulo = Listado_ComparativaTextos_Capitulo(capitulo_padre, codigo_concepto, pos_cap_padre, sub_id, prof + 1, id, posicion, to_sub)
                 ' The sub-chapter heading is written only when its content is not empty.
                 If sub_capitulo <> "" Then
                     tabla_precios &= "<FONT style=[']font-family:tahoma;font-size:14;font-weight:bold[']>[=]"

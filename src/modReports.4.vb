@@ -147,6 +147,9 @@ Partial Module modReports
                         Else
                             cert = c.Descomposicion.CalcularSumaFiltro("imp_cert")
                         End If
+                    Else
+                        simp = 0
+                        cert = 0
                     End If
 
                     orden = pt.GetDataPosicion

@@ -121,7 +121,7 @@ Partial Module modReports
 
                 concepto = pmt.Concepto(hijo)
                 codigo = concepto.GetDataCodigo
-                textocorto = concepto.GetDataTextoCorto
+                textocorto = TLeft(concepto.GetDataTextoCorto, 100)
 
                 imp_real = p.GetDataDecimal("imp_real")
                 imp_cert = p.GetDataDecimal("imp_cert")
@@ -333,7 +333,7 @@ Partial Module modReports
             codigo = concepto.GetDataCodigo
             frmMain.txtInfo.Text = capitulo_hijo & "." & codigo
             If concepto.esCapitulo Then
-                textocorto = concepto.GetDataTextoCorto
+                textocorto = TLeft(concepto.GetDataTextoCorto, 100)
                 imp_real = p.GetDataDecimal("imp_real")
                 imp_cert = p.GetDataDecimal("imp_cert")
                 ' Title rows carry no amounts and are marked with ud 'tit'. The matching total

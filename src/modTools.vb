@@ -944,12 +944,12 @@ Module modTools
         txt = Replace(txt, "&#218;", "Ú")
         txt = Replace(txt, "&#183;", "·")
         txt = Replace(txt, "%20", " ")
-        ' "&amp;" is decoded after the other entities, so "&amp;lt;" ends up as the literal "&lt;"
-        ' rather than "<".
-        txt = Replace(txt, "&amp;", "&")
         txt = Replace(txt, "&#231;", "ç")
         txt = Replace(txt, "&#199;", "Ç")
         txt = Replace(txt, "&quot;", Chr(34))
+        ' "&amp;" is decoded after the other entities, so "&amp;lt;" ends up as the literal "&lt;"
+        ' rather than "<".
+        txt = Replace(txt, "&amp;", "&")
         HTMLdecode = txt
     End Function
 
@@ -1205,10 +1205,10 @@ Module modTools
             Else
                 If T_Letras = "" Then
                     esValidaCelda = False
-                    Exit Function
+                    Exit While
                 ElseIf celda = "" Then
                     esValidaCelda = False
-                    Exit Function
+                    Exit While
                 End If
                 Exit While
             End If
@@ -1221,13 +1221,12 @@ Module modTools
             If Asc(letra) >= 48 And Asc(letra) <= 57 Then
                 T_Numeros &= letra
             Else
-                If T_Numeros = "" Then
-                    esValidaCelda = False
-                    Exit Function
-                End If
+                esValidaCelda = False
+                Exit While
             End If
             celda = celda.Substring(1)
         End While
+        If T_Numeros = "" And T_Letras <> "" Then esValidaCelda = False
 
         If esValidaCelda = False Then
             MessageBox.Show("Error en los datos introducidos, " & _
@@ -1259,6 +1258,7 @@ Module modTools
                 textoSalida &= textoTrabajo.Substring(0, primer_corchete)
                 textoTrabajo = textoTrabajo.Substring(primer_corchete)
                 ultimo_corchete = textoTrabajo.IndexOf(">") + 1
+                If ultimo_corchete = 0 Then Exit Do
                 textoTrabajo = textoTrabajo.Substring(ultimo_corchete)
             Loop
             textoSalida &= textoTrabajo
@@ -1285,6 +1285,7 @@ Module modTools
                 textoSalida &= textoTrabajo.Substring(0, primer_corchete)
                 textoTrabajo = textoTrabajo.Substring(primer_corchete)
                 ultimo_corchete = textoTrabajo.IndexOf(">") + 1
+                If ultimo_corchete = 0 Then Exit Do
                 textoTrabajo = textoTrabajo.Substring(ultimo_corchete)
             Loop
             textoSalida &= textoTrabajo

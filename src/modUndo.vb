@@ -71,6 +71,7 @@ Module modUndo
                         ' A backup restore replaces the whole file and sets the counters and
                         ' buttons itself. The renumbering and grid restore below are skipped.
                         RestoreUndoBackupPMT(data_row)
+                        grabar_deshacer = True
                         frmMain.DesactivarBarraProgreso()
                         frmMain.Cursor = Cursors.Default
                         Exit Sub
@@ -204,6 +205,7 @@ Module modUndo
                         ' A backup restore sets the counters and buttons itself, so the rest of
                         ' this routine is skipped.
                         RestoreRedoBackupPMT(data_row)
+                        grabar_deshacer = True
                         frmMain.DesactivarBarraProgreso()
                         frmMain.Cursor = Cursors.Default
                         Exit Sub
@@ -1292,12 +1294,12 @@ Module modUndo
                 End If
 
                 'Cambiamos el concepto al que hacen referencia los adjuntos
-                Dim consulta As String = "UPDATE Adjuntos SET id_concepto=-" & idx & " WHERE id_concepto=-" & idx
+                Dim consulta As String = "UPDATE Adjuntos SET id_concepto=-" & idx & " WHERE id_concepto=" & idx
                 pmt.Ejecutar(consulta)
 
                 'Cambiamos el nombre de la carpeta de archivos
-                Dim ruta As String = pmt.rutaAdjuntos & "\-" & idx
-                RenombrarCarpeta(ruta, idx.ToString)
+                Dim ruta As String = pmt.rutaAdjuntos & "\" & idx
+                RenombrarCarpeta(ruta, "-" & idx.ToString)
 
             Case "Adjuntos"
                 Dim idx As Long = GetValueXML(campos, "idx")

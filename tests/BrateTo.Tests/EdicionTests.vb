@@ -324,6 +324,41 @@ Public Class EdicionTests
         End Try
     End Sub
 
+    ' J26: P02, with a file attached, deleted from the grid, undone and redone: the redo takes the
+    ' attachment from it again, as the delete did.
+    <Fact>
+    Public Sub Deshacer_y_rehacer_el_borrado_de_una_partida_con_adjunto()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        File.WriteAllText(Path.Combine(dir, "plano.txt"), "plano")
+        Try
+            EnUI(Sub()
+                     AbrirObra(dir)
+                     EntrarEn("C01")
+                     Dim idx As Long = pmt.Concepto("P02").GetDataLong("idx")
+                     pmt.Concepto("P02").AñadirArchivoAdjunto(0, Path.Combine(dir, "plano.txt"), 0, "plano", "")
+                     Dim adjuntos = Function(id As Long) As Integer
+                                        Dim cuenta = pmt.cnn.CreateCommand()
+                                        cuenta.CommandText = "SELECT COUNT(*) FROM Adjuntos WHERE id_concepto=" & id
+                                        Return CInt(cuenta.ExecuteScalar())
+                                    End Function
+                     Assert.Equal(1, adjuntos(idx))
+                     Dim g = Formas.frmGrid1.FlexGrid
+                     g.Select(Filas("P02"), g.Cols("codigo").Index, True)
+                     Respuesta = DialogResult.Yes
+                     g.Focus()
+                     Formas.frmMain.mnuEditDelete.PerformClick()
+                     Assert.Equal({0, 1}, {adjuntos(idx), adjuntos(-idx)})
+                     Formas.frmMain.mnuEditUndo.PerformClick()
+                     Assert.Equal({1, 0}, {adjuntos(idx), adjuntos(-idx)})
+                     Formas.frmMain.mnuEditRedo.PerformClick()
+                     Assert.Equal({0, 1}, {adjuntos(idx), adjuntos(-idx)})
+                 End Sub)
+        Finally
+            Cerrar()
+        End Try
+    End Sub
+
     ' J27: P01 moved from C01 to C02 with "Mover a ...".
     <Fact>
     Public Sub Mover_partida_a_otro_capitulo()

@@ -64,9 +64,9 @@ Partial Module modWeb
 
                     nombreArchivoMarco = concepto02.GetDataTextoCorto()
                     If nombreArchivoMarco.Contains("(") Then
-                        ' This drops the "(" and the character before it, assumed to be a space.
+                        ' This drops the "(" with everything after it, and any spaces before it.
                         ' "Limitada (SL)" gives the folder "Limitada".
-                        rutaTipoEmpresa = rutaCarpetaEmpresa & "\" & nombreArchivoMarco.Substring(0, nombreArchivoMarco.IndexOf("(") - 1)
+                        rutaTipoEmpresa = rutaCarpetaEmpresa & "\" & nombreArchivoMarco.Substring(0, nombreArchivoMarco.IndexOf("(")).TrimEnd()
                     Else
                         rutaTipoEmpresa = rutaCarpetaEmpresa & "\" & nombreArchivoMarco
                     End If
@@ -243,10 +243,16 @@ Partial Module modWeb
             ' An exception ends the whole generation after logging. Folders already created
             ' remain, and the next run refuses until they are deleted.
             AddLog("modWeb.CrearIndices_Pymes: " & ex.Message)
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+            MessageBox.Show("Error durante la generación: " & ex.Message, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
     Public Sub CrearIndices_Directorio()
+        Dim flujoArchivo As FileStream = Nothing
+        Dim stringWriter As StreamWriter = Nothing
+        Dim conexion As OleDb.OleDbConnection = Nothing
         Try
             Dim referencia, referencias() As String
             Dim referenciaEmpresa As String
@@ -257,8 +263,6 @@ Partial Module modWeb
             Dim nombreEmpresa, sectorEmpresa, direccionEmpresa, webEmpresa As String
             Dim rutaDirectorio, rutaCapituloCompleto As String
             Dim origen As String
-            Dim flujoArchivo As FileStream
-            Dim stringWriter As StreamWriter
             Dim listadoEmpresas As String
             Dim listadoCapitulo As String
             Dim contenidoFichero As String
@@ -267,7 +271,6 @@ Partial Module modWeb
             Dim comando As OleDb.OleDbCommand
             Dim codigoCapitulo As String
             Dim nombreCapitulo As String
-            Dim conexion As OleDb.OleDbConnection
             Dim consulta As String
 
             'leemos el archivo
@@ -306,13 +309,13 @@ Partial Module modWeb
 
             'colocamos empezamos creando los listados individuales
             'creamos los directorios
-            rutaDirectorio = origen.Replace("\directorio.mdb", "\Contenido\")
-            ' Replace is case-sensitive. The file must be named exactly "directorio.mdb" for the
-            ' Contenido folder and the output paths to differ from the database path.
+            rutaDirectorio = Path.Combine(Path.GetDirectoryName(origen), "Contenido") & "\"
+            ' The Contenido folder and the output paths are built from the database's folder, so
+            ' they differ from the database path whatever the file is named.
             CrearCarpeta(rutaDirectorio)
 
             'colocamos cada archivo dentro
-            rutaCapituloCompleto = origen.Replace("directorio.mdb", "directorio_empresas_completo.html")
+            rutaCapituloCompleto = Path.Combine(Path.GetDirectoryName(origen), "directorio_empresas_completo.html")
             contenidoFichero = ""
             ' Markers stand in for tab, double quote and line break until the replacement further
             ' down.
@@ -361,7 +364,7 @@ Partial Module modWeb
 
             'PARTE DOS.- CREACIÓN DEL FICHERO DE BÚSQUEDAS
             'Obtenemos la lista de todas las empresas
-            rutaFichero = origen.Replace("directorio.mdb", "indexar_empresas.sql")
+            rutaFichero = Path.Combine(Path.GetDirectoryName(origen), "indexar_empresas.sql")
             ' The script file is replaced in the same way as the HTML page.
             flujoArchivo = New FileStream(rutaFichero, FileMode.Create, FileAccess.Write)
             flujoArchivo.Close()
@@ -432,6 +435,12 @@ Partial Module modWeb
             MessageBox.Show("Creado directorio empresas", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
             AddLog("modWeb.CrearIndices_Directorio: " & ex.Message)
+            If stringWriter IsNot Nothing Then stringWriter.Close()
+            If flujoArchivo IsNot Nothing Then flujoArchivo.Close()
+            If conexion IsNot Nothing Then conexion.Close()
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+            MessageBox.Show("Error al crear el directorio de empresas: " & ex.Message, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -103,11 +103,12 @@ Partial Module modWeb
                     frmMain.txtInfo.Text = codigo_capitulo & "." & nombre_ant
                     ' The ids join the chapter code and the group's first orden with no separator.
                     ' For example, "05" and 12 give "0512", "0512name" and "0512link". The
-                    ' handlers below find the span and the anchor by these ids.
+                    ' hover handlers below find the span by its id, and the click opens the
+                    ' row's first anchor.
                     Html &= "[»]<tr style=[']cursor:pointer;vertical-align:top['] id=[']" & codigo_capitulo & orden & "['][=]"
-                    Html &= "[»][»]onclick=[']javascript:window.open(" & codigo_capitulo & orden & "link.href, '_blank')['][=]"
-                    Html &= "[»][»]onmouseover=[']this.style.background='#c5dae1';" & codigo_capitulo & orden & "name.style.color='red'['][=]"
-                    Html &= "[»][»]onmouseout=[']this.style.background='';" & codigo_capitulo & orden & "name.style.color='#114477'[']>[=]"
+                    Html &= "[»][»]onclick=[']javascript:window.open(this.getElementsByTagName('a')[0].href, '_blank')['][=]"
+                    Html &= "[»][»]onmouseover=[']this.style.background='#c5dae1';document.getElementById('" & codigo_capitulo & orden & "name').style.color='red'['][=]"
+                    Html &= "[»][»]onmouseout=[']this.style.background='';document.getElementById('" & codigo_capitulo & orden & "name').style.color='#114477'[']>[=]"
 
                     Html &= "[»][»]<td style=[']width:300px[']>[=]"
                     Html &= "[»][»][»]<span id=[']" & codigo_capitulo & orden & "name['][=]"
@@ -232,9 +233,8 @@ Partial Module modWeb
                     Html &= "[»][»]<td width=[']*['] style=[']text-align:right[']>[=]"
                     For n = 0 To dvwFilas_empresa.Count - 1
                         WEB = dvwFilas_empresa.Item(n)("web").ToString
-                        ' orden is overwritten with each sub-row's value. The row's onclick finds
-                        ' an anchor only when the sub-row whose orden equals the group's first
-                        ' orden has a web value.
+                        ' orden is overwritten with each sub-row's value. The row's onclick opens
+                        ' the first anchor written here, whichever sub-row it belongs to.
                         orden = dvwFilas_empresa.Item(n)("orden")
                         If WEB <> "" Then
                             Html &= "[»][»][»]<a id=[']" & codigo_capitulo & orden & "link['] href=[']http://" & WEB & "['] target=[']_blank[']></a>[=]"
@@ -391,9 +391,9 @@ Partial Module modWeb
                     orden = dvwFilas.Item(i)("orden")
                     frmMain.txtInfo.Text = codigo_capitulo & "." & nombre_ant
                     Html &= "[»]<tr style=[']cursor:pointer;vertical-align:top['] id=[']" & codigo_capitulo & orden & "['][=]"
-                    Html &= "[»][»]onclick=[']javascript:window.open(" & codigo_capitulo & orden & "link.href, '_blank')['][=]"
-                    Html &= "[»][»]onmouseover=[']this.style.background='#c5dae1';" & codigo_capitulo & orden & "name.style.color='red'['][=]"
-                    Html &= "[»][»]onmouseout=[']this.style.background='';" & codigo_capitulo & orden & "name.style.color='#114477'[']>[=]"
+                    Html &= "[»][»]onclick=[']javascript:window.open(this.getElementsByTagName('a')[0].href, '_blank')['][=]"
+                    Html &= "[»][»]onmouseover=[']this.style.background='#c5dae1';document.getElementById('" & codigo_capitulo & orden & "name').style.color='red'['][=]"
+                    Html &= "[»][»]onmouseout=[']this.style.background='';document.getElementById('" & codigo_capitulo & orden & "name').style.color='#114477'[']>[=]"
 
                     Html &= "[»][»]<td style=[']width:300px[']>[=]"
                     Html &= "[»][»][»]<span id=[']" & codigo_capitulo & orden & "name['][=]"

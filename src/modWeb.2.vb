@@ -141,7 +141,7 @@ Partial Module modWeb
 
             For pos2 = 0 To palabras.Count - 1
                 palabra = palabras(pos2)
-                If palabra.Length > 1 And palabra.Contains("-") Then
+                If palabra.Length > 1 Then
                     If Not texto.Contains("|" & palabra & "|") Then
                         ' Words holding a line break are not written.
                         If Not palabra.Contains(vbCrLf) Then

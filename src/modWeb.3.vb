@@ -409,7 +409,8 @@ Partial Module modWeb
                 My.Application.DoEvents()
             Next
 
-            ' Progress bar and cursor are restored only when the whole tree has been processed.
+            ' Progress bar and cursor are restored here once the whole tree has been processed,
+            ' or in the Catch block if the run stops early.
             frmMain.DesactivarBarraProgreso()
             frmMain.Cursor = Cursors.Default
             MessageBox.Show("Generación finalizada " & msg, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -418,6 +419,9 @@ Partial Module modWeb
             ' Any exception ends the whole run at that point. Folders and files created so far
             ' stay on disk, so the root folder must be deleted before running again.
             AddLog("modWeb.CrearIndices_CTE: " & ex.Message)
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+            MessageBox.Show("Error durante la generación: " & ex.Message & vbCrLf & "Elimine la carpeta 'Contenido' generada antes de volver a intentarlo", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -80,6 +80,7 @@ Partial Module modWeb
                         ' The page is named after the subchapter code and written inside a folder
                         ' of the same name under the chapter folder.
                         Dim rutaHtml As String = rutaCapitulo & codigoSubcapitulo & "\" & codigoSubcapitulo & ".html"
+                        CrearCarpeta(rutaCapitulo & codigoSubcapitulo & "\")
 
                         STRHTML = ""
                         STRHTML = STRHTML & "<!DOCTYPE html>[=]"
@@ -100,7 +101,7 @@ Partial Module modWeb
 
                         STRHTML = STRHTML & "[»]<table style=[']margin-left:auto;margin-right:auto;width:95%;background:black[']>[=]"
                         STRHTML = STRHTML & "[»]<tr><td style=[']width:75px;text-align:center[']>[=]"
-                        STRHTML = STRHTML & "[»][»][»]<a id=[']cod_a['] href=[']Contenido pliego/" & codigoCapitulo & "/['][=]"
+                        STRHTML = STRHTML & "[»][»][»]<a id=[']cod_a['] href=[']../['][=]"
                         STRHTML = STRHTML & "[»][»][»][»]style=[']font-family:arial;font-size:15px;color:white;font-weight:bold;text-decoration:none['][=]"
                         ' The handlers refer to the elements by id, so cod_a and cod_b must stay
                         ' unique on the page. Hovering either link highlights both.
@@ -109,7 +110,7 @@ Partial Module modWeb
                         STRHTML = STRHTML & "[»][»][»][»]" & codigoCapitulo & "</a></td>[=]"
 
                         STRHTML = STRHTML & "[»][»]<td style=[']text-align:left[']>[=]"
-                        STRHTML = STRHTML & "[»][»][»]<a id=[']cod_b['] href=[']Contenido pliego/" & codigoCapitulo & "/['][=]"
+                        STRHTML = STRHTML & "[»][»][»]<a id=[']cod_b['] href=[']../['][=]"
                         STRHTML = STRHTML & "[»][»][»][»]style=[']font-family:arial;font-size:15px;color:white;font-weight:bold;text-decoration:none['][=]"
                         STRHTML = STRHTML & "[»][»][»][»]onmouseover=[']cod_a.style.color='yellow';cod_b.style.color='yellow'['][=]"
                         STRHTML = STRHTML & "[»][»][»][»]onmouseout=[']cod_a.style.color='white';cod_b.style.color='white'[']>[=]"
@@ -339,9 +340,13 @@ Partial Module modWeb
                             MessageBoxIcon.Information)
 
         Catch ex As Exception
-            ' Any exception ends the whole export, and only the message is logged; the final
+            ' Any exception ends the whole export; the message is logged and shown, and the final
             ' summary is not shown.
             AddLog("modWeb.CrearIndices_Pliego: " & ex.Message)
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+            MessageBox.Show("Error en la generación: " & ex.Message, "NORNEDOR", MessageBoxButtons.OK, _
+                            MessageBoxIcon.Error)
         End Try
 
     End Sub

@@ -292,6 +292,13 @@ Public Class DalrodexWebTests
                          m.PerformClick()
                      Next
                      Assert.Equal(5, Mensajes.Where(Function(m) m.StartsWith("Generación finalizada")).Count)
+                     ' A chapter holding subchapters: each subchapter's page goes in a folder of its own.
+                     Directory.Delete(Path.Combine(dir, "Contenido pliego"), True)
+                     pmt.Concepto("C02").SetDataBoolean("conSC", True)
+                     Mensajes.Clear()
+                     Formas.frmMain.mnuDALRODEX_IndicePliego.PerformClick()
+                     Assert.Contains(Mensajes, Function(m) m.StartsWith("Generación finalizada"))
+                     Assert.True(File.Exists(Path.Combine(dir, "Contenido pliego", "C02", "E02", "E02.html")))
                  End Sub)
             Dim html As String = File.ReadAllText(Path.Combine(dir, "Indice productos", "indice_productos.html"), Text.Encoding.GetEncoding("iso-8859-1"))
             Assert.Contains("<tr><td>E01</td><td></td><td>Concepto E01</td><td style=""text-align:right"">10,00</td></tr>", html)

@@ -6,8 +6,8 @@ Partial Module modWeb
     ''' Crear la documentacion de un proyecto
     ''' </summary>
     Public Sub CrearIndices_Proyecto()
-        ' Any exception ends the whole run. It is only logged, so the cursor and progress-bar
-        ' reset at 646-647 and the warning summary are skipped. The partly built folder also
+        ' Any exception ends the whole run. It is logged and shown, and the cursor and progress
+        ' bar are reset, but the warning summary is skipped. The partly built folder also
         ' stays, so the next run refuses to start until that folder is deleted.
         Try
 
@@ -249,6 +249,7 @@ Partial Module modWeb
                                     'Creamos la carpeta
                                     CrearCarpeta(rutaContenidoSub2)
 
+                                    If m > 0 Then sContenido &= "</table>[=]"
                                     'Tabla de la partida
                                     '-------------------
                                     sContenido &= "<table style=[']margin-left:auto;margin-right:auto;width:85%;padding:3px;border-spacing:0px[']>[=]"
@@ -354,7 +355,7 @@ Partial Module modWeb
                                                     CopiarArchivo(source, rutaContenidoSub2 & "\" & nombre)
 
                                                     'Vemos el tipo de adjunto para ver la imagen que hay que poner
-                                                    sContenido &= "[»][»]<td style=[']width:25px;text-align:center[']></td>[=]"
+                                                    sContenido &= "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
 
                                                     'Buscamos si es .pdf
                                                     If nombre.EndsWith(".pdf") Then
@@ -775,7 +776,7 @@ Partial Module modWeb
                 My.Application.DoEvents()
             Next
 
-            ' This reset is reached only on success. The Catch below skips it.
+            ' This reset is reached on success. The Catch below repeats it on failure.
             frmMain.DesactivarBarraProgreso()
             frmMain.Cursor = Cursors.Default
 
@@ -783,8 +784,11 @@ Partial Module modWeb
             MessageBox.Show("Generación finalizada " & nwarning, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         Catch ex As Exception
-            ' Only the message is logged; no partial output is removed.
+            ' The message is logged and shown; no partial output is removed.
             AddLog("modWeb.CrearIndices_Proyecto: " & ex.Message)
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+            MessageBox.Show("Error en la generación: " & ex.Message, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub

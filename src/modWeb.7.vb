@@ -156,32 +156,32 @@ FIN_CAPITULO:
                         texto &= "<br>[=]"
                         texto &= "<table style=[']margin-left:auto;margin-right:auto;width:90%;background:#114477[']>[=]"
                         texto &= "[»]<tr><td style=[']width:75px;text-align:center[']>[=]"
-                        texto &= "[»][»][»]<a id=[']cod" & idx & "_a['] href=[']Contenido normativa/" & codigo & "/['][=]"
+                        texto &= "[»][»][»]<a id=[']cod" & idx & "_" & j & "_a['] href=[']Contenido normativa/" & codigo & "/['][=]"
                         texto &= "[»][»][»][»]style=[']font-family:arial;font-size:15px;color:white;font-weight:bold;text-decoration:none['][=]"
-                        texto &= "[»][»][»][»]onmouseover=[']cod" & idx & "_a.style.color='yellow';cod" & idx & "_b.style.color='yellow'['][=]"
-                        texto &= "[»][»][»][»]onmouseout=[']cod" & idx & "_a.style.color='white';cod" & idx & "_b.style.color='white'[']>[=]"
+                        texto &= "[»][»][»][»]onmouseover=[']cod" & idx & "_" & j & "_a.style.color='yellow';cod" & idx & "_" & j & "_b.style.color='yellow'['][=]"
+                        texto &= "[»][»][»][»]onmouseout=[']cod" & idx & "_" & j & "_a.style.color='white';cod" & idx & "_" & j & "_b.style.color='white'[']>[=]"
                         texto &= "[»][»][»][»]" & codigo & "</a></td>[=]"
 
                         texto &= "[»][»]<td style=[']text-align:left[']>[=]"
-                        texto &= "[»][»][»]<a id=[']cod" & idx & "_b['] href=[']Contenido normativa/" & codigo & "/['][=]"
+                        texto &= "[»][»][»]<a id=[']cod" & idx & "_" & j & "_b['] href=[']Contenido normativa/" & codigo & "/['][=]"
                         texto &= "[»][»][»][»]style=[']font-family:arial;font-size:15px;color:white;font-weight:bold;text-decoration:none['][=]"
-                        texto &= "[»][»][»][»]onmouseover=[']cod" & idx & "_a.style.color='yellow';cod" & idx & "_b.style.color='yellow'['][=]"
-                        texto &= "[»][»][»][»]onmouseout=[']cod" & idx & "_a.style.color='white';cod" & idx & "_b.style.color='white'[']>[=]"
+                        texto &= "[»][»][»][»]onmouseover=[']cod" & idx & "_" & j & "_a.style.color='yellow';cod" & idx & "_" & j & "_b.style.color='yellow'['][=]"
+                        texto &= "[»][»][»][»]onmouseout=[']cod" & idx & "_" & j & "_a.style.color='white';cod" & idx & "_" & j & "_b.style.color='white'[']>[=]"
                         texto &= "[»][»][»][»]" & codigo_raiz & "</a></td></tr></table>[=]"
 
                         'escribimos el codigo del epigrafe
                         texto &= "<table style=[']margin-left:auto;margin-right:auto;width:90%;background:#114477[']>[=]"
                         texto &= "[»]<tr><td style=[']width:75px;text-align:center[']>[=]"
-                        texto &= "[»][»][»]<a id=[']cod0_a['] href=[']Contenido normativa/" & codigo & "/" & codigo_capitulo & "/['][=]"
+                        texto &= "[»][»][»]<a id=[']cod" & idEpi & "_a['] href=[']Contenido normativa/" & codigo & "/" & codigo_capitulo & "/['][=]"
                         texto &= "[»][»][»][»]style=[']font-family:arial;font-size:15px;color:white;font-weight:bold;text-decoration:none['][=]"
-                        texto &= "[»][»][»][»]onmouseover=[']cod0_a.style.color='yellow';cod0_b.style.color='yellow'['][=]"
-                        texto &= "[»][»][»][»]onmouseout=[']cod0_a.style.color='white';cod0_b.style.color='white'[']>[=]"
+                        texto &= "[»][»][»][»]onmouseover=[']cod" & idEpi & "_a.style.color='yellow';cod" & idEpi & "_b.style.color='yellow'['][=]"
+                        texto &= "[»][»][»][»]onmouseout=[']cod" & idEpi & "_a.style.color='white';cod" & idEpi & "_b.style.color='white'[']>[=]"
                         texto &= "[»][»][»][»]" & codigo_capitulo & "</A></TD>[=]"
                         texto &= "[»][»]<td style=[']text-align:left[']>[=]"
-                        texto &= "[»][»][»]<a id=[']cod0_b['] href=[']Contenido normativa/" & codigo & "/" & codigo_capitulo & "/['][=]"
+                        texto &= "[»][»][»]<a id=[']cod" & idEpi & "_b['] href=[']Contenido normativa/" & codigo & "/" & codigo_capitulo & "/['][=]"
                         texto &= "[»][»][»][»]style=[']font-family:arial;font-size:15px;color:white;font-weight:bold;text-decoration:none['][=]"
-                        texto &= "[»][»][»][»]onmouseover=[']cod0_a.style.color='yellow';cod0_b.style.color='yellow'['][=]"
-                        texto &= "[»][»][»][»]onmouseout=[']cod0_a.style.color='white';cod0_b.style.color='white'[']>[=]"
+                        texto &= "[»][»][»][»]onmouseover=[']cod" & idEpi & "_a.style.color='yellow';cod" & idEpi & "_b.style.color='yellow'['][=]"
+                        texto &= "[»][»][»][»]onmouseout=[']cod" & idEpi & "_a.style.color='white';cod" & idEpi & "_b.style.color='white'[']>[=]"
                         texto &= "[»][»][»][»]" & codigo_epigrafe & "</a></td></tr></table>[=]<br>[=]"
 
                         ds = csEpi.Descomposicion
@@ -283,7 +283,9 @@ FIN_CAPITULO:
                                             ' PDF and GIF attachments open in a window named
                                             ' blank, which later links of the same kind reuse.
                                             If adj_nombre_archivo.EndsWith(".pdf") Or adj_nombre_archivo.EndsWith(".gif") = True Then texto &= "[»][»][»]<a target=[']blank['] " Else texto &= "[»][»][»]<a "
-                                            If esSubconcepto Then
+                                            If adj_nombre_archivo.StartsWith("http") = True Then
+                                                texto &= "target=[']_blank['] href=[']" & adj_nombre_archivo & "[']>[=]"
+                                            ElseIf esSubconcepto Then
                                                 ' A code with an underscore points to another
                                                 ' concept, and its attachments come from that
                                                 ' concept's folder. If the first six characters name
@@ -352,6 +354,7 @@ FIN_CAPITULO:
                                     texto &= "[»][»]<td style=[']width:25px;text-align:center[']></td>[=]"
                                     texto &= "[»][»]<td style=[']width:25px;text-align:center[']></td>[=]"
                                     texto &= "[»][»]<td style=[']width:25px;text-align:center[']></td>[=]"
+                                    texto &= "[»][»]<td style=[']width:25px;text-align:center[']></td>[=]"
 
                                     texto &= "[»][»]<td style=[']width:10px;font-family:symbol;font-size:13px[']>·</td>[=]"
 
@@ -362,7 +365,7 @@ FIN_CAPITULO:
                                     ' an identifier in the page's script.
                                     texto &= "[»][»][»][»]onmouseover=[']" & codigo_concepto & ".style.color='red'['][=]"
                                     texto &= "[»][»][»][»]onmouseout=[']" & codigo_concepto & ".style.color='#003366'['][=]"
-                                    texto &= "[»][»][»][»]id=[']" & codigo_concepto & "['] href=[']" & codigo_capitulo & "/" & codigo_subcapitulo & "/" & codigo_concepto & "/[']>[=]"
+                                    texto &= "[»][»][»][»]id=[']" & codigo_concepto & "['] href=[']Contenido normativa/" & codigo & "/" & codigo_capitulo & "/" & codigo_subcapitulo & "/" & codigo_concepto & "/[']>[=]"
                                     texto &= "[»][»][»]" & codigo_concepto & "</a></td>[=]"
 
                                     texto &= "[»][»]<td style=[']font-family:arial;font-size:13px;text-align:left[']>[=]"
@@ -432,7 +435,9 @@ FIN_CAPITULO:
 
                                         texto &= "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
                                         If adj_nombre_archivo.EndsWith(".pdf") Or adj_nombre_archivo.EndsWith(".gif") = True Then texto &= "[»][»][»]<a target=[']blank['] " Else texto &= "[»][»][»]<a "
-                                        If esSubconcepto Then
+                                        If adj_nombre_archivo.StartsWith("http") = True Then
+                                            texto &= "target=[']_blank['] href=[']" & adj_nombre_archivo & "[']>[=]"
+                                        ElseIf esSubconcepto Then
                                             ' Same folder rule as for concept attachments: <first
                                             ' 4>/<first 6>/ when that six-character code exists,
                                             ' else <first 4>/. A shorter code throws and ends the
@@ -623,8 +628,7 @@ FIN_CAPITULO:
                                             texto &= "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
                                             If adj_nombre_archivo.EndsWith(".pdf") Or adj_nombre_archivo.EndsWith(".gif") = True Then texto &= "[»][»][»]<a target=[']blank['] " Else texto &= "[»][»][»]<a "
                                             ' In this loop, a name starting with http is used as
-                                            ' the link itself. The other loops always prefix it
-                                            ' with a Contenido normativa folder.
+                                            ' the link itself, as it is in the other loops.
                                             If adj_nombre_archivo.StartsWith("http") = True Then
                                                 texto &= "target=[']_blank['] href=[']" & adj_nombre_archivo & "[']>[=]"
                                             Else
@@ -733,7 +737,7 @@ FIN_EPIGRAFE:
 Salir:
             ' Both exits reach this point: the NOVE jump and the normal end of the chapter loop.
             ' The footer is appended after all chapter text, so the body and html tags close last.
-            texto &= "</body></html>[=]"
+            texto = "</body></html>[=]"
 
             texto = texto.Replace("[»]", vbTab).Replace("[']", """").Replace("[=]", vbCrLf).Replace("[ ]", "&nbsp;")
             fs = New IO.FileStream(archivo, IO.FileMode.Append, IO.FileAccess.Write)
@@ -747,6 +751,8 @@ Salir:
 
         Catch ex As Exception
             modTools.AddLog("modWeb.CrearIndices_Normativa: " & ex.Message)
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
         End Try
     End Sub
 

@@ -262,7 +262,7 @@ Partial Module modWeb
                             Else
                                 ' This points at the copy destination used above, relative to the
                                 ' family page.
-                                str_html &= "href=[']" & codigo_hijo_2 & "/" & filename & "[']>[=]"
+                                str_html &= "href=[']" & codigo_hijo_2.Replace("#", "%23") & "/" & filename & "[']>[=]"
                             End If
                             ' Extensions are matched case-sensitively, so ".PDF" or ".docx" reach
                             ' the error branch and get an empty icon path.
@@ -310,7 +310,11 @@ Partial Module modWeb
                         str_html &= "[»][»][»]" & codigo_hijo_3 & "</a></td>[=]"
                         str_html &= "[»][»]<td style=[']width:340px;font-family:arial;font-size:11px;text-align:left[']>[=]"
                         If es_intermedio Then
-                            str_html &= "[»][»][»]<a id=[']cod" & idx_hijo_2 & "_b['] href=[']../../../Contenido normativa/" & codigo_hijo_3.Substring(0, 4) & "/" & codigo_hijo_3 & "/['][=]"
+                            If pmt.ExisteConcepto(codigo_hijo_3.Substring(0, 6)) Then
+                                str_html &= "[»][»][»]<a id=[']cod" & idx_hijo_2 & "_b['] href=[']../../../Contenido normativa/" & codigo_hijo_3.Substring(0, 4) & "/" & codigo_hijo_3.Substring(0, 6) & "/" & codigo_hijo_3 & "/['][=]"
+                            Else
+                                str_html &= "[»][»][»]<a id=[']cod" & idx_hijo_2 & "_b['] href=[']../../../Contenido normativa/" & codigo_hijo_3.Substring(0, 4) & "/" & codigo_hijo_3 & "/['][=]"
+                            End If
                         Else
                             str_html &= "[»][»][»]<a id=[']cod" & idx_hijo_2 & "_b['] href=[']../../../Contenido normativa/" & codigo_familia & "/" & codigo_hijo_2 & "/" & codigo_hijo_3 & "/['][=]"
                         End If

@@ -689,6 +689,9 @@ Partial Module modWeb
             ' Any exception stops the remaining chapters. Pages and files already written stay on
             ' disk.
             AddLog("modWeb.CrearIndices_Normativa: " & ex.Message)
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+            MessageBox.Show("Error en la generación: " & ex.Message, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
 

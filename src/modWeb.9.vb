@@ -605,9 +605,12 @@ Partial Module modWeb
             MessageBox.Show("Generación finalizada " & failLog, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         Catch ex As Exception
-            ' Any exception ends the whole generation and only its message is recorded through
-            ' AddLog. The folders, copied files and pages written so far stay on disk.
+            ' Any exception ends the whole generation; its message is recorded through AddLog and
+            ' shown. The folders, copied files and pages written so far stay on disk.
             AddLog("modWeb.CrearIndices_Informes: " & ex.Message)
+            frmMain.DesactivarBarraProgreso()
+            frmMain.Cursor = Cursors.Default
+            MessageBox.Show("Error en la generación: " & ex.Message, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 End Module

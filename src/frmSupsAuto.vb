@@ -21,7 +21,9 @@ Public Class frmSupsAuto
                 request = System.Net.WebRequest.Create("http://www.budget-data.example/v9/2017/" & codigo_indice & "/" & base_tipo & "/" & codigo_opciones & "/Superficies.xml")
             End If
             ds = New DataSet
-            ds.ReadXml(request.GetResponse.GetResponseStream)
+            Using rs As IO.Stream = request.GetResponse.GetResponseStream
+                ds.ReadXml(rs)
+            End Using
         Catch ex As Exception
             AddLog("frmSupsAuto.Load: " & ex.Message)
             MessageBox.Show("Error de conexión con el servidor (Superficies.xml)")

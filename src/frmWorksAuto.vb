@@ -28,10 +28,14 @@ Public Class frmWorksAuto
 
         Try
             Dim ds As New DataSet
-            ds.ReadXml(LeerArchivo("Superficies.xml"))
+            Using rs As IO.Stream = LeerArchivo("Superficies.xml")
+                ds.ReadXml(rs)
+            End Using
             dv_superficies = New DataView(ds.Tables("Superficies"), "", "codigo", DataViewRowState.Added)
             ds_trabajos = New DataSet
-            ds_trabajos.ReadXml(LeerArchivo("Trabajos.xml"))
+            Using rs As IO.Stream = LeerArchivo("Trabajos.xml")
+                ds_trabajos.ReadXml(rs)
+            End Using
         Catch ex As Exception
             AddLog("frmWorksAuto.Load: " & ex.Message)
             MessageBox.Show("Error de conexión con el servidor (Trabajos.xml)")

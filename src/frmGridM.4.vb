@@ -359,6 +359,8 @@ Partial Public Class frmGridM
             FlexGrid.Refresh()
             FlexGrid.Focus()
         Catch ex As Exception
+            frmMain.Cursor = Cursors.Default
+            frmMain.DesactivarBarraProgreso()
             AddLogReload("frmGridM", "EliminarSeleccion", ex.Message)
         End Try
     End Sub

@@ -256,6 +256,7 @@ Partial Public Class frmGrid1
         Dim objPartida As clsPartida
         ' Holds indices 0 to 29, so copying rows assumes the grid has at most 30 columns.
         Dim fila_sube(29) As Object
+        Dim estilo_sube(29) As C1.Win.C1FlexGrid.CellStyle
         Dim fila_selec() As Integer
         Dim pos, pos_anterior As Integer
 
@@ -333,6 +334,7 @@ Partial Public Class frmGrid1
                             'Obtener fila de la parte anterior
                             For k = 2 To FlexGrid.Cols.Count - 1
                                 fila_sube(k) = FlexGrid.GetData(i - 1, k)
+                                estilo_sube(k) = FlexGrid.GetCellStyle(i - 1, k)
                             Next
 
                             FlexGrid.Rows(i - 1).Clear()
@@ -342,6 +344,7 @@ Partial Public Class frmGrid1
                             'Insertar la fila de debajo en la de arriba
                             For k = 2 To FlexGrid.Cols.Count - 1
                                 FlexGrid.SetData(i - 1, k, FlexGrid.GetData(i, k))
+                                FlexGrid.SetCellStyle(i - 1, k, FlexGrid.GetCellStyle(i, k))
                             Next
                             'Borrar los datos de abajo
                             FlexGrid.Rows(i).Clear()
@@ -351,6 +354,7 @@ Partial Public Class frmGrid1
                             ' Actualizar la fila inferior con los datos guardados
                             For k = 2 To FlexGrid.Cols.Count - 1
                                 FlexGrid.SetData(i, k, fila_sube(k))
+                                FlexGrid.SetCellStyle(i, k, estilo_sube(k))
                             Next
                         Else
                             'Mover al codigo anterior una posición más abajo
@@ -366,6 +370,7 @@ Partial Public Class frmGrid1
                             'Insertar la fila de arriba en la de debajo
                             For k = 2 To FlexGrid.Cols.Count - 1
                                 FlexGrid.SetData(i, k, FlexGrid.GetData(i - 1, k))
+                                FlexGrid.SetCellStyle(i, k, FlexGrid.GetCellStyle(i - 1, k))
                             Next
                             'Borrar los datos de arriba
                             FlexGrid.Rows(i - 1).Clear()
@@ -383,6 +388,7 @@ Partial Public Class frmGrid1
                             FlexGrid.SetData(i - 1, "posicion", pos - 1)
                             For k = 2 To FlexGrid.Cols.Count - 1
                                 FlexGrid.SetData(i - 1, k, FlexGrid.GetData(i, k))
+                                FlexGrid.SetCellStyle(i - 1, k, FlexGrid.GetCellStyle(i, k))
                             Next
                             FlexGrid.Rows(i).Clear()
                             FlexGrid.SetData(i, "idx", 0)

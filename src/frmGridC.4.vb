@@ -65,7 +65,7 @@ Partial Public Class frmGridC
                 Dim alto_fila As Integer : alto_fila = celda.Height
                 ' fila is only a bounds check, so that a click below the last row does not move
                 ' the current row.
-                Dim fila As Integer : fila = CInt((e.Y - FlexGrid.Rows(2).Top) / alto_fila) + FlexGrid.TopRow
+                Dim fila As Integer : fila = (e.Y - FlexGrid.Rows(2).Top) \ alto_fila + FlexGrid.TopRow
                 If fila < FlexGrid.Rows.Count Then
                     FlexGrid.Row = FlexGrid.MouseRow
                 End If

@@ -80,9 +80,9 @@ Partial Public Class frmGridM
                 Dim rect As Rectangle = FlexGrid.GetCellRect(FlexGrid.Row, FlexGrid.Col)
                 Dim h_fla As Integer = rect.Height
                 ' j estimates the row under the pointer from the current cell's height. With e.Y
-                ' 45 pixels below row 2 and 20-pixel rows, CInt(2.25) gives 2, plus TopRow. It
+                ' 45 pixels below row 2 and 20-pixel rows, 45 \ 20 gives 2, plus TopRow. It
                 ' only gates the use of MouseRow.
-                Dim j As Integer = CInt((e.Y - FlexGrid.Rows(2).Top) / h_fla) + FlexGrid.TopRow
+                Dim j As Integer = (e.Y - FlexGrid.Rows(2).Top) \ h_fla + FlexGrid.TopRow
                 If j < FlexGrid.Rows.Count Then FlexGrid.Row = FlexGrid.MouseRow
                 ' Seleccionar un campo de datos "lateral".
                 If e.X > FlexGrid.Cols("descripcion").Left And e.X < FlexGrid.Cols("parcial").Right Then

@@ -653,6 +653,12 @@ Partial Public Class frmSpecialView
                         End If
                     End If
 
+                    If isOverFlow(precio) Then
+
+                        Exit Select
+
+                    End If
+
                     descomposicion = concepto.Descomposicion
 
                     ' With a zero real sum the decomposition is removed without asking. Answering
@@ -668,12 +674,6 @@ Partial Public Class frmSpecialView
                             End If
                         End If
                         descomposicion.Eliminar()
-                    End If
-
-                    If isOverFlow(precio) Then
-
-                        Exit Select
-
                     End If
 
                     frmMain.Cursor = Cursors.WaitCursor

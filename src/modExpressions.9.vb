@@ -742,7 +742,7 @@ Partial Module modExpressions
 
             If lista_tokens(0).tipo = 1 Then
 
-                ' A sign is handled only at the very start, and only after powers and products
+                ' This pass handles a sign only at the very start, and only after powers and products
                 ' have been reduced. So -2^2 becomes -(2^2) = -4, and -2*3 = -6. Only the numeric
                 ' field is negated; a text value keeps its text.
                 If lista_tokens(0).subtipo = 1 Then
@@ -973,6 +973,22 @@ Partial Module modExpressions
                             error_en_expresion = True
                             ProcesarTokensParametricosSP = Resultado
                             Exit Function
+                        End If
+
+                        If lista_tokens(i - 1).tipo = 4 Then
+                            'Signo negativo tras un operador de comparación
+                            If lista_tokens(i + 1).tipo <> 6 Or lista_tokens(i + 1).subtipo <> 0 Then
+                                error_en_expresion = True
+                                ProcesarTokensParametricosSP = Resultado
+                                Exit Function
+                            End If
+                            lista_tokens(i + 1).valor_decimal = -lista_tokens(i + 1).valor_decimal
+                            'Eliminación del signo
+                            For j = i + 1 To total_tokens - 1
+                                lista_tokens(j - 1) = lista_tokens(j)
+                            Next j
+                            total_tokens = total_tokens - 1
+                            Continue While
                         End If
 
                         If lista_tokens(i - 1).tipo <> 6 Then

@@ -30,6 +30,8 @@ Public Class KernelTests
         Assert.False(modExpressions.EvaluarExpresionBooleana("[S>100]&[T<5]", 150D, 7D))
         Assert.True(modExpressions.EvaluarExpresionBooleana("[S>100]|[T<5]", 50D, 3D))
         Assert.True(modExpressions.EvaluarExpresionBooleana("[S>-1]&[T<-2]", 5D, -3D))
+        Assert.Equal(1D, modExpressions.EvaluarExpresionParametricaDecimal("a>-1", 0, "", Nothing))
+        Assert.Equal(0D, modExpressions.EvaluarExpresionParametricaDecimal("a<-2*3", 0, "", Nothing))
         Assert.False(modVarTypes.error_en_expresion)
     End Sub
 

@@ -176,10 +176,10 @@ Partial Module modExpressions
                 End Select
             Loop
 
-            ' This only ever sets the flag and never clears it. The estado 9 branch has no Return,
-            ' so the function yields 0 while lista_tokens keeps whatever was stored before the
-            ' error.
-            If estado = 9 Then
+            ' This only ever sets the flag and never clears it. States 5 and 9, an unclosed brace
+            ' or an earlier error, have no Return, so the function yields 0 while lista_tokens
+            ' keeps whatever was stored before the error.
+            If estado = 5 Or estado = 9 Then
                 error_en_expresion = True
             ElseIf estado = 2 Or estado = 3 Then
                 token.valor = TDec(token.codigo)
@@ -190,9 +190,8 @@ Partial Module modExpressions
                 ReDim Preserve lista_tokens(cant_tokens)
                 lista_tokens(cant_tokens) = token
                 Return cant_tokens + 1
-            Else '0, 5
-                ' An unclosed brace ends in state 5, and its partial reference is dropped. An
-                ' empty expresion returns 0 and leaves lista_tokens untouched.
+            Else '0
+                ' An empty expresion returns 0 and leaves lista_tokens untouched.
                 Return cant_tokens
             End If
         Catch ex As Exception

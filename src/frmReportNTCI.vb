@@ -99,6 +99,7 @@ Public Class frmReportNTCI
             ruta_informe_base = My.Application.Info.DirectoryPath & "\Temp\listados\informe_" & _
                 Now.Ticks & "_" & random.Next(0, 999999) & ".mdb"
             informe_cat.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & ruta_informe_base & ";")
+            informe_cat.ActiveConnection.Close()
             informe_cnn = New OleDb.OleDbConnection
             informe_cnn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & ruta_informe_base
             informe_cnn.Open()

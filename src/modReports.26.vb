@@ -256,5 +256,6 @@ Partial Module modReports
         ruta_informe_base = My.Application.Info.DirectoryPath & "\Temp\listados\informe_" & Now.Ticks & "_" & rnd.Next(0, 999999) & ".mdb"
         ' The Jet 4.0 provider creates an .mdb file. informe_cat must already be instantiated.
         informe_cat.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & ruta_informe_base & ";")
+        informe_cat.ActiveConnection.Close()
     End Sub
 End Module

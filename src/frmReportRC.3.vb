@@ -120,9 +120,9 @@ Partial Public Class frmReportRC
         SaveSetting("NORNEDOR", "Variables", "UltFecha", fecha)
         pmt.UpdateOtrosDatos("fecha", fecha)
         nota = tbPag.Text
-        ' Non-numeric page text falls back to "1". CInt rounds a decimal entry half to even and
-        ' throws on a value outside the Integer range.
-        If Not IsNumeric(nota) Then nota = "1"
+        ' Non-numeric page text, or a value outside the Integer range, falls back to "1". CInt
+        ' rounds a decimal entry half to even.
+        If Not IsNumeric(nota) OrElse Math.Abs(Math.Round(CDbl(nota))) > Integer.MaxValue Then nota = "1"
         pagina_listado(numero_listado) = CInt(nota)
         pmt.UpdateOtrosDatos("pagina", nota)
 

@@ -320,7 +320,7 @@ Partial Public Class frmReportRC
   End Sub
 
   Private Sub cbDesde_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbDesde.SelectedIndexChanged
-    If isOpening Then
+    If isOpening OrElse cbDesde.SelectedIndex < 0 OrElse cbHasta.SelectedIndex < 0 Then
       Exit Sub
     End If
     Dim impCapCert As Decimal = 0
@@ -340,7 +340,7 @@ Partial Public Class frmReportRC
   End Sub
 
   Private Sub cbHasta_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cbHasta.SelectedIndexChanged
-    If isOpening Then
+    If isOpening OrElse cbDesde.SelectedIndex < 0 OrElse cbHasta.SelectedIndex < 0 Then
       Exit Sub
     End If
     Dim impCapCert As Decimal = 0

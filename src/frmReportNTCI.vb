@@ -99,6 +99,7 @@ Public Class frmReportNTCI
             ruta_informe_base = My.Application.Info.DirectoryPath & "\Temp\listados\informe_" & _
                 Now.Ticks & "_" & random.Next(0, 999999) & ".mdb"
             informe_cat.Create("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & ruta_informe_base & ";")
+            informe_cat.ActiveConnection.Close()
             informe_cnn = New OleDb.OleDbConnection
             informe_cnn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & ruta_informe_base
             informe_cnn.Open()
@@ -404,6 +405,8 @@ Public Class frmReportNTCI
             frmMain.Cursor = Cursors.Default
             MessageBox.Show("Se produjo un error al cargar el listado. Consulte al servicio técnico.")
             AddLog("modReports.CargarListado_Mediciones: " & ex.Message)
+        Finally
+            informe_cnn.Close()
         End Try
     End Sub
 
@@ -491,6 +494,11 @@ Public Class frmReportNTCI
                 If codigo_capitulo_hijo.Contains("@") Then
 
                     Dim nombre As String = c.GetDataTextoCorto
+                    If tipo_listado = "REAL" Then
+                        importe = p.GetDataDecimal("imp_real")
+                    Else
+                        importe = p.GetDataDecimal("imp_tipo")
+                    End If
                     Dim cadena_tabla As String = "INSERT INTO PartidasCapitulos(idCap, capitulo, partida, textocorto, importe, esCap, ud, prof, id) VALUES('-', ?" & _
                     ", ?, ?, '" & importe & "', True, 'tit', " & prof & ", " & id & ")"
                     Dim cmd As New OleDb.OleDbCommand(cadena_tabla, informe_cnn)
@@ -581,9 +589,9 @@ Public Class frmReportNTCI
 
         partidaCap = pos_cap_padre & "." & pos
 
-        ' pos is compared with the child count of capitulo_padre, the top-level chapter, not the
-        ' immediate sub-chapter. Only an item whose position equals that count is marked "last".
-        If pos = c_padre.Descomposicion.numeroHijos Then
+        ' pos is compared with the child count of capitulo_hijo, the immediate chapter. Only an
+        ' item whose position equals that count is marked "last".
+        If pos = pmt.Concepto(capitulo_hijo).Descomposicion.numeroHijos Then
             numero = "last"
         End If
 

@@ -403,13 +403,17 @@ Public Class ArchivoTests
 
     ' J14: File > General configuration: the ticked "save on a copy" box stores guardarLive=NO and, with no
     ' budget open, shows the Save button; "Editar columnas" gives the window back when closed, and the unticked
-    ' type column stays hidden in a budget that stores no choice of its own.
+    ' type column stays hidden in a budget that stores no choice of its own. The unticked auxiliary materials box
+    ' is stored; a font size that is no number is not, and the window stays open to correct it.
     <Fact>
     Public Sub Configuracion_general_guarda_modo_diferido()
         IniciarTrasLicencia("/z")
         Dim antes As String = GetSetting("NORNEDOR", "CfgUser", "guardarLive", "SI")
         Dim tipo As String = GetSetting("NORNEDOR", "Settings", "VerColumnaTipo", "SI")
+        Dim uma As String = GetSetting("NORNEDOR", "CfgUser", "confUMA", "SI")
+        Dim letra As String = GetSetting("NORNEDOR", "CfgUser", "confFontSize", "8")
         SaveSetting("NORNEDOR", "CfgUser", "guardarLive", "SI")
+        SaveSetting("NORNEDOR", "CfgUser", "confUMA", "SI")
         Try
             EnUI(Sub()
                      Formas.frmMain.mnuFileConfigGeneral.PerformClick()
@@ -420,6 +424,13 @@ Public Class ArchivoTests
                      Assert.False(Formas.frmConfigGral.cbGuardarLive.Checked)
                      Formas.frmConfigGral.cbGuardarLive.Checked = True
                      Formas.frmConfigGral.cbColumnaTipo.Checked = False
+                     Formas.frmConfigGral.cbUtilizarMaterialesAuxiliares.Checked = False
+                     Dim tamaño As String = Formas.frmConfigGral.tbFontSize.Text
+                     Formas.frmConfigGral.tbFontSize.Text = "grande"
+                     Formas.frmConfigGral.btAceptar.PerformClick()
+                     Assert.True(isOpen("frmConfigGral"))
+                     Assert.Equal(letra, GetSetting("NORNEDOR", "CfgUser", "confFontSize", "8"))
+                     Formas.frmConfigGral.tbFontSize.Text = tamaño
                      Formas.frmConfigGral.btAceptar.PerformClick()
                  End Sub)
             Esperar(300)
@@ -427,6 +438,7 @@ Public Class ArchivoTests
                      Assert.False(isOpen("frmConfigGral"))
                      Assert.True(Formas.frmMain.msMainMenu.Enabled)
                      Assert.Equal("NO", GetSetting("NORNEDOR", "CfgUser", "guardarLive", "SI"))
+                     Assert.Equal("NO", GetSetting("NORNEDOR", "CfgUser", "confUMA", "SI"))
                      Assert.True(Formas.frmMain.tsbGuardar.Visible)
                  End Sub)
             ObraImportada()
@@ -435,6 +447,8 @@ Public Class ArchivoTests
             CerrarTodo()
             SaveSetting("NORNEDOR", "Settings", "VerColumnaTipo", tipo)
             SaveSetting("NORNEDOR", "CfgUser", "guardarLive", antes)
+            SaveSetting("NORNEDOR", "CfgUser", "confUMA", uma)
+            SaveSetting("NORNEDOR", "CfgUser", "confFontSize", letra)
             EnUI(Sub() Formas.frmMain.tsbGuardar.Visible = (antes = "NO"))
         End Try
     End Sub
@@ -476,6 +490,19 @@ Public Class ArchivoTests
                 Assert.Equal(Path.GetDirectoryName(pm7) & vbLf, File.ReadAllText(XdgOpen))
                 Assert.Contains("máximo permitido de decimales es 4", Mensajes.Single)
             Next
+            ' A logo accepted and then removed stays removed when the dialog opens again.
+            EnUI(Sub()
+                     RutaDialogo = bmp
+                     Formas.frmLogo.Show()
+                     Formas.frmLogo.btDefinirLogo.PerformClick()
+                     Formas.frmLogo.btAceptar.PerformClick()
+                     Formas.frmLogo.Show()
+                     Formas.frmLogo.btEliminarLogo.PerformClick()
+                     Formas.frmLogo.btAceptar.PerformClick()
+                     Formas.frmLogo.Show()
+                     Assert.True(Formas.frmLogo.btDefinirLogo.Visible)
+                     Formas.frmLogo.btCancelar.PerformClick()
+                 End Sub)
         Finally
             CerrarTodo()
         End Try
@@ -548,12 +575,16 @@ Public Class ArchivoTests
             EnUI(Sub()
                      Respuesta = DialogResult.Yes
                      Mensajes.Clear()
+                     pmt.SetOtrosDatos("BAJA", CStr(5.5D))
                      Formas.frmMain.mnuFileExpMedReal.PerformClick()
                  End Sub)
             Esperar(300)
             Assert.Contains("Generación correcta", Mensajes.Last)
             File.Copy(bc3, otra)
             Assert.Contains("~M|", File.ReadAllText(otra))
+            ' The chapters are referred to by the codes of their ~C records, and the discount is written with a dot.
+            Assert.Contains("~D|RAIZ##|C01#\1\1\C02#\1\1\|", File.ReadAllText(otra))
+            Assert.Contains("\-5.5\", File.ReadAllText(otra).Split({vbCrLf, vbLf}, StringSplitOptions.None)(1))
             Dim ansi As String = Text.Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(otra))
             Assert.Contains("|Cimentación|", ansi)
             Assert.Contains("|Albañilería|", ansi)

@@ -139,6 +139,32 @@ Public Class EdicionTests
         End Try
     End Sub
 
+    ' J20: the code of an existing item typed on the append row of the root is refused, also where
+    ' chapters may mix items and subchapters, as items go in chapters; the root keeps its two
+    ' chapters and P03 its one line.
+    <Fact>
+    Public Sub Partida_existente_no_entra_en_la_raiz()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        Try
+            EnUI(Sub()
+                     AbrirObra(dir)
+                     permitir_mezclar = True
+                     Dim g = Formas.frmGrid1.FlexGrid
+                     Mensajes.Clear()
+                     Escribir(g.Rows.Count - 1, "codigo", "P03")
+                     Assert.Contains("nivel raíz", String.Join("|", Mensajes))
+                     Assert.Equal({"C01", "C02"}, Filas.Keys.ToArray)
+                     Dim cuenta = pmt.cnn.CreateCommand()
+                     cuenta.CommandText = "SELECT COUNT(*) FROM Descomposiciones WHERE hijo=" & pmt.Concepto("P03").GetDataLong("idx")
+                     Assert.Equal(1, CInt(cuenta.ExecuteScalar()))
+                 End Sub)
+        Finally
+            permitir_mezclar = False
+            Cerrar()
+        End Try
+    End Sub
+
     ''' <summary>Opens C01 of the open budget in frmGrid1 and makes frmGrid1 the active window.</summary>
     Private Sub EntrarEn(ByVal capitulo As String)
         Dim g = Formas.frmGrid1.FlexGrid
@@ -194,6 +220,10 @@ Public Class EdicionTests
                      AbrirObra(dir)
                      EntrarEn("C01")
                      Dim g = Formas.frmGrid1.FlexGrid
+                     ' Cut on the empty entry row's code, with no row selected, cuts nothing.
+                     g.Select(g.Rows.Count - 1, g.Cols("codigo").Index, True)
+                     Formas.frmMain.mnuEditCut.PerformClick()
+                     Assert.Equal({"P01", "P02"}, Filas.Keys.ToArray)
                      g.Rows(Filas("P01")).Selected = True
                      Formas.frmMain.mnuEditCopy.PerformClick()
                      Formas.frmGrid1.SubirNivel()
@@ -294,6 +324,41 @@ Public Class EdicionTests
         End Try
     End Sub
 
+    ' J26: P02, with a file attached, deleted from the grid, undone and redone: the redo takes the
+    ' attachment from it again, as the delete did.
+    <Fact>
+    Public Sub Deshacer_y_rehacer_el_borrado_de_una_partida_con_adjunto()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        File.WriteAllText(Path.Combine(dir, "plano.txt"), "plano")
+        Try
+            EnUI(Sub()
+                     AbrirObra(dir)
+                     EntrarEn("C01")
+                     Dim idx As Long = pmt.Concepto("P02").GetDataLong("idx")
+                     pmt.Concepto("P02").AñadirArchivoAdjunto(0, Path.Combine(dir, "plano.txt"), 0, "plano", "")
+                     Dim adjuntos = Function(id As Long) As Integer
+                                        Dim cuenta = pmt.cnn.CreateCommand()
+                                        cuenta.CommandText = "SELECT COUNT(*) FROM Adjuntos WHERE id_concepto=" & id
+                                        Return CInt(cuenta.ExecuteScalar())
+                                    End Function
+                     Assert.Equal(1, adjuntos(idx))
+                     Dim g = Formas.frmGrid1.FlexGrid
+                     g.Select(Filas("P02"), g.Cols("codigo").Index, True)
+                     Respuesta = DialogResult.Yes
+                     g.Focus()
+                     Formas.frmMain.mnuEditDelete.PerformClick()
+                     Assert.Equal({0, 1}, {adjuntos(idx), adjuntos(-idx)})
+                     Formas.frmMain.mnuEditUndo.PerformClick()
+                     Assert.Equal({1, 0}, {adjuntos(idx), adjuntos(-idx)})
+                     Formas.frmMain.mnuEditRedo.PerformClick()
+                     Assert.Equal({0, 1}, {adjuntos(idx), adjuntos(-idx)})
+                 End Sub)
+        Finally
+            Cerrar()
+        End Try
+    End Sub
+
     ' J27: P01 moved from C01 to C02 with "Mover a ...".
     <Fact>
     Public Sub Mover_partida_a_otro_capitulo()
@@ -322,7 +387,7 @@ Public Class EdicionTests
         Return String.Join(",", n.Cast(Of TreeNode).Select(Function(x) x.Text.Trim.Split(" "c)(0) & If(x.Nodes.Count > 0, "(" & Nodos(x.Nodes) & ")", "")))
     End Function
 
-    ' J28: "tres" searched from the toolbar box lists P03 under C02; clicking it opens C02 at P03.
+    ' J28: "tres" searched from the toolbar box lists P03 under C02, and so does "tr*s"; clicking it opens C02 at P03.
     ' In a price base the same search goes through BuscarTextoBase.
     <Fact>
     Public Sub Buscar_en_presupuesto_y_base()
@@ -340,6 +405,9 @@ Public Class EdicionTests
                      Formas.frmMain.tbBusqueda.Text = "tres"
                      Formas.frmMain.mnuEditSearch.PerformClick()
                      Dim arbol As TreeView = Formas.frmSearch.tvBusqueda
+                     Assert.Equal("Obra.pm7(C02(P03))", Nodos(arbol.Nodes))
+                     Formas.frmMain.tbBusqueda.Text = "tr*s"
+                     Formas.frmMain.mnuEditSearch.PerformClick()
                      Assert.Equal("Obra.pm7(C02(P03))", Nodos(arbol.Nodes))
                      Dim p03 As TreeNode = arbol.Nodes(0).Nodes(0).Nodes(0)
                      GetType(TreeView).GetMethod("OnNodeMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(arbol, {New TreeNodeMouseClickEventArgs(p03, MouseButtons.Left, 1, 0, 0)})

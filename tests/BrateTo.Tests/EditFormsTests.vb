@@ -168,6 +168,13 @@ Public Class EditFormsTests
                      Dim g = Formas.frmGrid1.FlexGrid
                      Assert.Equal("P02", g.GetDataDisplay(g.Row, "codigo"))
                      Assert.False(isOpen("frmGoTo"))
+                     ' A code with an apostrophe is found as well.
+                     pmt.Concepto("P01").SetDataString("codigo", "P'01")
+                     pmt.UpdateDataSet("Conceptos")
+                     Formas.frmMain.mnuEditGoToCodigo.PerformClick()
+                     Formas.frmGoTo.cbCodigo.Text = "P'01"
+                     Formas.frmGoTo.btAceptar.PerformClick()
+                     Assert.Equal("P'01", g.GetDataDisplay(g.Row, "codigo"))
                  Finally
                      Cerrar()
                  End Try
@@ -276,6 +283,13 @@ Public Class EditFormsTests
                                      Return File.ReadAllLines(XdgOpen)
                                  End Function
                      Assert.Equal(esperado, abrir())
+                     ' A download under the same name that fails leaves the attached file as it was.
+                     Formas.frmAA.btAA_URL.PerformClick()
+                     Formas.frmDownloadURL.tbURL.Text = "http://127.0.0.1:9/plano.txt"
+                     Formas.frmDownloadURL.cbNombre.Text = "plano.txt"
+                     Formas.frmDownloadURL.btDescargar.PerformClick()
+                     Formas.frmDownloadURL.Close()
+                     Assert.Equal("plano", File.ReadAllText(esperado(0)))
                      ' Ver > Subir lists C01's (none), Ver > Bajar P01's again, at once.
                      Formas.frmMain.mnuViewSubir.PerformClick()
                      Assert.Equal(0, nodos.Count)
@@ -354,6 +368,39 @@ Public Class EditFormsTests
                  Finally
                      reloj.Stop()
                      version_super_usuario = super_usuario
+                     SaveSetting("NORNEDOR", "CopyPaste", "pmt_origen", ruta_anterior)
+                     SaveSetting("NORNEDOR", "CopyPaste", "lineasD_origen", lineas_anterior)
+                     Cerrar()
+                 End Try
+             End Sub)
+    End Sub
+
+    ' J20: an item pasted into its own breakdown is refused; the lines keep their positions and the
+    ' item its use count.
+    <Fact>
+    Public Sub Pegar_partida_en_su_propia_descomposicion_no_cambia_nada()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        Dim ruta_anterior As String = GetSetting("NORNEDOR", "CopyPaste", "pmt_origen", "")
+        Dim lineas_anterior As String = GetSetting("NORNEDOR", "CopyPaste", "lineasD_origen", "/")
+        EnUI(Sub()
+                 Try
+                     Dim ids = NuevoPresupuesto(dir)
+                     Dim mt As Long = pmt.CrearNuevoConcepto()
+                     pmt.Concepto(mt).SetDataString("codigo", "MT01")
+                     pmt.UpdateDataSet("Conceptos")
+                     Dim linea_mt As Long = pmt.CrearNuevaPartida(ids("P01"), mt, 1)
+                     pmt.UpdateDataSet("PMT")
+                     Dim uso As Integer = pmt.Concepto("P01").GetDataInteger("uso")
+                     SaveSetting("NORNEDOR", "CopyPaste", "pmt_origen", pmt.rutaPresupuesto)
+                     SaveSetting("NORNEDOR", "CopyPaste", "lineasD_origen", "/" & CLng(pmt.Concepto(ids("C01")).Descomposicion.data_view(0)("idx")) & "/")
+                     Mensajes.Clear()
+                     pmt.Concepto(ids("P01")).Descomposicion.PegarPartidas(1)
+                     Assert.Contains(Mensajes, Function(m) m.Contains("P01 no puede pegarse"))
+                     Assert.Equal(1, pmt.Concepto("P01").Descomposicion.numeroHijos)
+                     Assert.Equal(1, pmt.Partida(linea_mt).GetDataPosicion)
+                     Assert.Equal(uso, pmt.Concepto("P01").GetDataInteger("uso"))
+                 Finally
                      SaveSetting("NORNEDOR", "CopyPaste", "pmt_origen", ruta_anterior)
                      SaveSetting("NORNEDOR", "CopyPaste", "lineasD_origen", lineas_anterior)
                      Cerrar()

@@ -90,10 +90,16 @@ Public Class GridFormsTests
                  Escribir(g, 2, "textocorto", "Oficial")
                  Escribir(g, 2, "cant_real", "2")
                  Escribir(g, 2, "precio", "20")
+                 ' Cut on the empty entry row's code, with no line selected, cuts nothing.
+                 g.Select(g.Rows.Count - 1, g.Cols("codigo").Index, True)
+                 Formas.frmGrid2.Cortar()
                  Assert.Equal("MO01", g.GetDataDisplay(2, "codigo"))
                  Assert.Equal("40,00", g.GetDataDisplay(2, "imp_real"))
+                 ' A price too big to store, typed on the item in frmGrid1, is refused and leaves its lines.
+                 Escribir(Formas.frmGrid1.FlexGrid, 2, "precio", "999999999999999")
                  Reabrir()
                  Assert.Equal(40D, pmt.Concepto(ids("P01")).GetDataPrecio)
+                 Assert.Equal(1, pmt.Concepto(ids("P01")).Descomposicion.numeroHijos)
                  Assert.Equal("Oficial", pmt.Concepto("MO01").GetDataTextoCorto)
                  pmt.Cerrar()
              End Sub)
@@ -193,6 +199,11 @@ Public Class GridFormsTests
                  Assert.Single(Mensajes)
                  Assert.StartsWith("La expresión algebraica no es válida", Mensajes(0))
                  Assert.Equal(0D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_real"))
+                 ' A refused fixed reference leaves the line's units as they were.
+                 Escribir(g, 2, "ud", "4")
+                 Escribir(g, 2, "longitud", "3")
+                 Escribir(g, 2, "descripcion", "=doble 2*(3")
+                 Assert.Equal(12D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_real"))
                  Formas.frmGridM.Close()
                  Dim rejilla = Formas.frmGrid1
                  rejilla.FlexGrid.Select(2, rejilla.FlexGrid.Cols("cant_cert").Index, True)
@@ -204,6 +215,8 @@ Public Class GridFormsTests
                  Escribir(g, 2, "longitud", "2")
                  Escribir(g, 2, "anchura", "5")
                  Assert.Equal({"No puede modificar este campo, la fórmula no contiene la variable 'c'"}, Mensajes.ToArray)
+                 Assert.Equal(6D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_cert"))
+                 Escribir(g, 2, "descripcion", "=doble 2*(3")
                  Assert.Equal(6D, pmt.Partida(ids("LP01")).GetDataDecimal("cant_cert"))
                  Reabrir()
                  pmt.Cerrar()
@@ -235,6 +248,12 @@ Public Class GridFormsTests
                  Next
                  Assert.Equal("Cimentación", hitos.FlexGrid.GetDataDisplay(1, "descripcion"))
                  Assert.Equal("Estructura", hitos.FlexGrid.GetDataDisplay(2, "descripcion"))
+                 ' Add cancelled on an empty row: Modify stays off there and the form stays open.
+                 hitos.FlexGrid.Row = 5
+                 hitos.btAñadir.PerformClick()
+                 hitos.btCancelar.PerformClick()
+                 hitos.btModificar.PerformClick()
+                 Assert.True(isOpen("frmHitos"))
                  hitos.Close()
                  plan.Close()
                  Reabrir()

@@ -121,6 +121,16 @@ Public Class ListadosTests
         IniciarTrasLicencia()
         Try
             For Each par As String() In {New String() {"mnuListadoRM", "frmReportRM"}, New String() {"mnuListadoRC", "frmReportRC"}, New String() {"mnuListadoRP", "frmReportRP"}}
+                ' An empty budget: the message, and the dialog closes, so that the next opening fills it again.
+                EnUI(Sub()
+                         Dim vacio As String = Path.Combine(CarpetaTemporal(), "Vacio.pm7")
+                         pmt = New clsPMTv8(vacio, vacio)
+                         Formas.frmGrid1.Show()
+                         CType(Formas.frmMain.GetType().GetProperty(par(0), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(Formas.frmMain), ToolStripMenuItem).PerformClick()
+                     End Sub)
+                Esperar(300)
+                EnUI(Sub() Assert.False(isOpen(par(1)), par(1)))
+                Cerrar()
                 EnUI(Sub()
                          NuevoPresupuesto()
                          pmt.UpdateOtrosDatos("firmaITop", "EL ARQUITECTO,")
@@ -273,6 +283,13 @@ Public Class ListadosTests
                              Formas.frmIncidencias.cbPartida.SelectedItem = "(1) P02"
                              Formas.frmIncidencias.tbCantidad.Text = "-4"
                              Formas.frmIncidencias.btAplicar.PerformClick()
+                             ' Its quantity emptied and saved, the grid shows no quantity any more, then -4 again.
+                             Formas.frmIncidencias.btModificar.PerformClick()
+                             Formas.frmIncidencias.tbCantidad.Text = ""
+                             Formas.frmIncidencias.btAplicar.PerformClick()
+                             Assert.Equal("", Formas.frmIncidencias.FlexGrid.GetDataDisplay(1, "cantidad"))
+                             Formas.frmIncidencias.tbCantidad.Text = "-4"
+                             Formas.frmIncidencias.btAplicar.PerformClick()
                              Formas.frmIncidencias.Close()
                          End Sub)
                 End If
@@ -409,13 +426,17 @@ Public Class ListadosTests
             EnUI(Sub()
                      Dim dir As String = CarpetaTemporal()
                      NuevoPresupuesto("15", "", Path.Combine(dir, "Obra2.pm7"))
+                     pmt.UpdateOtrosDatos("HP", "3")
                      Formas.frmGrid1.Close()
                      pmt.Cerrar()
                      NuevoPresupuesto("12.5", "", Path.Combine(dir, "Obra.pm7"))
+                     pmt.UpdateOtrosDatos("HP", "3")
                      Formas.frmMain.mnuListadoRM.PerformClick()
                  End Sub)
             Listar("frmReportRM.btResumenPP", "frmReportRY")
             Assert.Equal({245D, 270D}, informe_ds.Tables("Capitulos").Rows.Cast(Of DataRow).OrderBy(Function(r) r("nombre")).Select(Function(r) CDec(r("importe"))))
+            ' The budgets' common percentages are carried, the HP one among them.
+            Assert.Equal(3D, CDec(informe_ds.Tables("Coeficientes").Rows(0)("hp")))
             ' One row of options with the page number for the viewer, one without for the export.
             Assert.Equal({True, False}, {"Preferencias", "PreferenciasSP"}.Select(Function(t) CBool(informe_ds.Tables(t).Rows.Cast(Of DataRow).Single()("con_numero_pagina"))))
         Finally

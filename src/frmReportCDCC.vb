@@ -452,7 +452,7 @@ Public Class frmReportCDCC
         ' Any non-numeric text, or a number outside the Integer range, becomes page 1, e.g. "abc"
         ' gives 1. The text is stored as typed while pagina_listado gets the CInt result.
         Dim pag As String = tbPag.Text
-        If Not IsNumeric(pag) OrElse Math.Abs(Math.Round(CDbl(pag))) > Integer.MaxValue Then pag = "1"
+        If Not esValidaPagina(pag) Then pag = "1"
         pagina_listado(numero_listado) = CInt(pag)
         pmt.UpdateOtrosDatos("pagina", pag)
 

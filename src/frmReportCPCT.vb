@@ -327,7 +327,7 @@ Public Class frmReportCPCT
         pmt.UpdateOtrosDatos("fecha", tbFecha.Text)
 
         'guardar página
-        If tbPag.Text = "" OrElse Not IsNumeric(tbPag.Text) OrElse Math.Abs(Math.Round(CDbl(tbPag.Text))) > Integer.MaxValue Then tbPag.Text = "1"
+        If tbPag.Text = "" OrElse Not esValidaPagina(tbPag.Text) Then tbPag.Text = "1"
         pagina_listado(numero_listado) = CInt(tbPag.Text)
         pmt.UpdateOtrosDatos("pagina", tbPag.Text)
 

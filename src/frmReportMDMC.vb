@@ -564,7 +564,7 @@ Public Class frmReportMDMC
         sPag = tbPag.Text
         ' Text that is not numeric becomes "1", for example "abc" gives "1". IsNumeric also
         ' accepts values such as "0" or "-3", which are stored as typed.
-        If Not IsNumeric(sPag) OrElse Math.Abs(Math.Round(CDbl(sPag))) > Integer.MaxValue Then
+        If Not esValidaPagina(sPag) Then
             sPag = "1"
         End If
         pagina_listado(numero_listado) = sPag

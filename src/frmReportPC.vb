@@ -201,7 +201,7 @@ Public Class frmReportPC
         
         cPag = tbPag.Text
         ' Anything that is not numeric restarts numbering at 1.
-        If Not IsNumeric(cPag) OrElse Math.Abs(Math.Round(CDbl(cPag))) > Integer.MaxValue Then
+        If Not esValidaPagina(cPag) Then
             cPag = "1"
         End If
         pagina_listado(numero_listado) = CInt(cPag)

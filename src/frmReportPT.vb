@@ -231,7 +231,7 @@ Public Class frmReportPT
         pmt.UpdateOtrosDatos("fecha", fch)
         Dim pgn As String = tbPag.Text
         ' Anything that is not a number becomes page 1 for both the budget and pagina_listado.
-        If Not IsNumeric(pgn) OrElse Math.Abs(Math.Round(CDbl(pgn))) > Integer.MaxValue Then pgn = "1"
+        If Not esValidaPagina(pgn) Then pgn = "1"
         pagina_listado(numero_listado) = CInt(pgn)
         pmt.UpdateOtrosDatos("pagina", pgn)
         SaveSetting("NORNEDOR", "Variables", "pagina9", tbPag.Text)

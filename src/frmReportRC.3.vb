@@ -122,7 +122,7 @@ Partial Public Class frmReportRC
         nota = tbPag.Text
         ' Non-numeric page text, or a value outside the Integer range, falls back to "1". CInt
         ' rounds a decimal entry half to even.
-        If Not IsNumeric(nota) OrElse Math.Abs(Math.Round(CDbl(nota))) > Integer.MaxValue Then nota = "1"
+        If Not esValidaPagina(nota) Then nota = "1"
         pagina_listado(numero_listado) = CInt(nota)
         pmt.UpdateOtrosDatos("pagina", nota)
 

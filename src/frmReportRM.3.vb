@@ -138,7 +138,7 @@ Partial Public Class frmReportRM
         ' Empty or non-numeric text, or a number beyond the Integer range, falls back to page 1.
         ' pagina_listado gets the value rounded by CInt, half to even, so 2.5 becomes 2, while
         ' "pagina" stores the text as typed.
-        If Not IsNumeric(Pag) OrElse Math.Abs(Math.Round(CDbl(Pag))) > Integer.MaxValue Then
+        If Not esValidaPagina(Pag) Then
             Pag = "1"
         End If
         pagina_listado(1) = CInt(Pag)

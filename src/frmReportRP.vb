@@ -313,7 +313,7 @@ Public Class frmReportRP
 
         'Página de inicio
         Pagina = tbPag.Text
-        If Not IsNumeric(Pagina) OrElse Math.Abs(Math.Round(CDbl(Pagina))) > Integer.MaxValue Then Pagina = "1"
+        If Not esValidaPagina(Pagina) Then Pagina = "1"
         ' Non-numeric page text becomes page 1.
         pagina_listado(numero_listado) = CInt(Pagina)
         pmt.UpdateOtrosDatos("pagina", Pagina)

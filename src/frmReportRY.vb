@@ -254,7 +254,7 @@ Public Class frmReportRY
         SaveSetting("NORNEDOR", "Variables", "fecha18", fecha18)
         Dim pagina18 As String = tbPag.Text
         ' A start page that is not numeric is saved as "1".
-        If Not IsNumeric(pagina18) OrElse Math.Abs(Math.Round(CDbl(pagina18))) > Integer.MaxValue Then pagina18 = "1"
+        If Not esValidaPagina(pagina18) Then pagina18 = "1"
 
         SaveSetting("NORNEDOR", "Variables", "pagina18", pagina18)
         pmt.UpdateOtrosDatos("titulo_proyecto", tbTitulo.Text)

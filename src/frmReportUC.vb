@@ -230,7 +230,7 @@ Public Class frmReportUC
 
         Dim sPag As String = tbPag.Text
         ' A page that is not numeric, such as "abc", becomes 1.
-        If Not IsNumeric(sPag) OrElse Math.Abs(Math.Round(CDbl(sPag))) > Integer.MaxValue Then sPag = "1"
+        If Not esValidaPagina(sPag) Then sPag = "1"
         pagina_listado(numero_listado) = CInt(sPag)
         pmt.UpdateOtrosDatos("pagina", sPag)
 

@@ -105,7 +105,7 @@ Public Class frmReports
         pmt.UpdateOtrosDatos("fecha", sFecha)
 
         Dim sPag As String = tbPag.Text
-        If Not IsNumeric(sPag) OrElse Math.Abs(Math.Round(CDbl(sPag))) > Integer.MaxValue Then sPag = "1"
+        If Not esValidaPagina(sPag) Then sPag = "1"
         pagina_listado(numero_listado) = CInt(sPag)
         pmt.UpdateOtrosDatos("pagina", sPag)
     End Sub

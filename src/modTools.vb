@@ -1089,6 +1089,11 @@ Module modTools
     ''' The limit is 99,999,999,999,999. Anything above it shows a message and returns True;
     ''' otherwise the result is False.
     ''' </summary>
+    ''' <summary>Whether a listing's start page is a number that CInt can take.</summary>
+    Function esValidaPagina(ByVal pagina As String) As Boolean
+        Return IsNumeric(pagina) AndAlso Math.Abs(Math.Round(CDbl(pagina))) <= Integer.MaxValue
+    End Function
+
     Function isOverFlow(ByVal valor As Decimal) As Boolean
         If valor > 99999999999999D Then
             MessageBox.Show("Valor demasiado grande", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Asterisk)

@@ -49,7 +49,8 @@ Public Class frmDownloadURL
             If texto.StartsWith("http") Or texto.StartsWith("www") Then
                 tbURL.Text = texto
 
-                nombreArchivo = texto.Split("?"c, "#"c)(0).Substring(texto.Split("?"c, "#"c)(0).LastIndexOf("/") + 1)
+                Dim direccion As String = texto.Split("?"c, "#"c)(0)
+                nombreArchivo = direccion.Substring(direccion.LastIndexOf("/") + 1)
                 cbNombre.Text = nombreArchivo
 
                 Dim i As Integer = 0
@@ -130,7 +131,8 @@ Public Class frmDownloadURL
 
             tbURL.Text = texto
 
-            Dim nombreArchivo As String = texto.Split("?"c, "#"c)(0).Substring(texto.Split("?"c, "#"c)(0).LastIndexOf("/") + 1)
+            Dim direccion As String = texto.Split("?"c, "#"c)(0)
+            Dim nombreArchivo As String = direccion.Substring(direccion.LastIndexOf("/") + 1)
             cbNombre.Text = nombreArchivo
 
             If nombreArchivo.Contains(".") Then

@@ -84,7 +84,7 @@ Partial Public Class frmGridM
                         'extraer codigo formula
                         Dim codigo_formula As String = formula.Substring(1).TrimStart
                         Dim es_comando_formula As Boolean = False
-                        Dim ud_fijo As Nullable(Of Decimal) = Nothing
+                        Dim ud_fijo As Decimal = 0
 
                         ' The prefix is matched in uppercase and rewritten in a single form. For
                         ' example "=doble<X>" is stored as "= DOBLE <X>". The Substring lengths
@@ -143,7 +143,7 @@ Partial Public Class frmGridM
                                                 "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 Exit Select
                             End If
-                            If ud_fijo.HasValue Then linea_actual.SetDataDecimal("ud", ud_fijo.Value)
+                            If ud_fijo <> 0 Then linea_actual.SetDataDecimal("ud", ud_fijo)
                             ' The referenced value is stored in longitud alone, with anchura and
                             ' altura set to zero.
                             linea_actual.SetDataDecimal("anchura", 0)

@@ -625,7 +625,7 @@ Public Class frmSearch
                         concepto_ok = ContienePatron(txt_codigo, txt_patron.ToUpper) Or ContienePatron(txt_desc_1, DeltaCase(txt_patron)) Or ContienePatron(txt_desc_2, DeltaCase(txt_patron))
                     Else
                         For Each p In frase
-                            If concepto_ok And Not "<un><uno><una><unos><unas><de><del><con><al><no><si><y><o><en><este><el><la><los><las><mi><tu><su><mis><tus><sus><desde><hasta><que><como>".Contains("<" & p & ">") Then
+                            If concepto_ok And Not palabras_comunes.Contains("<" & p & ">") Then
                                 concepto_ok = ContienePatron(txt_codigo, p.ToUpper) Or ContienePatron(txt_desc_1, DeltaCase(p)) Or ContienePatron(txt_desc_2, DeltaCase(p))
                             End If
                         Next

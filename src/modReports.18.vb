@@ -394,7 +394,7 @@ Partial Module modReports
             End If
 
             texto = data_view.Item(linea_fila)("texto").ToString
-            If texto.Length > 100 Then texto = texto.Substring(0, 100)
+            texto = TLeft(texto, 100)
             cantidad = TDec(data_view.Item(linea_fila)("cantidad").ToString)
             unidades = TDec(data_view.Item(linea_fila)("precio").ToString)
             importe = TDec(data_view.Item(linea_fila)("importe").ToString)

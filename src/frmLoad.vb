@@ -5,15 +5,20 @@
 ''' </summary>
 Public Class frmLoad
 
+    ' Set on the instance that MostrarEnPrincipal makes on frmMain's thread.
+    Private enPrincipal As Boolean
+
     Protected Overrides Sub SetVisibleCore(ByVal value As Boolean)
-        If value AndAlso Not Me.IsHandleCreated Then
+        If value AndAlso Not Me.IsHandleCreated AndAlso Not enPrincipal Then
             ' OpenForms can be read from any thread; the default instance frmMain cannot, since a
-            ' worker thread would get a new one.
+            ' worker thread would get a new one. The window is always handed to frmMain's thread
+            ' with BeginInvoke: Mono's InvokeRequired now and then answers False on the worker,
+            ' and a window made there never closes, as that thread runs no message loop.
             Dim principal As Form = Nothing
             For Each f As Form In Application.OpenForms
                 If f.Name = "frmMain" Then principal = f
             Next
-            If principal IsNot Nothing AndAlso principal.InvokeRequired Then
+            If principal IsNot Nothing AndAlso principal.IsHandleCreated Then
                 principal.BeginInvoke(New MethodInvoker(AddressOf MostrarEnPrincipal))
                 Exit Sub
             End If
@@ -23,6 +28,7 @@ Public Class frmLoad
 
     Private Shared Sub MostrarEnPrincipal()
         Dim f As New frmLoad
+        f.enPrincipal = True
         f.Show()
     End Sub
 

@@ -61,7 +61,7 @@ Partial Module modWeb
                 strCodigoCapitulo = cCapitulo.GetDataCodigo()
                 frmMain.txtInfo.Text = strCodigoCapitulo
 
-                textoCorto = cCapitulo.GetDataTextoCorto()
+                textoCorto = cCapitulo.GetDataTextoCorto().Replace(":", " -")
 
                 rutaCapitulo = rutaInformes & textoCorto
                 CrearCarpeta(rutaCapitulo)
@@ -77,8 +77,8 @@ Partial Module modWeb
                     strCodigoSubcapitulo = cSubcapitulo.GetDataCodigo()
                     frmMain.txtInfo.Text = strCodigoSubcapitulo
 
-                    ' Colons are not allowed in Windows path names, so they become " -" here
-                    ' before the subchapter name is used as a folder name and in the page title.
+                    ' Colons are not allowed in Windows path names, so they become " -" in every
+                    ' short text used as a folder name (chapter, subchapter, grandchild and item).
                     strSubcapitulo = cSubcapitulo.GetDataTextoCorto().Replace(":", " -")
                     infoSubcapitulo = cSubcapitulo.GetDataString("info")
                     rutaSubcapitulo = rutaCapitulo & "\" & strSubcapitulo
@@ -150,14 +150,14 @@ Partial Module modWeb
                             strCodigoNieto = cNieto.GetDataCodigo()
                             frmMain.txtInfo.Text = strCodigoNieto
 
-                            textoNieto = cNieto.GetDataTextoCorto()
+                            textoNieto = cNieto.GetDataTextoCorto().Replace(":", " -")
                             infoNieto = cNieto.GetDataString("info")
                             rutaNieto = rutaSubcapitulo & "\" & textoNieto
                             CrearCarpeta(rutaNieto)
 
                             strHTML &= "<table style=[']margin-left:auto;margin-right:auto;width:85%;padding:3px;border-spacing:0px[']>[=]"
                             strHTML &= "[»]<tr style=[']height:22px[']>[=]"
-                            strHTML &= "[»][»]<td style=[']width:25px;background:green[']</td>[=]"
+                            strHTML &= "[»][»]<td style=[']width:25px;background:green[']></td>[=]"
                             strHTML &= "[»][»]<td style=[']background:green;font-family:arial;text-indent:10;" & _
                                        "font-size:13px;color:white;font-weight:bold;text-decoration:none[']>[=]"
                             ' Element ids are "cod" plus the concept id, so they stay distinct on
@@ -186,7 +186,7 @@ Partial Module modWeb
 
                                 frmMain.txtInfo.Text = strCodigoHijo
 
-                                strConcepto = cHijo.GetDataTextoCorto()
+                                strConcepto = cHijo.GetDataTextoCorto().Replace(":", " -")
                                 infoHijo = cHijo.GetDataString("info")
 
                                 rutaAdjunto = pmt.rutaAdjuntos & "\" & idHijo
@@ -283,45 +283,46 @@ Partial Module modWeb
                                             nombre = dvAdjuntos.Item(m).Item("nombre_archivo")
                                             idAdjunto = dvAdjuntos.Item(m).Item("id_referencia")
                                             rutaArchivo = pmt.rutaAdjuntos & "\" & idAdjunto & "\" & nombre
-                                            CopiarArchivo(rutaArchivo, rutaNieto & "\" & nombre)
+                                            ' Prefixed with the item id, so that same-named
+                                            ' attachments of two items stay apart.
+                                            CopiarArchivo(rutaArchivo, rutaNieto & "\" & idHijo & "_" & nombre)
 
                                             strHTML &= "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
 
-                                            ' EndsWith here is case-sensitive. A name ending in
-                                            ' ".PDF" or ".Jpg" gets no new-window target and is
-                                            ' reported as an unrecognised extension. "blank" is a
+                                            ' Extensions are compared in lower case, so names
+                                            ' ending in ".PDF" or ".Jpg" are recognised too. "blank" is a
                                             ' named window, so later pdf and jpg links reuse the
                                             ' same window.
-                                            If nombre.EndsWith(".pdf") Or nombre.EndsWith(".jpg") Then
+                                            If nombre.ToLower().EndsWith(".pdf") Or nombre.ToLower().EndsWith(".jpg") Then
                                                 strHTML &= "[»][»][»]<a target=[']blank['] "
                                             Else
                                                 strHTML &= "[»][»][»]<a "
                                             End If
 
-                                            strHTML &= "href=[']" & textoNieto & "/" & nombre & "[']>[=]"
+                                            strHTML &= "href=[']" & textoNieto & "/" & idHijo & "_" & nombre & "[']>[=]"
 
-                                            If nombre.EndsWith(".doc") Or nombre.EndsWith(".rtf") Then
+                                            If nombre.ToLower().EndsWith(".doc") Or nombre.ToLower().EndsWith(".rtf") Then
                                                 imagen = "DOCfile16.gif"
 
-                                            ElseIf nombre.EndsWith(".jpg") Then
+                                            ElseIf nombre.ToLower().EndsWith(".jpg") Then
                                                 imagen = "JPGfile16.gif"
 
-                                            ElseIf nombre.EndsWith(".pdf") Then
+                                            ElseIf nombre.ToLower().EndsWith(".pdf") Then
                                                 imagen = "PDFfile16.gif"
 
-                                            ElseIf nombre.EndsWith(".mdb") Then
+                                            ElseIf nombre.ToLower().EndsWith(".mdb") Then
                                                 imagen = "MDBfile16.gif"
 
-                                            ElseIf nombre.EndsWith(".zip") Then
+                                            ElseIf nombre.ToLower().EndsWith(".zip") Then
                                                 imagen = "ZIPfile16.gif"
 
-                                            ElseIf nombre.EndsWith(".xls") Then
+                                            ElseIf nombre.ToLower().EndsWith(".xls") Then
                                                 imagen = "XLSfile16.gif"
 
-                                            ElseIf nombre.EndsWith(".ppt") Then
+                                            ElseIf nombre.ToLower().EndsWith(".ppt") Then
                                                 imagen = "PPTfile16.gif"
 
-                                            ElseIf nombre.EndsWith(".exe") Then
+                                            ElseIf nombre.ToLower().EndsWith(".exe") Then
                                                 ' This icon name has no "16" suffix and must exist
                                                 ' in the img folder under exactly this name.
                                                 imagen = "EXEfile.gif"
@@ -389,7 +390,7 @@ Partial Module modWeb
                             strCodigoHijo = cHijo.GetDataCodigo()
                             frmMain.txtInfo.Text = strCodigoHijo
 
-                            strConcepto = cHijo.GetDataTextoCorto()
+                            strConcepto = cHijo.GetDataTextoCorto().Replace(":", " -")
                             infoHijo = cHijo.GetDataString("info")
                             rutaAdjunto = pmt.rutaAdjuntos & "\" & idHijo
 
@@ -469,47 +470,51 @@ Partial Module modWeb
 
                                 If numAdjuntos > 0 Then
 
+                                    ' Two extra empty cells keep the single-icon row at seven cells.
+                                    strHTML &= "[»][»]<td style=[']width:25px;text-align:center[']></td>[=]"
+                                    strHTML &= "[»][»]<td style=[']width:25px;text-align:center[']></td>[=]"
+
                                     For m = 0 To dvAdjuntos.Count - 1
 
                                         nombre = dvAdjuntos.Item(m).Item("nombre_archivo")
                                         idAdjunto = dvAdjuntos.Item(m).Item("id_referencia")
                                         rutaArchivo = pmt.rutaAdjuntos & "\" & idAdjunto & "\" & nombre
-                                        ' Files go straight into the subchapter folder.
-                                        ' Attachments with the same name from different items of
-                                        ' one subchapter therefore target the same path.
-                                        CopiarArchivo(rutaArchivo, rutaSubcapitulo & "\" & nombre)
+                                        ' Files go straight into the subchapter folder, prefixed
+                                        ' with the item id so that attachments with the same name
+                                        ' from different items of one subchapter stay apart.
+                                        CopiarArchivo(rutaArchivo, rutaSubcapitulo & "\" & idHijo & "_" & nombre)
 
                                         strHTML &= "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
 
-                                        If nombre.EndsWith(".pdf") Or nombre.EndsWith(".jpg") Then
+                                        If nombre.ToLower().EndsWith(".pdf") Or nombre.ToLower().EndsWith(".jpg") Then
                                             strHTML &= "[»][»][»]<a target=[']blank['] "
                                         Else
                                             strHTML &= "[»][»][»]<a "
                                         End If
-                                        strHTML &= "href=[']" & nombre & "[']>[=]"
+                                        strHTML &= "href=[']" & idHijo & "_" & nombre & "[']>[=]"
 
-                                        If nombre.EndsWith(".doc") Or nombre.EndsWith(".rtf") Then
+                                        If nombre.ToLower().EndsWith(".doc") Or nombre.ToLower().EndsWith(".rtf") Then
                                             imagen = "DOCfile16.gif"
 
-                                        ElseIf nombre.EndsWith(".jpg") Then
+                                        ElseIf nombre.ToLower().EndsWith(".jpg") Then
                                             imagen = "JPGfile16.gif"
 
-                                        ElseIf nombre.EndsWith(".pdf") Then
+                                        ElseIf nombre.ToLower().EndsWith(".pdf") Then
                                             imagen = "PDFfile16.gif"
 
-                                        ElseIf nombre.EndsWith(".mdb") Then
+                                        ElseIf nombre.ToLower().EndsWith(".mdb") Then
                                             imagen = "MDBfile16.gif"
 
-                                        ElseIf nombre.EndsWith(".zip") Then
+                                        ElseIf nombre.ToLower().EndsWith(".zip") Then
                                             imagen = "ZIPfile16.gif"
 
-                                        ElseIf nombre.EndsWith(".xls") Then
+                                        ElseIf nombre.ToLower().EndsWith(".xls") Then
                                             imagen = "XLSfile16.gif"
 
-                                        ElseIf nombre.EndsWith(".ppt") Then
+                                        ElseIf nombre.ToLower().EndsWith(".ppt") Then
                                             imagen = "PPTfile16.gif"
 
-                                        ElseIf nombre.EndsWith(".exe") Then
+                                        ElseIf nombre.ToLower().EndsWith(".exe") Then
                                             imagen = "EXEfile.gif"
                                         Else
                                             imagen = ""

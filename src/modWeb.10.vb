@@ -100,7 +100,7 @@ Partial Module modWeb
                                 'actualizar barra progreso
                                 frmMain.txtInfo.Text = codigoConcepto04
 
-                                tipoRaton = concepto04.GetDataTextoCorto()
+                                tipoRaton = concepto04.GetDataTextoCorto().Replace(":", " -")
 
                                 destino = pmt.rutaDirectorio & "\" & idConcepto04
 
@@ -179,7 +179,7 @@ Partial Module modWeb
                             'actualizar barra progreso
                             frmMain.txtInfo.Text = codigoConcepto04
 
-                            tipoRaton = concepto04.GetDataTextoCorto()
+                            tipoRaton = concepto04.GetDataTextoCorto().Replace(":", " -")
                             destino = pmt.rutaDirectorio & "\" & idConcepto04
 
                             'recuperamos el campo 'marcos' de la base de datos

@@ -54,7 +54,7 @@ Partial Module modWeb
                 ' txtInfo shows the code currently being processed. Deeper levels overwrite it as
                 ' the loops go down the tree.
                 frmMain.txtInfo.Text = Archivo_10
-                sCapituloNombreCorto = Concepto_10.GetDataTextoCorto
+                sCapituloNombreCorto = Concepto_10.GetDataTextoCorto.Replace(":", " -")
                 ' Folder names come from the short texts, not the codes. Two siblings with the
                 ' same short text therefore share one folder.
                 rutaDestino_Capitulo_17 = rutaDestino_Capitulo_16 & sCapituloNombreCorto

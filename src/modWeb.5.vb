@@ -358,24 +358,24 @@ Partial Module modWeb
                                                     sContenido &= "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
 
                                                     'Buscamos si es .pdf
-                                                    If nombre.EndsWith(".pdf") Then
+                                                    If nombre.ToLower().EndsWith(".pdf") Then
                                                         sContenido &= "[»][»][»]<A target=[']blank['] href=[']" & s3 & "/" & s4 & "/" & nombre & "[']>[=]"
                                                     Else
                                                         sContenido &= "[»][»][»]<A href=[']" & s3 & "/" & s4 & "/" & nombre & "[']>[=]"
                                                     End If
 
-                                                    ' EndsWith here is case-sensitive. ".PDF" or ".docx"
-                                                    ' fall through to the unrecognized branch, with a
+                                                    ' Extensions are compared in lower case. ".docx" still
+                                                    ' falls through to the unrecognized branch, with a
                                                     ' warning and an empty icon name.
-                                                    If nombre.EndsWith(".doc") Or nombre.EndsWith(".rtf") Then
+                                                    If nombre.ToLower().EndsWith(".doc") Or nombre.ToLower().EndsWith(".rtf") Then
                                                         extension = "DOCfile16.gif"
-                                                    ElseIf nombre.EndsWith(".pdf") Then
+                                                    ElseIf nombre.ToLower().EndsWith(".pdf") Then
                                                         extension = "PDFfile16.gif"
-                                                    ElseIf nombre.EndsWith(".ppt") Then
+                                                    ElseIf nombre.ToLower().EndsWith(".ppt") Then
                                                         extension = "PPTfile16.gif"
-                                                    ElseIf nombre.EndsWith(".pmt") Then
+                                                    ElseIf nombre.ToLower().EndsWith(".pmt") Then
                                                         extension = "PMTfile32.gif"
-                                                    ElseIf nombre.EndsWith(".dwg") Then
+                                                    ElseIf nombre.ToLower().EndsWith(".dwg") Then
                                                         extension = "DWGfile48.gif"
                                                     Else
                                                         ' For an unknown type the file is still copied and
@@ -516,21 +516,21 @@ Partial Module modWeb
                                                     sContenido &= "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
 
                                                     'Buscamos si es .pdf
-                                                    If nombre.EndsWith(".pdf") Then
+                                                    If nombre.ToLower().EndsWith(".pdf") Then
                                                         sContenido &= "[»][»][»]<a target=[']blank['] href=[']" & s3 & "/" & nombre & "[']>[=]"
                                                     Else
                                                         sContenido &= "[»][»][»]<a href=[']" & s3 & "/" & nombre & "[']>[=]"
                                                     End If
 
-                                                    If nombre.EndsWith(".doc") Or nombre.EndsWith(".rtf") Then
+                                                    If nombre.ToLower().EndsWith(".doc") Or nombre.ToLower().EndsWith(".rtf") Then
                                                         extension = "DOCfile16.gif"
-                                                    ElseIf nombre.EndsWith(".pdf") Then
+                                                    ElseIf nombre.ToLower().EndsWith(".pdf") Then
                                                         extension = "PDFfile16.gif"
-                                                    ElseIf nombre.EndsWith(".ppt") Then
+                                                    ElseIf nombre.ToLower().EndsWith(".ppt") Then
                                                         extension = "PPTfile16.gif"
-                                                    ElseIf nombre.EndsWith(".pmt") Then
+                                                    ElseIf nombre.ToLower().EndsWith(".pmt") Then
                                                         extension = "PMTfile32.gif"
-                                                    ElseIf nombre.EndsWith(".dwg") Then
+                                                    ElseIf nombre.ToLower().EndsWith(".dwg") Then
                                                         extension = "DWGfile48.gif"
                                                     Else
                                                         nwarning = nwarning & vbCrLf & "Error: Extensión no reconocida (" & s5 & ")" & nombre
@@ -664,17 +664,17 @@ Partial Module modWeb
 
                                                 ' This list also accepts ".jpg", which the other two
                                                 ' layouts report as unrecognized.
-                                                If nombre.EndsWith(".doc") Or nombre.EndsWith(".rtf") Then
+                                                If nombre.ToLower().EndsWith(".doc") Or nombre.ToLower().EndsWith(".rtf") Then
                                                     extension = "DOCfile16.gif"
-                                                ElseIf nombre.EndsWith(".pdf") Then
+                                                ElseIf nombre.ToLower().EndsWith(".pdf") Then
                                                     extension = "PDFfile16.gif"
-                                                ElseIf nombre.EndsWith(".ppt") Then
+                                                ElseIf nombre.ToLower().EndsWith(".ppt") Then
                                                     extension = "PPTfile16.gif"
-                                                ElseIf nombre.EndsWith(".pmt") Then
+                                                ElseIf nombre.ToLower().EndsWith(".pmt") Then
                                                     extension = "PMTfile32.gif"
-                                                ElseIf nombre.EndsWith(".dwg") Then
+                                                ElseIf nombre.ToLower().EndsWith(".dwg") Then
                                                     extension = "DWGfile48.gif"
-                                                ElseIf nombre.EndsWith(".jpg") Then
+                                                ElseIf nombre.ToLower().EndsWith(".jpg") Then
                                                     extension = "JPGfile16.gif"
                                                 Else
                                                     nwarning = nwarning & vbCrLf & "Error: Extensión no reconocida (" & s5 & ")" & nombre

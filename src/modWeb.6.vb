@@ -301,10 +301,9 @@ Partial Module modWeb
                                         End If
 
                                         str = str & "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
-                                        ' Extension tests use EndsWith, which is case sensitive. A
-                                        ' name such as X.PDF gets no new window, falls to the
-                                        ' unknown-type branch and is logged.
-                                        If azj.EndsWith(".pdf") Or azj.EndsWith(".gif") Then
+                                        ' Extension tests compare the name in lower case, so a
+                                        ' name such as X.PDF is recognised too.
+                                        If azj.ToLower().EndsWith(".pdf") Or azj.ToLower().EndsWith(".gif") Then
                                             str = str & "[»][»][»]<a target=[']blank['] "
                                         Else
                                             str = str & "[»][»][»]<a "
@@ -329,13 +328,13 @@ Partial Module modWeb
                                         ' .pdf still gets the url icon.
                                         If azj.StartsWith("http") Then
                                             urlArchivo = "url.png"
-                                        ElseIf azj.EndsWith(".doc") Or azj.EndsWith(".rtf") Then
+                                        ElseIf azj.ToLower().EndsWith(".doc") Or azj.ToLower().EndsWith(".rtf") Then
                                             urlArchivo = "DOCfile16.gif"
-                                        ElseIf azj.EndsWith(".xls") Or azj.EndsWith(".xlsx") Then
+                                        ElseIf azj.ToLower().EndsWith(".xls") Or azj.ToLower().EndsWith(".xlsx") Then
                                             urlArchivo = "XLSfile16.gif"
-                                        ElseIf azj.EndsWith(".gif") Or azj.EndsWith(".jpg") Then
+                                        ElseIf azj.ToLower().EndsWith(".gif") Or azj.ToLower().EndsWith(".jpg") Then
                                             urlArchivo = "GIFfile16.gif"
-                                        ElseIf azj.EndsWith(".pdf") Then
+                                        ElseIf azj.ToLower().EndsWith(".pdf") Then
                                             urlArchivo = "PDFfile16.gif"
                                         Else
                                             ' An unknown extension leaves the image source as the
@@ -555,7 +554,7 @@ Partial Module modWeb
                                                 CopiarArchivo(path_desde, carpetaNormativa & "\" & azj)
                                             End If
                                             str = str & "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
-                                            If azj.EndsWith(".pdf") Or azj.EndsWith(".gif") Then
+                                            If azj.ToLower().EndsWith(".pdf") Or azj.ToLower().EndsWith(".gif") Then
                                                 str = str & "[»][»][»]<a target=[']blank['] "
                                             Else
                                                 str = str & "[»][»][»]<a "
@@ -581,13 +580,13 @@ Partial Module modWeb
 
                                             If azj.StartsWith("http") Then
                                                 urlArchivo = "url.png"
-                                            ElseIf azj.EndsWith(".doc") Or azj.EndsWith(".rtf") Then
+                                            ElseIf azj.ToLower().EndsWith(".doc") Or azj.ToLower().EndsWith(".rtf") Then
                                                 urlArchivo = "DOCfile16.gif"
-                                            ElseIf azj.EndsWith(".xls") Or azj.EndsWith(".xlsx") Then
+                                            ElseIf azj.ToLower().EndsWith(".xls") Or azj.ToLower().EndsWith(".xlsx") Then
                                                 urlArchivo = "XLSfile16.gif"
-                                            ElseIf azj.EndsWith(".gif") Or azj.EndsWith(".jpg") Then
+                                            ElseIf azj.ToLower().EndsWith(".gif") Or azj.ToLower().EndsWith(".jpg") Then
                                                 urlArchivo = "GIFfile16.gif"
-                                            ElseIf azj.EndsWith(".pdf") Then
+                                            ElseIf azj.ToLower().EndsWith(".pdf") Then
                                                 urlArchivo = "PDFfile16.gif"
                                             Else
                                                 urlArchivo = ""

@@ -282,7 +282,7 @@ FIN_CAPITULO:
                                             texto &= "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
                                             ' PDF and GIF attachments open in a window named
                                             ' blank, which later links of the same kind reuse.
-                                            If adj_nombre_archivo.EndsWith(".pdf") Or adj_nombre_archivo.EndsWith(".gif") = True Then texto &= "[»][»][»]<a target=[']blank['] " Else texto &= "[»][»][»]<a "
+                                            If adj_nombre_archivo.ToLower().EndsWith(".pdf") Or adj_nombre_archivo.ToLower().EndsWith(".gif") = True Then texto &= "[»][»][»]<a target=[']blank['] " Else texto &= "[»][»][»]<a "
                                             If adj_nombre_archivo.StartsWith("http") = True Then
                                                 texto &= "target=[']_blank['] href=[']" & adj_nombre_archivo & "[']>[=]"
                                             ElseIf esSubconcepto Then
@@ -305,15 +305,15 @@ FIN_CAPITULO:
                                                 texto &= "href=[']Contenido normativa/" & codigo & "/" & codigo_capitulo & "/" & codigo_subcapitulo & "/" & adj_nombre_archivo & "[']>[=]"
                                             End If
 
-                                            ' EndsWith here is case-sensitive, so a name such as
-                                            ' FILE.PDF falls through to an empty icon name. The
+                                            ' Extensions are compared in lower case, so a name such
+                                            ' as FILE.PDF gets its icon too. The
                                             ' http test comes first, so a URL ending in .pdf still
                                             ' gets url.png.
                                             If adj_nombre_archivo.StartsWith("http") = True Then adj_imagen = "url.png" _
-                                                Else If adj_nombre_archivo.EndsWith(".doc") = True Or adj_nombre_archivo.EndsWith(".rtf") = True Then adj_imagen = "DOCfile16.gif" _
-                                                Else If adj_nombre_archivo.EndsWith(".xls") = True Or adj_nombre_archivo.EndsWith(".xlsx") = True Then adj_imagen = "XLSfile16.gif" _
-                                                Else If adj_nombre_archivo.EndsWith(".gif") = True Or adj_nombre_archivo.EndsWith(".jpg") = True Then adj_imagen = "GIFfile16.gif" _
-                                                Else If adj_nombre_archivo.EndsWith(".pdf") = True Then adj_imagen = "PDFfile16.gif" Else adj_imagen = ""
+                                                Else If adj_nombre_archivo.ToLower().EndsWith(".doc") = True Or adj_nombre_archivo.ToLower().EndsWith(".rtf") = True Then adj_imagen = "DOCfile16.gif" _
+                                                Else If adj_nombre_archivo.ToLower().EndsWith(".xls") = True Or adj_nombre_archivo.ToLower().EndsWith(".xlsx") = True Then adj_imagen = "XLSfile16.gif" _
+                                                Else If adj_nombre_archivo.ToLower().EndsWith(".gif") = True Or adj_nombre_archivo.ToLower().EndsWith(".jpg") = True Then adj_imagen = "GIFfile16.gif" _
+                                                Else If adj_nombre_archivo.ToLower().EndsWith(".pdf") = True Then adj_imagen = "PDFfile16.gif" Else adj_imagen = ""
 
                                             texto &= "[»][»][»]<img style=[']width:16px['] border=[']0['] alt=[']" & adj_nombre_archivo & "['] src=[']img/" & adj_imagen & "[']/></a></td>[=]"
 
@@ -434,7 +434,7 @@ FIN_CAPITULO:
                                         adj_nombre_archivo = dv(y)("nombre_archivo")
 
                                         texto &= "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
-                                        If adj_nombre_archivo.EndsWith(".pdf") Or adj_nombre_archivo.EndsWith(".gif") = True Then texto &= "[»][»][»]<a target=[']blank['] " Else texto &= "[»][»][»]<a "
+                                        If adj_nombre_archivo.ToLower().EndsWith(".pdf") Or adj_nombre_archivo.ToLower().EndsWith(".gif") = True Then texto &= "[»][»][»]<a target=[']blank['] " Else texto &= "[»][»][»]<a "
                                         If adj_nombre_archivo.StartsWith("http") = True Then
                                             texto &= "target=[']_blank['] href=[']" & adj_nombre_archivo & "[']>[=]"
                                         ElseIf esSubconcepto Then
@@ -452,10 +452,10 @@ FIN_CAPITULO:
                                         End If
 
                                         If adj_nombre_archivo.StartsWith("http") = True Then adj_imagen = "url.png" _
-                                            Else If adj_nombre_archivo.EndsWith(".doc") = True Or adj_nombre_archivo.EndsWith(".rtf") = True Then adj_imagen = "DOCfile16.gif" _
-                                            Else If adj_nombre_archivo.EndsWith(".xls") = True Or adj_nombre_archivo.EndsWith(".xlsx") = True Then adj_imagen = "XLSfile16.gif" _
-                                            Else If adj_nombre_archivo.EndsWith(".gif") = True Or adj_nombre_archivo.EndsWith(".jpg") = True Then adj_imagen = "GIFfile16.gif" _
-                                            Else If adj_nombre_archivo.EndsWith(".pdf") = True Then adj_imagen = "PDFfile16.gif" Else adj_imagen = ""
+                                            Else If adj_nombre_archivo.ToLower().EndsWith(".doc") = True Or adj_nombre_archivo.ToLower().EndsWith(".rtf") = True Then adj_imagen = "DOCfile16.gif" _
+                                            Else If adj_nombre_archivo.ToLower().EndsWith(".xls") = True Or adj_nombre_archivo.ToLower().EndsWith(".xlsx") = True Then adj_imagen = "XLSfile16.gif" _
+                                            Else If adj_nombre_archivo.ToLower().EndsWith(".gif") = True Or adj_nombre_archivo.ToLower().EndsWith(".jpg") = True Then adj_imagen = "GIFfile16.gif" _
+                                            Else If adj_nombre_archivo.ToLower().EndsWith(".pdf") = True Then adj_imagen = "PDFfile16.gif" Else adj_imagen = ""
 
                                         texto &= "[»][»][»]<img style=[']width:16px['] border=[']0['] alt=[']" & adj_nombre_archivo & "['] src=[']img/" & adj_imagen & "[']/></a></td>[=]"
 
@@ -626,7 +626,7 @@ FIN_CAPITULO:
                                             adj_nombre_archivo = dv(y)("nombre_archivo")
 
                                             texto &= "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
-                                            If adj_nombre_archivo.EndsWith(".pdf") Or adj_nombre_archivo.EndsWith(".gif") = True Then texto &= "[»][»][»]<a target=[']blank['] " Else texto &= "[»][»][»]<a "
+                                            If adj_nombre_archivo.ToLower().EndsWith(".pdf") Or adj_nombre_archivo.ToLower().EndsWith(".gif") = True Then texto &= "[»][»][»]<a target=[']blank['] " Else texto &= "[»][»][»]<a "
                                             ' In this loop, a name starting with http is used as
                                             ' the link itself, as it is in the other loops.
                                             If adj_nombre_archivo.StartsWith("http") = True Then
@@ -648,10 +648,10 @@ FIN_CAPITULO:
                                             End If
 
                                             If adj_nombre_archivo.StartsWith("http") = True Then adj_imagen = "url.png" _
-                                                Else If adj_nombre_archivo.EndsWith(".doc") = True Or adj_nombre_archivo.EndsWith(".rtf") = True Then adj_imagen = "DOCfile16.gif" _
-                                                Else If adj_nombre_archivo.EndsWith(".xls") = True Or adj_nombre_archivo.EndsWith(".xlsx") = True Then adj_imagen = "XLSfile16.gif" _
-                                                Else If adj_nombre_archivo.EndsWith(".gif") = True Or adj_nombre_archivo.EndsWith(".jpg") = True Then adj_imagen = "GIFfile16.gif" _
-                                                Else If adj_nombre_archivo.EndsWith(".pdf") = True Then adj_imagen = "PDFfile16.gif" Else adj_imagen = ""
+                                                Else If adj_nombre_archivo.ToLower().EndsWith(".doc") = True Or adj_nombre_archivo.ToLower().EndsWith(".rtf") = True Then adj_imagen = "DOCfile16.gif" _
+                                                Else If adj_nombre_archivo.ToLower().EndsWith(".xls") = True Or adj_nombre_archivo.ToLower().EndsWith(".xlsx") = True Then adj_imagen = "XLSfile16.gif" _
+                                                Else If adj_nombre_archivo.ToLower().EndsWith(".gif") = True Or adj_nombre_archivo.ToLower().EndsWith(".jpg") = True Then adj_imagen = "GIFfile16.gif" _
+                                                Else If adj_nombre_archivo.ToLower().EndsWith(".pdf") = True Then adj_imagen = "PDFfile16.gif" Else adj_imagen = ""
 
                                             texto &= "[»][»][»]<img style=[']width:16px['] border=[']0['] alt=[']" & adj_nombre_archivo & "['] src=[']img/" & adj_imagen & "[']/></a></td>[=]"
 

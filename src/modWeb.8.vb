@@ -246,7 +246,7 @@ Partial Module modWeb
                             Dim str_logo As String
                             ' "blank" without an underscore is a window name, so all PDF and GIF
                             ' links open in that same window.
-                            If (filename.EndsWith(".pdf") Or filename.EndsWith(".gif")) Then
+                            If (filename.ToLower().EndsWith(".pdf") Or filename.ToLower().EndsWith(".gif")) Then
                                 str_html &= "[»][»][»]<a target=[']blank['] "
                             Else
                                 str_html &= "[»][»][»]<a "
@@ -264,17 +264,17 @@ Partial Module modWeb
                                 ' family page.
                                 str_html &= "href=[']" & codigo_hijo_2.Replace("#", "%23") & "/" & filename & "[']>[=]"
                             End If
-                            ' Extensions are matched case-sensitively, so ".PDF" or ".docx" reach
-                            ' the error branch and get an empty icon path.
+                            ' Extensions are matched in lower case; ".docx" still reaches
+                            ' the error branch and gets an empty icon path.
                             If filename.StartsWith("http") Then
                                 str_logo = "url.png"
-                            ElseIf (filename.EndsWith(".doc") Or filename.EndsWith(".rtf")) Then
+                            ElseIf (filename.ToLower().EndsWith(".doc") Or filename.ToLower().EndsWith(".rtf")) Then
                                 str_logo = "DOCfile16.gif"
-                            ElseIf (filename.EndsWith(".xls") Or filename.EndsWith(".xlsx")) Then
+                            ElseIf (filename.ToLower().EndsWith(".xls") Or filename.ToLower().EndsWith(".xlsx")) Then
                                 str_logo = "XLSfile16.gif"
-                            ElseIf (filename.EndsWith(".gif")) Then
+                            ElseIf (filename.ToLower().EndsWith(".gif")) Then
                                 str_logo = "GIFfile16.gif"
-                            ElseIf (filename.EndsWith(".pdf")) Then
+                            ElseIf (filename.ToLower().EndsWith(".pdf")) Then
                                 str_logo = "PDFfile16.gif"
                             Else
                                 str_logo = ""

@@ -299,6 +299,24 @@ Public Class DalrodexWebTests
                      Formas.frmMain.mnuDALRODEX_IndicePliego.PerformClick()
                      Assert.Contains(Mensajes, Function(m) m.StartsWith("Generación finalizada"))
                      Assert.True(File.Exists(Path.Combine(dir, "Contenido pliego", "C02", "E02", "E02.html")))
+                     ' Informes: two items of one subchapter, each with an attachment named PLANO.PDF.
+                     ' The upper-case extension is known, and each item keeps its own copy.
+                     For Each codigo As String In {"P01", "P02"}
+                         Dim id As Long = pmt.CrearNuevoConcepto()
+                         pmt.Concepto(id).SetDataString("codigo", codigo)
+                         pmt.UpdateDataSet("Conceptos")
+                         pmt.CrearNuevaPartida(pmt.Concepto("E01").GetDataLong("idx"), id, pmt.Concepto("E01").Descomposicion.numeroHijos + 1)
+                         pmt.UpdateDataSet("Descomposiciones")
+                         Directory.CreateDirectory(Path.Combine(dir, codigo))
+                         File.WriteAllText(Path.Combine(dir, codigo, "PLANO.PDF"), codigo)
+                         pmt.Concepto(id).AñadirArchivoAdjunto(0, Path.Combine(dir, codigo, "PLANO.PDF"), 0, "Plano", "")
+                     Next
+                     Directory.Delete(Path.Combine(dir, "Contenido informes"), True)
+                     Mensajes.Clear()
+                     Formas.frmMain.mnuDALRODEX_IndiceInformes.PerformClick()
+                     Assert.Contains(Mensajes, Function(m) m.StartsWith("Generación finalizada") And Not m.Contains("Extensión no reconocida"))
+                     Dim copias = Directory.GetFiles(Path.Combine(dir, "Contenido informes", "Concepto C01", "Concepto E01"), "*_PLANO.PDF")
+                     Assert.Equal("P01,P02", String.Join(",", copias.Select(Function(f) File.ReadAllText(f)).OrderBy(Function(s) s)))
                  End Sub)
             Dim html As String = File.ReadAllText(Path.Combine(dir, "Indice productos", "indice_productos.html"), Text.Encoding.GetEncoding("iso-8859-1"))
             Assert.Contains("<tr><td>E01</td><td></td><td>Concepto E01</td><td style=""text-align:right"">10,00</td></tr>", html)

@@ -2,7 +2,7 @@ Imports Xunit
 
 Public Class RecursosTests
 
-    ' Issue 12: every form of the program builds its controls from its designer, resources included
+    ' Every form of the program builds its controls from its designer, resources included
     ' (images, icons, the grids' column sets), without a missing-resource error.
     <Fact>
     Public Sub Cada_formulario_lee_sus_recursos()
@@ -25,7 +25,7 @@ Public Class RecursosTests
         Assert.Empty(fallos)
     End Sub
 
-    ' Issue 12: the grids take their column sets from their resources, with the columns the code
+    ' The grids take their column sets from their resources, with the columns the code
     ' addresses by name.
     <Fact>
     Public Sub Las_rejillas_tienen_las_columnas_que_usa_el_codigo()

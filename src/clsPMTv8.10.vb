@@ -5,13 +5,10 @@ Imports System.Data
 Imports System.Data.Odbc
 Imports System.Data.OleDb
 
-Imports BrateTo.modDebug
 Imports BrateTo.modTools
 Imports BrateTo.modVarTypes
 Imports BrateTo.modFileManager
-Imports BrateTo.modGeneral
 Imports BrateTo.modGoTo
-Imports BrateTo.modGuids
 
 Imports ADODB
 Imports ADOX

@@ -3,15 +3,10 @@ Option Explicit On
 
 Imports C1.Win.C1FlexGrid.Util
 
-Imports BrateTo.modTiposGeneral1
 
 Imports BrateTo.modTools
-Imports BrateTo.modSistema
 Imports BrateTo.modVarTypes
-Imports BrateTo.modDatos
-Imports BrateTo.modSeguridad
 
-Imports BrateTo.IPresupuestoItemHelper
 
 Partial Public Class frmGrid1
     Inherits System.Windows.Forms.Form

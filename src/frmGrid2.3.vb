@@ -3,9 +3,6 @@ Imports System.Data.OleDb
 Imports System.Data.SqlClient
 Imports CrystalDecisions.CrystalReports.Engine
 Imports CrystalDecisions.Shared
-Imports BrateTo.Utilidades
-Imports BrateTo.Excel
-Imports BrateTo.modConstantes
 Imports BrateTo.modTools
 Imports BrateTo.modVarTypes
 Imports ADODB.Recordset

@@ -6,7 +6,6 @@ Imports CrystalDecisions
 Imports CrystalDecisions.CrystalReports
 Imports CrystalDecisions.ReportSource
 Imports CrystalDecisions.Shared
-Imports Tools
 
 Partial Module modExpressions
 

@@ -1,9 +1,6 @@
 Imports C1.Win.C1FlexGrid
 Imports BrateTo.modVarTypes
-Imports BrateTo.modGeneral
 Imports BrateTo.modTools
-Imports BrateTo.modEncryption
-Imports BrateTo.modStrings
 Imports System.Data.OleDb
 Imports BrateTo.modFileManager
 

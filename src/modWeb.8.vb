@@ -1,17 +1,10 @@
 Option Strict Off
 Option Explicit On
 
-Imports BrateTo.modConstantes
 Imports BrateTo.modFileManager
 Imports BrateTo.modTools
 Imports BrateTo.modVarTypes
 Imports BrateTo.frmMain
-Imports BrateTo.clsP10Aplicacion
-Imports BrateTo.clsP10Concepto
-Imports BrateTo.clsP10Registro
-Imports BrateTo.clsHTML
-Imports BrateTo.clsP10Descomposicion
-Imports BrateTo.FuncionesComunesClass
 Imports System.IO
 Imports System.Text
 

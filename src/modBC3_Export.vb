@@ -462,12 +462,12 @@ Module modBC3_Export
             ' written without type 3. For the IGUAL, DOBLE, TRIPLE, A DEDUCIR and DE prefixes the
             ' dimensions stay as read. Otherwise the expression is evaluated and its result goes
             ' in the length column.
-            If tipo_conc = 3 Then
+            If tipo_conc = ETipoLinea.Formula Then
                 expresion = texto_concepto.Substring(1)
                 If expresion.Contains("<") Then
                     esParentesis = False
                     formula = expresion.TrimStart
-                    tipo_conc = 0   ' no hay que tener en cuenta ni coeficientes negativos ni la palabra a deducir
+                    tipo_conc = ETipoLinea.Normal   ' no hay que tener en cuenta ni coeficientes negativos ni la palabra a deducir
                     If formula.StartsWith("IGUAL") Then
                         formula = formula.Substring(5)
                     ElseIf formula.StartsWith("DOBLE") Then
@@ -543,7 +543,7 @@ Module modBC3_Export
                 End If
             End If
 
-            If tipo_conc = 3 Then
+            If tipo_conc = ETipoLinea.Formula Then
                 tipo_concepto_bc3 = "3"
             Else
                 tipo_concepto_bc3 = ""
@@ -608,12 +608,12 @@ Module modBC3_Export
             dimz = lc.GetDataDecimal("anchura")
             dimw = lc.GetDataDecimal("altura")
 
-            If tipo_conc = 3 Then
+            If tipo_conc = ETipoLinea.Formula Then
                 expresion = texto_concepto.Substring(1)
                 If expresion.Contains("<") Then
                     esParentesis = False
                     formula = expresion.TrimStart
-                    tipo_conc = 0   ' no hay que tener en cuenta ni coeficientes negativos ni la palabra a deducir
+                    tipo_conc = ETipoLinea.Normal   ' no hay que tener en cuenta ni coeficientes negativos ni la palabra a deducir
                     If formula.StartsWith("IGUAL") Then
                         formula = formula.Substring(5)
                     ElseIf formula.StartsWith("DOBLE") Then
@@ -678,7 +678,7 @@ Module modBC3_Export
                 End If
             End If
 
-            If tipo_conc = 3 Then
+            If tipo_conc = ETipoLinea.Formula Then
                 tipo_concepto_bc3 = "3"
             Else
                 tipo_concepto_bc3 = ""

@@ -291,7 +291,7 @@ Partial Module modReports
                     End If
                     duracionI = Over(duracion / 5.431547619047625D)
                     'Si hemos decidido usar el planning anterior, la duracion I es la duracion F original
-                    fecha_fin_final = fecha_fin.AddDays(CDec(duracion / 5) * 7)
+                    fecha_fin_final = fecha_fin.AddDays(duracion / 5 * 7)
                     semanaR = 0
                     duracionF = 0
                 Else
@@ -303,7 +303,7 @@ Partial Module modReports
                     ' duracionR are written as 0.
                     If fecha_reanudacion = Nothing Then
                         'No hay interrupcion, calculamos directamente la fecha final
-                        fecha_fin_final = fecha_fin.AddDays(CDec(duracion / 5) * 7)
+                        fecha_fin_final = fecha_fin.AddDays(duracion / 5 * 7)
                         semanaR = 0
                         duracionF = 0
                     Else
@@ -314,7 +314,7 @@ Partial Module modReports
                         semanaR = Over(CDec(duracion_reanudacion) / 7.60416666666667D)
                         duracion = pmt.GetPlanTiemposDecimal(hijo_id, "duracion_reanudacion")
                         duracionF = Over(duracion / 5.431547619047625D)
-                        fecha_fin_final = fecha_reanudacion.AddDays(CDec(duracion / 5) * 7)
+                        fecha_fin_final = fecha_reanudacion.AddDays(duracion / 5 * 7)
                     End If
                 End If
                 ' fecha_final_anterior carries across the whole depth-first walk. A later item

@@ -448,7 +448,7 @@ Partial Module modReports
                     ' PartidasCapitulos row has at least one matching LineasDescomposicion row.
                     sql = "INSERT INTO LineasDescomposicion(padre, codigo, id) VALUES (" & _
                         CStr(id) & ", '' , " & _
-                        CStr(1) & _
+                        "1" & _
                     ")"
 
                     act_cmd = New OleDbCommand(sql, informe_cnn)
@@ -499,7 +499,7 @@ Partial Module modReports
 
                     sql = "INSERT INTO LineasDescomposicion(padre, codigo, id) VALUES (" & _
                         CStr(id) & ", '' , " & _
-                        CStr(1) & _
+                        "1" & _
                     ")"
 
                     act_cmd = New OleDbCommand(sql, informe_cnn)
@@ -607,7 +607,7 @@ Partial Module modReports
         If desc.numeroHijos = 0 Then
             sql = "INSERT INTO LineasDescomposicion(padre, codigo, id) VALUES (" & _
                     CStr(id_descompuesto) & ", '' , " & _
-                    CStr(1) & _
+                    "1" & _
                 ")"
 
             act_cmd = New OleDbCommand(sql, informe_cnn)

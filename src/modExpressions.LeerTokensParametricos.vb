@@ -9,7 +9,7 @@ Partial Module modExpressions
     ''' </summary>
     Function LeerTokensParametricos(ByVal expresion As String, ByRef lista_tokens() As Token) As Integer
         'Recoloca los símbolos de comparación para no confundirlos con los bloques definidos con <>
-        Dim intcaracteracual As Char
+        Dim caracter_actual As Char
         Dim expresionaux As String = expresion.Replace("<=", "«").Replace(">=", "»").Replace("<>", "±")
         Dim lectura_numero As Double
         Dim error_parentesis As Integer
@@ -22,7 +22,7 @@ Partial Module modExpressions
             While expresionaux.Length > 0
                 ' The first character is only looked at here. Each state decides for itself
                 ' whether to consume it.
-                intcaracteracual = expresionaux.Chars(0)
+                caracter_actual = expresionaux.Chars(0)
                 ' ************* ESTADO INICIAL *****************************************
                 If estado = 0 Then
                     ' Keywords match only in uppercase and only when "(" follows at once. The "("
@@ -136,7 +136,7 @@ Partial Module modExpressions
                         token_aux = New Token
                         expresionaux = expresionaux.Substring(2)
                     Else
-                        Select Case intcaracteracual
+                        Select Case caracter_actual
                             Case "("
                                 token_aux.tipo = 0
                                 token_aux.subtipo = 0
@@ -261,19 +261,19 @@ Partial Module modExpressions
                             Case "%"
                                 token_aux.tipo = 5
                                 token_aux.subtipo = 0
-                                token_aux.codigo = intcaracteracual
+                                token_aux.codigo = caracter_actual
                                 estado = 1
                             Case "$"
                                 token_aux.tipo = 5
                                 token_aux.subtipo = 1
-                                token_aux.codigo = intcaracteracual
+                                token_aux.codigo = caracter_actual
                                 estado = 1
                             ' The digit starts codigo. The number's value is computed only when a
                             ' terminator or the end of input is reached.
                             Case "0", "1", "2", "3", "4", "5", "6", "7", "8", "9"
                                 token_aux.tipo = 6
                                 token_aux.subtipo = 0
-                                token_aux.codigo = intcaracteracual
+                                token_aux.codigo = caracter_actual
                                 estado = 3
                             Case "."
                                 token_aux.tipo = 6
@@ -292,7 +292,7 @@ Partial Module modExpressions
                             Case "a" To "z"
                                 token_aux.tipo = 6
                                 token_aux.subtipo = 2
-                                token_aux.valor_string = intcaracteracual
+                                token_aux.valor_string = caracter_actual
                                 ReDim Preserve lista_tokens(ind_tok)
                                 lista_tokens(ind_tok) = token_aux
                                 ind_tok += 1
@@ -314,8 +314,8 @@ Partial Module modExpressions
                     ' Only one uppercase letter is read, so a % or $ name is exactly one letter.
                     ' The character after it decides whether it is a function call or a plain
                     ' reference.
-                    If Asc(intcaracteracual) >= 65 And Asc(intcaracteracual) <= 90 Then 'Letras mayúsculas
-                        token_aux.codigo = token_aux.codigo & CType(intcaracteracual, String)
+                    If Asc(caracter_actual) >= 65 And Asc(caracter_actual) <= 90 Then 'Letras mayúsculas
+                        token_aux.codigo = token_aux.codigo & CType(caracter_actual, String)
                         expresionaux = expresionaux.Substring(1)
                         ' A "(" right after the letter makes this a user function. Its arguments
                         ' are then collected raw by state 5, like the built-in functions.
@@ -340,24 +340,24 @@ Partial Module modExpressions
                 ElseIf estado = 2 Then
                     ' There is no escape sequence, so the next double quote always closes the
                     ' text. The quotes themselves are not stored.
-                    If intcaracteracual = """"c Then
+                    If caracter_actual = """"c Then
                         ReDim Preserve lista_tokens(ind_tok)
                         lista_tokens(ind_tok) = token_aux
                         ind_tok += 1
                         token_aux = New Token
                         estado = 0
                     Else
-                        token_aux.valor_string &= intcaracteracual
+                        token_aux.valor_string &= caracter_actual
                     End If
                     expresionaux = expresionaux.Substring(1)
                 ElseIf estado = 3 Then
-                    Select Case intcaracteracual
+                    Select Case caracter_actual
                         Case "."
-                            token_aux.codigo &= intcaracteracual
+                            token_aux.codigo &= caracter_actual
                             estado = 3
                             expresionaux = expresionaux.Substring(1)
                         Case "0", "1", "2", "3", "4", "5", "6", "7", "8", "9"
-                            token_aux.codigo &= intcaracteracual
+                            token_aux.codigo &= caracter_actual
                             expresionaux = expresionaux.Substring(1)
                         ' The character that ends a number is not consumed here. State 0 reads it
                         ' again on the next pass and emits it as its own token. Any other
@@ -373,9 +373,9 @@ Partial Module modExpressions
                             estado = 9 ' error
                     End Select
                 ElseIf estado = 4 Then
-                    Select Case intcaracteracual
+                    Select Case caracter_actual
                         Case "0", "1", "2", "3", "4", "5", "6", "7", "8", "9"
-                            token_aux.codigo = token_aux.codigo & intcaracteracual
+                            token_aux.codigo = token_aux.codigo & caracter_actual
                             expresionaux = expresionaux.Substring(1)
                         Case "(", ")", "+", "-", "*", "/", "^", " ", ",", "@", "&", "!", "<", ">", "=", "«", "»", "±"
                             token_aux.valor_decimal = TDec(token_aux.codigo)
@@ -392,10 +392,10 @@ Partial Module modExpressions
                     ' Nested parentheses are kept in the argument text, and the final one is
                     ' dropped. For example, "SQRT((a+1)*2)+b" stores "(a+1)*2" and then goes on to
                     ' parse "+" and "b".
-                    If intcaracteracual = "(" Then
+                    If caracter_actual = "(" Then
                         error_parentesis += 1
-                        token_aux.valor_string &= intcaracteracual
-                    ElseIf intcaracteracual = ")" Then
+                        token_aux.valor_string &= caracter_actual
+                    ElseIf caracter_actual = ")" Then
                         error_parentesis -= 1
                         If error_parentesis = 0 Then  'CierreParentesis
                             ReDim Preserve lista_tokens(ind_tok)
@@ -404,10 +404,10 @@ Partial Module modExpressions
                             token_aux = New Token
                             estado = 0
                         Else
-                            token_aux.valor_string &= intcaracteracual
+                            token_aux.valor_string &= caracter_actual
                         End If
                     Else
-                        token_aux.valor_string &= intcaracteracual
+                        token_aux.valor_string &= caracter_actual
                     End If
                     expresionaux = expresionaux.Substring(1)
                 Else

@@ -38,10 +38,10 @@ Partial Module modReports
         Dim imp_C_p As Decimal
         Dim partidaB As clsPartida 'partida PMT B
         Dim partidaC As clsPartida 'partida PMT C
-        Dim tmp3 As String
+        Dim sql_insert As String
         Dim tipoLote As String
         Dim unidades As String
-        Dim tmp6 As String
+        Dim sql_consulta As String
 
         ' For example, with sub_id 5 and code ids and capitulo_hijo "C01", idCap is "C01." &
         ' Format3N("5"). With positional ids and pos_cap_padre 3, it is "3." & Format3N("5").
@@ -84,12 +84,12 @@ Partial Module modReports
             precioB = tmpcodPMTB.GetDataPrecio()
             ' Counting first matters because ExecuteScalar returns Nothing when no row matches,
             ' and calling .ToString on that would throw.
-            tmp6 = "SELECT COUNT(*) AS total FROM Descomposiciones WHERE [padre]=" & pmtBid & " AND [hijo]=" & pmtBid2
-            cmd = New OleDbCommand(tmp6, pmtB.cnn)
+            sql_consulta = "SELECT COUNT(*) AS total FROM Descomposiciones WHERE [padre]=" & pmtBid & " AND [hijo]=" & pmtBid2
+            cmd = New OleDbCommand(sql_consulta, pmtB.cnn)
             ' With several matching links, the idx query below takes only the first row returned.
             If TLng(cmd.ExecuteScalar.ToString) > 0 Then
-                tmp6 = "SELECT idx FROM Descomposiciones WHERE [padre]=" & pmtBid & " AND [hijo]=" & pmtBid2
-                cmd = New OleDbCommand(tmp6, pmtB.cnn)
+                sql_consulta = "SELECT idx FROM Descomposiciones WHERE [padre]=" & pmtBid & " AND [hijo]=" & pmtBid2
+                cmd = New OleDbCommand(sql_consulta, pmtB.cnn)
                 ' pmtBid is reused. It held the chapter idx above and now holds the partida idx.
                 pmtBid = TLng(cmd.ExecuteScalar.ToString) 'obtener la id de la partida de la PMTB
 
@@ -128,11 +128,11 @@ Partial Module modReports
                 tmpcodPMTC = pmtC.Concepto(codigo)
                 pmtCid2 = tmpcodPMTC.GetDataLong("idx")
                 precioC = tmpcodPMTC.GetDataPrecio()
-                tmp6 = "SELECT COUNT(*) AS total FROM Descomposiciones WHERE [padre]=" & pmtCid & " AND [hijo]=" & pmtCid2
-                cmd = New OleDbCommand(tmp6, pmtC.cnn)
+                sql_consulta = "SELECT COUNT(*) AS total FROM Descomposiciones WHERE [padre]=" & pmtCid & " AND [hijo]=" & pmtCid2
+                cmd = New OleDbCommand(sql_consulta, pmtC.cnn)
                 If TLng(cmd.ExecuteScalar.ToString) > 0 Then
-                    tmp6 = "SELECT idx FROM Descomposiciones WHERE [padre]=" & pmtCid & " AND [hijo]=" & pmtCid2
-                    cmd = New OleDbCommand(tmp6, pmtC.cnn)
+                    sql_consulta = "SELECT idx FROM Descomposiciones WHERE [padre]=" & pmtCid & " AND [hijo]=" & pmtCid2
+                    cmd = New OleDbCommand(sql_consulta, pmtC.cnn)
                     pmtCid = TLng(cmd.ExecuteScalar.ToString) 'obtener la id de la partida de la PMTC
 
                     partidaC = pmtC.Partida(pmtCid) 'datos de la partida PMT C 
@@ -163,8 +163,8 @@ Partial Module modReports
 
         ' prof and id are numeric and are concatenated into the SQL text. esCap is always False
         ' for the rows written by these three methods.
-        tmp3 = "INSERT INTO PartidasCapitulos(idCap, capitulo, partida, textocorto, cantidadA, cantidadB, cantidadC, precioA, precioB, precioC, importeA, importeB, importeC, esCap, ud, prof, id) VALUES(?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, False, ?, " & prof & ", " & id & ")"
-        cmd = New OleDbCommand(tmp3, informe_cnn)
+        sql_insert = "INSERT INTO PartidasCapitulos(idCap, capitulo, partida, textocorto, cantidadA, cantidadB, cantidadC, precioA, precioB, precioC, importeA, importeB, importeC, esCap, ud, prof, id) VALUES(?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, False, ?, " & prof & ", " & id & ")"
+        cmd = New OleDbCommand(sql_insert, informe_cnn)
         cmd.Parameters.AddWithValue("@idCap", idCap)
         ' Concatenating with "" turns a Nothing argument into an empty string instead of a null
         ' parameter.
@@ -210,10 +210,10 @@ Partial Module modReports
         Dim imp_B_p As Decimal
         Dim imp_C_p As Decimal
         Dim partidaC As clsPartida 'partida PMT C
-        Dim tmp3 As String
+        Dim sql_insert As String
         Dim tipoLote As String
         Dim unidades As String
-        Dim tmp6 As String
+        Dim sql_consulta As String
 
         If indices_por_codigo Then
             idCap = capitulo_hijo & "." & Format3N(sub_id.ToString)
@@ -260,11 +260,11 @@ Partial Module modReports
                 tmpcodPMTC = pmtC.Concepto(codigo)
                 pmtCid2 = tmpcodPMTC.GetDataLong("idx")
                 precioC = tmpcodPMTC.GetDataPrecio()
-                tmp6 = "SELECT COUNT(*) AS total FROM Descomposiciones WHERE [padre]=" & pmtCid & " AND [hijo]=" & pmtCid2
-                cmd = New OleDbCommand(tmp6, pmtC.cnn)
+                sql_consulta = "SELECT COUNT(*) AS total FROM Descomposiciones WHERE [padre]=" & pmtCid & " AND [hijo]=" & pmtCid2
+                cmd = New OleDbCommand(sql_consulta, pmtC.cnn)
                 If TLng(cmd.ExecuteScalar.ToString) > 0 Then
-                    tmp6 = "SELECT idx FROM Descomposiciones WHERE [padre]=" & pmtCid & " AND [hijo]=" & pmtCid2
-                    cmd = New OleDbCommand(tmp6, pmtC.cnn)
+                    sql_consulta = "SELECT idx FROM Descomposiciones WHERE [padre]=" & pmtCid & " AND [hijo]=" & pmtCid2
+                    cmd = New OleDbCommand(sql_consulta, pmtC.cnn)
                     pmtCid = TLng(cmd.ExecuteScalar.ToString) 'obtener la id de la partida de la PMTC
 
                     partidaC = pmtC.Partida(pmtCid) 'datos de la partida PMT C 
@@ -297,8 +297,8 @@ Partial Module modReports
             imp_C_p = 0
         End If
 
-        tmp3 = "INSERT INTO PartidasCapitulos(idCap, capitulo, partida, textocorto, cantidadA, cantidadB, cantidadC, precioA, precioB, precioC, importeA, importeB, importeC, esCap, ud, prof, id) VALUES(?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, False, ?, " & prof & ", " & id & ")"
-        cmd = New OleDbCommand(tmp3, informe_cnn)
+        sql_insert = "INSERT INTO PartidasCapitulos(idCap, capitulo, partida, textocorto, cantidadA, cantidadB, cantidadC, precioA, precioB, precioC, importeA, importeB, importeC, esCap, ud, prof, id) VALUES(?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, False, ?, " & prof & ", " & id & ")"
+        cmd = New OleDbCommand(sql_insert, informe_cnn)
         cmd.Parameters.AddWithValue("@idCap", idCap)
         cmd.Parameters.AddWithValue("@capitulo", capitulo_padre & "")
         cmd.Parameters.AddWithValue("@partida", codigo & "")
@@ -336,7 +336,7 @@ Partial Module modReports
         Dim imp_A_p As Decimal
         Dim imp_B_p As Decimal
         Dim imp_C_p As Decimal
-        Dim tmp3 As String
+        Dim sql_insert As String
         Dim tipoLote As String
         Dim unidades As String
 
@@ -383,8 +383,8 @@ Partial Module modReports
                 imp_C_p = partidaC.GetDataDecimal("imp_cert")
         End Select
 
-        tmp3 = "INSERT INTO PartidasCapitulos(idCap, capitulo, partida, textocorto, cantidadA, cantidadB, cantidadC, precioA, precioB, precioC, importeA, importeB, importeC, esCap, ud, prof, id) VALUES(?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, False, ?, " & prof & ", " & id & ")"
-        cmd = New OleDbCommand(tmp3, informe_cnn)
+        sql_insert = "INSERT INTO PartidasCapitulos(idCap, capitulo, partida, textocorto, cantidadA, cantidadB, cantidadC, precioA, precioB, precioC, importeA, importeB, importeC, esCap, ud, prof, id) VALUES(?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, False, ?, " & prof & ", " & id & ")"
+        cmd = New OleDbCommand(sql_insert, informe_cnn)
         cmd.Parameters.AddWithValue("@idCap", idCap)
         cmd.Parameters.AddWithValue("@capitulo", capitulo_padre & "")
         cmd.Parameters.AddWithValue("@partida", codigo & "")

@@ -1,7 +1,7 @@
 Partial Module modReports
 
     Public Sub CargarListado_Documentacion()
-        Dim comando As OleDb.OleDbCommand, X As String
+        Dim comando As OleDb.OleDbCommand, codigo As String
         Dim c As clsConcepto, d As clsDescomposicion, r As DataRow
         Dim dv As DataView, posp As Long, i As Long, hijo As Long, j As Integer, p As clsPartida
         Dim pos As Long, sql As String, n As String, a As Integer, fct As String
@@ -18,14 +18,14 @@ Partial Module modReports
                 p = pmt.Partida(i)
                 hijo = p.GetDataLong("hijo")
                 c = pmt.Concepto(hijo)
-                X = Replace(c.GetDataCodigo(), "'", "''")
+                codigo = Replace(c.GetDataCodigo(), "'", "''")
                 n = Replace(c.GetDataTextoCorto(), "'", "''")
                 fct = Replace(c.GetDataString("resumen"), "'", "''")
                 pos = p.GetDataPosicion()
                 ' The chapter position is stored as id. It is used for ordering and to derive the
                 ' item id range below. Single quotes were doubled above so the text fits inside
                 ' SQL literals.
-                sql = "INSERT INTO Capitulos(codigo, nombre, id, esUltimo, formula) VALUES('" & X & "', '" & n & "', " & pos & ", False, '" & fct & "')"
+                sql = "INSERT INTO Capitulos(codigo, nombre, id, esUltimo, formula) VALUES('" & codigo & "', '" & n & "', " & pos & ", False, '" & fct & "')"
                 comando = New OleDb.OleDbCommand(sql, informe_cnn)
                 comando.ExecuteNonQuery()
             Next j
@@ -50,13 +50,13 @@ Partial Module modReports
                 ' next chapter's range and the insert fails.
                 posp = pos * 10000 + 1
                 a = 1
-                X = dv.Item(j).Item("codigo").ToString
+                codigo = dv.Item(j).Item("codigo").ToString
                 ' The chapter coded NOVE starts its rows at depth 0. Every other chapter starts at
                 ' depth 1.
-                If X = "NOVE" Then
-                    Call CargarPartidasListado_Documentacion(X, X, pos, a, 0, posp, j * 100, (j + 1) * 100)
+                If codigo = "NOVE" Then
+                    Call CargarPartidasListado_Documentacion(codigo, codigo, pos, a, 0, posp, j * 100, (j + 1) * 100)
                 Else
-                    Call CargarPartidasListado_Documentacion(X, X, pos, a, 1, posp, j * 100, (j + 1) * 100)
+                    Call CargarPartidasListado_Documentacion(codigo, codigo, pos, a, 1, posp, j * 100, (j + 1) * 100)
                 End If
                 ' DoEvents lets the window repaint and update progress during the long load.
                 My.Application.DoEvents()
@@ -141,11 +141,11 @@ Partial Module modReports
 
     Private Sub CargarPartidasListado_Documentacion(ByVal capitulo_padre As String, ByVal capitulo_hijo As String, ByVal pos_cap_padre As Long, ByRef sub_id As Integer, _
                                             ByVal prof As Integer, ByRef id As Long, ByVal inicio_progreso As Integer, ByVal fin_progreso As Integer)
-        Dim comando As OleDb.OleDbCommand, X As String, c As clsConcepto
+        Dim comando As OleDb.OleDbCommand, codigo As String, c As clsConcepto
         Dim d As clsDescomposicion = pmt.Concepto(capitulo_hijo).Descomposicion(), tot As Integer = d.numeroHijos()
         Dim j As Integer, hijo As Long, i As Long, p As clsPartida, e As clsDescomposicion
         Dim cant As Decimal, inc As Integer = fin_progreso - inicio_progreso, val As Integer, val2 As Integer
-        Dim s As String, ss As String, es_cap As Boolean, texto As String, imp As String
+        Dim s As String, ss As String, es_cap As Boolean, texto As String, info As String
 
         ' Each child gets an equal share of the caller's progress range. For example, a range of
         ' 100 to 200 with 3 children gives a share of 33.33 and starts at 100, 133 and 166. With
@@ -159,16 +159,16 @@ Partial Module modReports
             es_cap = False
             hijo = p.GetDataLong("hijo")
             c = pmt.Concepto(hijo)
-            X = c.GetDataCodigo()
+            codigo = c.GetDataCodigo()
             ss = Replace(c.GetDataTextoCorto(), "'", "''")
-            imp = Replace(c.GetDataString("info"), "'", "''")
+            info = Replace(c.GetDataString("info"), "'", "''")
             texto = Replace(c.GetDataImportancia(), "'", "''")
             e = c.Descomposicion()
 
-            frmMain.txtInfo.Text = capitulo_hijo & "." & X
+            frmMain.txtInfo.Text = capitulo_hijo & "." & codigo
             If e.numeroHijos() > 0 Then
                 s = "INSERT INTO PartidasCapitulos(capitulo, partida, textocorto, textolargo, esCap, prof, condiciones, formula, id) " & _
-                    "VALUES('" & Replace(capitulo_padre, "'", "''") & "', '" & Replace(X, "'", "''") & "', '" & ss & "', '" & imp & "', True, " & prof & ", '" & texto & "', '', " & id & ")"
+                    "VALUES('" & Replace(capitulo_padre, "'", "''") & "', '" & Replace(codigo, "'", "''") & "', '" & ss & "', '" & info & "', True, " & prof & ", '" & texto & "', '', " & id & ")"
                 comando = New OleDb.OleDbCommand(s, informe_cnn)
                 comando.ExecuteNonQuery()
                 ' A sub-chapter advances id here and again after the recursion returns. Because id
@@ -179,10 +179,10 @@ Partial Module modReports
                 ' capitulo_padre is passed unchanged, so rows at every depth belong to the
                 ' top-level chapter. The sub-chapter gets the progress slice val..val2 of this
                 ' loop.
-                CargarPartidasListado_Documentacion(capitulo_padre, X, pos_cap_padre, sub_id, prof + 1, id, val, val2)
+                CargarPartidasListado_Documentacion(capitulo_padre, codigo, pos_cap_padre, sub_id, prof + 1, id, val, val2)
             Else
                 s = "INSERT INTO PartidasCapitulos(capitulo, partida, textocorto, textolargo, esCap, prof, condiciones, formula, id) " & _
-                    "VALUES('" & Replace(capitulo_padre, "'", "''") & "', '" & Replace(X, "'", "''") & "', '" & ss & "', '" & imp & "', False, " & prof & ", '" & texto & "', '', " & id & ")"
+                    "VALUES('" & Replace(capitulo_padre, "'", "''") & "', '" & Replace(codigo, "'", "''") & "', '" & ss & "', '" & info & "', False, " & prof & ", '" & texto & "', '', " & id & ")"
                 comando = New OleDb.OleDbCommand(s, informe_cnn)
                 comando.ExecuteNonQuery()
                 ' sub_id is ByRef and counts only leaf rows, across the whole recursion.

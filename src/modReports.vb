@@ -71,15 +71,15 @@ Partial Module modReports
         Dim cod_tmp As String
         Dim colorR1, colorG1, colorB1, colorR2, colorG2, colorB2 As Integer
         Dim colorR3, colorG3, colorB3, colorR4, colorG4, colorB4 As Integer
-        Dim la_ListV8 As clsConcepto
+        Dim concepto As clsConcepto
         Dim fila As DataRow
         Dim vista As DataView
         Dim i As Integer
-        Dim fila_pri, hijoN, idEstroucturaPartida As Long
+        Dim fila_pri, hijoN, idEstructuraPartida As Long
         Dim importe As Decimal
         Dim posicion As Integer
-        Dim txt_tmp As String
-        Dim laParY As clsPartida
+        Dim nota As String
+        Dim partida As clsPartida
         Dim nro_capitulo As Long
         Dim sql As String
         Dim nro_orden As Integer
@@ -107,7 +107,7 @@ Partial Module modReports
                 nombre_presupuesto = cabecera3
             End If
 
-            txt_tmp = pmt.GetOtrosDatos("nota_inferior0", "")
+            nota = pmt.GetOtrosDatos("nota_inferior0", "")
 
             formato_compacto = pmt.GetOtrosDatos("formato_compacto", "NO") = "SI"
             con_textos = pmt.GetOtrosDatos("con_textolargo", "SI") = "SI"
@@ -177,7 +177,7 @@ Partial Module modReports
             cmd.Parameters.AddWithValue("@cab1", If(cabecera1, ""))
             cmd.Parameters.AddWithValue("@cab2", If(cabecera2, ""))
             cmd.Parameters.AddWithValue("@fecha", If(fecha, ""))
-            cmd.Parameters.AddWithValue("@nota", If(txt_tmp, ""))
+            cmd.Parameters.AddWithValue("@nota", If(nota, ""))
             cmd.ExecuteNonQuery()
 
             ' Totals are on by default and turned off only when single items are selected.
@@ -196,9 +196,9 @@ Partial Module modReports
                 ' Grid rows below 2 and the last row are skipped, and only rows with a positive
                 ' idx are used.
                 For i = 2 To frmGrid1.FlexGrid.Rows.Count - 2
-                    idEstroucturaPartida = frmGrid1.FlexGrid.GetData(i, "idx")
-                    If (idEstroucturaPartida > 0 And frmGrid1.FlexGrid.Rows(i).Selected) Then
-                        sql = sql & " OR ([idx]=" & idEstroucturaPartida & ")"
+                    idEstructuraPartida = frmGrid1.FlexGrid.GetData(i, "idx")
+                    If (idEstructuraPartida > 0 And frmGrid1.FlexGrid.Rows(i).Selected) Then
+                        sql = sql & " OR ([idx]=" & idEstructuraPartida & ")"
                     End If
                 Next
                 sql = sql & ") ORDER BY posicion"
@@ -217,23 +217,23 @@ Partial Module modReports
             vista = New DataView(ds.Tables("Capitulos"))
 
             For posicion = 0 To vista.Count - 1
-                idEstroucturaPartida = vista(posicion).Item("idx")
-                laParY = pmt.Partida(idEstroucturaPartida)
-                hijoN = laParY.GetDataLong("hijo")
-                la_ListV8 = pmt.Concepto(hijoN)
-                cod_tmp = la_ListV8.GetDataCodigo
-                nombreHijo = la_ListV8.GetDataTextoCorto
+                idEstructuraPartida = vista(posicion).Item("idx")
+                partida = pmt.Partida(idEstructuraPartida)
+                hijoN = partida.GetDataLong("hijo")
+                concepto = pmt.Concepto(hijoN)
+                cod_tmp = concepto.GetDataCodigo
+                nombreHijo = concepto.GetDataTextoCorto
 
                 ' With the control-column filter on, a chapter is written only if it passes the
                 ' filter, and its amount is the filtered sum, not the stored one.
                 If filtro_cc Then
-                    If la_ListV8.Descomposicion.CumpleFiltro Then
+                    If concepto.Descomposicion.CumpleFiltro Then
                         If tipo_listado = "REAL" Then
-                            importe = la_ListV8.Descomposicion.CalcularSumaFiltro("imp_real")
+                            importe = concepto.Descomposicion.CalcularSumaFiltro("imp_real")
                         Else
-                            importe = la_ListV8.Descomposicion.CalcularSumaFiltro("imp_tipo")
+                            importe = concepto.Descomposicion.CalcularSumaFiltro("imp_tipo")
                         End If
-                        nro_capitulo = laParY.GetDataPosicion
+                        nro_capitulo = partida.GetDataPosicion
                         sql = "INSERT INTO Capitulos(codigo, nombre, importe, id, esUltimo, formula) VALUES(?, ?, ?, " & _
                                     nro_capitulo & ", False, '')"
                         cmd = New OleDb.OleDbCommand(sql, informe_cnn)
@@ -244,11 +244,11 @@ Partial Module modReports
                     End If
                 Else
                     If tipo_listado = "REAL" Then
-                        importe = laParY.GetDataDecimal("imp_real")
+                        importe = partida.GetDataDecimal("imp_real")
                     Else
-                        importe = laParY.GetDataDecimal("imp_tipo")
+                        importe = partida.GetDataDecimal("imp_tipo")
                     End If
-                    nro_capitulo = laParY.GetDataPosicion
+                    nro_capitulo = partida.GetDataPosicion
                     sql = "INSERT INTO Capitulos(codigo, nombre, importe, id, esUltimo, formula) VALUES(?, ?, ?, " & _
                                 nro_capitulo & ", False, '')"
                     cmd = New OleDb.OleDbCommand(sql, informe_cnn)

@@ -149,7 +149,7 @@ Partial Module modReports
             Dim auxiliar2 As Long 'para almacenar el idx
             Dim url As String
             Dim partida As clsPartida
-            Dim breaking_tocken As Boolean    ' para recorrer ciclos
+            Dim incluir_capitulo As Boolean    ' para recorrer ciclos
             'Variables que intervienen:
             'auxiliar2: almacena el idx del concepto actual para utilizarlo posteriormente en el select        
             'id_partida es un auxiliar para obtener el valor de la posicion del concepto inicial
@@ -186,14 +186,14 @@ Partial Module modReports
                 If tipo_seleccion = "SELECCION" Then
                     ' The grid row is id_partida + 1, one past the item position.
                     If frmGrid1.FlexGrid.Rows(id_partida + 1).Selected Then
-                        breaking_tocken = True
+                        incluir_capitulo = True
                     Else
-                        breaking_tocken = False
+                        incluir_capitulo = False
                     End If
                 Else
-                    breaking_tocken = True
+                    incluir_capitulo = True
                 End If
-                If breaking_tocken = True Then
+                If incluir_capitulo = True Then
                     concepto = pmt.Concepto(catch_hijo)
                     ' Se garda el valor en la matriz (Tabla) de Capitulos
                     codigo_capitulo = concepto.GetDataCodigo

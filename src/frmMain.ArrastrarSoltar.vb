@@ -13,7 +13,7 @@ Partial Public Class frmMain
             Dim files() As Object
             Dim files2 As Collections.Specialized.StringCollection
             Dim file As String
-            Dim bonito As String
+            Dim extension As String
             Dim i As Integer
 
             files2 = New Collections.Specialized.StringCollection()
@@ -26,14 +26,14 @@ Partial Public Class frmMain
                 file = files(0).ToString
                 If isOpen("frmGrid1") Then
                     'si el presupuesto esta abierto
-                    bonito = My.Computer.FileSystem.GetFileInfo(file).Extension.ToLowerInvariant()
-                    If bonito = ".bc3" Then
+                    extension = My.Computer.FileSystem.GetFileInfo(file).Extension.ToLowerInvariant()
+                    If extension = ".bc3" Then
                         ' The flag is raised only for the duration of the import into the open
                         ' budget.
                         agregando_bc3 = True
                         ImportarPresupuestoBC3(file)
                         agregando_bc3 = False
-                    ElseIf bonito = ".pmt" Or bonito = ".pm7" Or bonito = ".pm8" Then
+                    ElseIf extension = ".pmt" Or extension = ".pm7" Or extension = ".pm8" Then
                         ' Own budget files open in a new instance of this same executable with the
                         ' /w switch; the path is quoted so names with spaces stay one argument.
                         Shell(Application.ExecutablePath & " /w " & Chr(34) & file & Chr(34), AppWinStyle.MinimizedFocus)

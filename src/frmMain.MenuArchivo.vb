@@ -119,13 +119,12 @@ Partial Public Class frmMain
             Me.Show()
 
             '//cargar bases de datos
-            Dim path111 As String = My.Application.Info.DirectoryPath + "\Bases\"
+            Dim ruta_bases As String = My.Application.Info.DirectoryPath + "\Bases\"
             ' Only top-level files ending exactly in ".pm7" are listed. The check is
             ' case-sensitive, so ".PM7" files are skipped. Replace strips ".pm7" anywhere in the
             ' name, so "x.pm7.pm7" is listed as "x". The selection entry is always added last.
-            For Each foundFile As String In My.Computer.FileSystem.GetFiles(path111, FileIO.SearchOption.SearchTopLevelOnly)
-                Dim myFile As String = foundFile
-                Dim name As String = My.Computer.FileSystem.GetFileInfo(myFile).Name
+            For Each foundFile As String In My.Computer.FileSystem.GetFiles(ruta_bases, FileIO.SearchOption.SearchTopLevelOnly)
+                Dim name As String = My.Computer.FileSystem.GetFileInfo(foundFile).Name
                 If name.EndsWith(".pm7") Then
                     mnuToolsCambiarBasePrecios.DropDownItems.Add(name.Replace(".pm7", ""))
                 End If
@@ -242,8 +241,7 @@ Partial Public Class frmMain
                 ' only in the top folder. Errors are swallowed so CloseAcceso and End still run.
                 ' End terminates the process at once.
                 For Each foundFile As String In My.Computer.FileSystem.GetFiles(path)
-                    Dim myFile As String = foundFile
-                    Dim name As String = My.Computer.FileSystem.GetFileInfo(myFile).Name
+                    Dim name As String = My.Computer.FileSystem.GetFileInfo(foundFile).Name
                     If (name.StartsWith("informe_")) Then
                         My.Computer.FileSystem.DeleteFile(foundFile)
                     End If

@@ -15,7 +15,7 @@ Partial Module modWeb
             Dim path_contenido As String
             Dim carpetaNormativa As String = ""
             Dim logNormativa As String = ""
-            Dim azj As String
+            Dim nombre_adjunto As String
             Dim path_desde As String
 
             '1. Tendremos la información de todos los archivos...
@@ -261,7 +261,7 @@ Partial Module modWeb
                                     carpetaNormativa = carpetaNormativa & "\" & codigoConcepto
                                     Dim i As Integer, id_concepto_adjuntado As Long, tipoAdjunto As String, urlArchivo As String
                                     For i = 0 To dvAdjuntos.Count - 1
-                                        azj = dvAdjuntos(i)("nombre_archivo")
+                                        nombre_adjunto = dvAdjuntos(i)("nombre_archivo")
                                         id_concepto_adjuntado = dvAdjuntos(i)("id_referencia")
                                         tipoAdjunto = dvAdjuntos(i)("titulo")
                                         ' Rows whose titulo is "#" are listed but not copied.
@@ -270,8 +270,8 @@ Partial Module modWeb
                                             ' of each row, not under the concept being rendered.
                                             ' The source path is rutaAdjuntos\id_referencia\file
                                             ' name.
-                                            path_desde = pmt.rutaAdjuntos & "\" & id_concepto_adjuntado & "\" & azj
-                                            CopiarArchivo(path_desde, carpetaNormativa & "\" & azj)
+                                            path_desde = pmt.rutaAdjuntos & "\" & id_concepto_adjuntado & "\" & nombre_adjunto
+                                            CopiarArchivo(path_desde, carpetaNormativa & "\" & nombre_adjunto)
                                         End If
                                     Next
 
@@ -279,9 +279,9 @@ Partial Module modWeb
                                     Dim i As Integer, id_concepto_adjuntado As Long, tipoAdjunto As String, urlArchivo As String
                                     For i = 0 To dvAdjuntos.Count - 1
 
-                                        azj = dvAdjuntos(i)("nombre_archivo")
+                                        nombre_adjunto = dvAdjuntos(i)("nombre_archivo")
                                         id_concepto_adjuntado = dvAdjuntos(i)("id_referencia")
-                                        path_desde = pmt.rutaAdjuntos & "\" & id_concepto_adjuntado & "\" & azj
+                                        path_desde = pmt.rutaAdjuntos & "\" & id_concepto_adjuntado & "\" & nombre_adjunto
 
                                         ' Underscore codes copy nothing here. Their links point
                                         ' into another chapter's folder, which is built when that
@@ -291,19 +291,19 @@ Partial Module modWeb
                                             ' with the concept code. A mismatch is only logged,
                                             ' except for chapter NEFE, and the file is still
                                             ' copied.
-                                            If Not azj.ToUpper.StartsWith(codigoConcepto) Then
+                                            If Not nombre_adjunto.ToUpper.StartsWith(codigoConcepto) Then
                                                 If Not CodigoNNTE = "NEFE" Then
                                                     logNormativa &= vbCrLf & "AVISO: " &
                                                         "posible error en " & codigoConcepto
                                                 End If
                                             End If
-                                            CopiarArchivo(path_desde, carpetaNormativa & "\" & azj)
+                                            CopiarArchivo(path_desde, carpetaNormativa & "\" & nombre_adjunto)
                                         End If
 
                                         str = str & "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
                                         ' Extension tests compare the name in lower case, so a
                                         ' name such as X.PDF is recognised too.
-                                        If azj.ToLower().EndsWith(".pdf") Or azj.ToLower().EndsWith(".gif") Then
+                                        If nombre_adjunto.ToLower().EndsWith(".pdf") Or nombre_adjunto.ToLower().EndsWith(".gif") Then
                                             str = str & "[»][»][»]<a target=[']blank['] "
                                         Else
                                             str = str & "[»][»][»]<a "
@@ -316,35 +316,35 @@ Partial Module modWeb
                                             ' ABCDEF12 links to ../ABCD/ABCDEF/file if concept
                                             ' ABCDEF exists, and to ../ABCD/file if it does not.
                                             If pmt.ExisteConcepto(codigoConcepto.Substring(0, 6)) Then
-                                                str = str & "href=[']../" & codigoConcepto.Substring(0, 4) & "/" & codigoConcepto.Substring(0, 6) & "/" & azj & "[']>[=]"
+                                                str = str & "href=[']../" & codigoConcepto.Substring(0, 4) & "/" & codigoConcepto.Substring(0, 6) & "/" & nombre_adjunto & "[']>[=]"
                                             Else
-                                                str = str & "href=[']../" & codigoConcepto.Substring(0, 4) & "/" & azj & "[']>[=]"
+                                                str = str & "href=[']../" & codigoConcepto.Substring(0, 4) & "/" & nombre_adjunto & "[']>[=]"
                                             End If
                                         Else
-                                            str = str & "href=[']" & azj & "[']>[=]"
+                                            str = str & "href=[']" & nombre_adjunto & "[']>[=]"
                                         End If
 
                                         ' The http test comes first, so a web address ending in
                                         ' .pdf still gets the url icon.
-                                        If azj.StartsWith("http") Then
+                                        If nombre_adjunto.StartsWith("http") Then
                                             urlArchivo = "url.png"
-                                        ElseIf azj.ToLower().EndsWith(".doc") Or azj.ToLower().EndsWith(".rtf") Then
+                                        ElseIf nombre_adjunto.ToLower().EndsWith(".doc") Or nombre_adjunto.ToLower().EndsWith(".rtf") Then
                                             urlArchivo = "DOCfile16.gif"
-                                        ElseIf azj.ToLower().EndsWith(".xls") Or azj.ToLower().EndsWith(".xlsx") Then
+                                        ElseIf nombre_adjunto.ToLower().EndsWith(".xls") Or nombre_adjunto.ToLower().EndsWith(".xlsx") Then
                                             urlArchivo = "XLSfile16.gif"
-                                        ElseIf azj.ToLower().EndsWith(".gif") Or azj.ToLower().EndsWith(".jpg") Then
+                                        ElseIf nombre_adjunto.ToLower().EndsWith(".gif") Or nombre_adjunto.ToLower().EndsWith(".jpg") Then
                                             urlArchivo = "GIFfile16.gif"
-                                        ElseIf azj.ToLower().EndsWith(".pdf") Then
+                                        ElseIf nombre_adjunto.ToLower().EndsWith(".pdf") Then
                                             urlArchivo = "PDFfile16.gif"
                                         Else
                                             ' An unknown extension leaves the image source as the
                                             ' bare img folder. The file name is written to the
                                             ' final report.
                                             urlArchivo = ""
-                                            logNormativa &= vbCrLf & "Error: Extensión no reconocida (" & codigoConcepto & ")" & azj
+                                            logNormativa &= vbCrLf & "Error: Extensión no reconocida (" & codigoConcepto & ")" & nombre_adjunto
                                         End If
 
-                                        str = str & "[»][»][»]<img style=[']width:16px['] border=[']0['] alt=[']" & azj & "['] " & "src=[']../../img/" & urlArchivo & "[']/></a></td>[=]"
+                                        str = str & "[»][»][»]<img style=[']width:16px['] border=[']0['] alt=[']" & nombre_adjunto & "['] " & "src=[']../../img/" & urlArchivo & "[']/></a></td>[=]"
                                     Next
                                 End If
 
@@ -529,12 +529,12 @@ Partial Module modWeb
                                         carpetaNormativa = carpetaNormativa & "\" & codigo_elementonormativo
                                         Dim i2 As Integer, id_concepto_adjuntado As Long, tipoAdjunto As String, urlArchivo As String
                                         For i2 = 0 To dvAdjuntos.Count - 1
-                                            azj = dvAdjuntos(i2)("nombre_archivo")
+                                            nombre_adjunto = dvAdjuntos(i2)("nombre_archivo")
                                             id_concepto_adjuntado = dvAdjuntos(i2)("id_referencia")
                                             tipoAdjunto = dvAdjuntos(i2)("titulo")
                                             If tipoAdjunto <> "#" Then
-                                                path_desde = pmt.rutaAdjuntos & "\" & id_concepto_adjuntado & "\" & azj
-                                                CopiarArchivo(path_desde, carpetaNormativa & "\" & azj)
+                                                path_desde = pmt.rutaAdjuntos & "\" & id_concepto_adjuntado & "\" & nombre_adjunto
+                                                CopiarArchivo(path_desde, carpetaNormativa & "\" & nombre_adjunto)
                                             End If
                                         Next
 
@@ -542,57 +542,57 @@ Partial Module modWeb
                                     ElseIf registros > 0 Then ' MENOS DE 5 ADJUNTOS.
                                         Dim i2 As Integer, id_concepto_adjuntado As Long, tipoAdjunto As String, urlArchivo As String
                                         For i2 = 0 To dvAdjuntos.Count - 1
-                                            azj = dvAdjuntos(i2)("nombre_archivo")
+                                            nombre_adjunto = dvAdjuntos(i2)("nombre_archivo")
                                             id_concepto_adjuntado = dvAdjuntos(i2)("id_referencia")
-                                            path_desde = pmt.rutaAdjuntos & "\" & id_concepto_adjuntado & "\" & azj
+                                            path_desde = pmt.rutaAdjuntos & "\" & id_concepto_adjuntado & "\" & nombre_adjunto
                                             tipoAdjunto = dvAdjuntos(i2)("titulo")
 
                                             ' Web addresses are linked as given and never copied.
                                             ' Underscore elements copy nothing, because their
                                             ' links point into another chapter's folder.
-                                            If Not tieneSubcapitulo_elementoNormativo And Not azj.StartsWith("http") Then
-                                                CopiarArchivo(path_desde, carpetaNormativa & "\" & azj)
+                                            If Not tieneSubcapitulo_elementoNormativo And Not nombre_adjunto.StartsWith("http") Then
+                                                CopiarArchivo(path_desde, carpetaNormativa & "\" & nombre_adjunto)
                                             End If
                                             str = str & "[»][»]<td style=[']width:25px;text-align:center[']>[=]"
-                                            If azj.ToLower().EndsWith(".pdf") Or azj.ToLower().EndsWith(".gif") Then
+                                            If nombre_adjunto.ToLower().EndsWith(".pdf") Or nombre_adjunto.ToLower().EndsWith(".gif") Then
                                                 str = str & "[»][»][»]<a target=[']blank['] "
                                             Else
                                                 str = str & "[»][»][»]<a "
                                             End If
                                             ' Web addresses open in a new window and are linked
                                             ' exactly as stored.
-                                            If azj.StartsWith("http") Then
-                                                str = str & "[»][»][»]<a target=[']_blank['] href=[']" & azj & "[']>[=]"
+                                            If nombre_adjunto.StartsWith("http") Then
+                                                str = str & "[»][»][»]<a target=[']_blank['] href=[']" & nombre_adjunto & "[']>[=]"
                                             Else
                                                 If tieneSubcapitulo_elementoNormativo Then
                                                     If pmt.ExisteConcepto(codigo_elementonormativo.Substring(0, 6)) Then
-                                                        str = str & "href=[']../" & codigo_elementonormativo.Substring(0, 4) & "/" & codigo_elementonormativo.Substring(0, 6) & "/" & azj & "[']>[=]"
+                                                        str = str & "href=[']../" & codigo_elementonormativo.Substring(0, 4) & "/" & codigo_elementonormativo.Substring(0, 6) & "/" & nombre_adjunto & "[']>[=]"
                                                     Else
-                                                        str = str & "href=[']../" & codigo_elementonormativo.Substring(0, 4) & "/" & azj & "[']>[=]"
+                                                        str = str & "href=[']../" & codigo_elementonormativo.Substring(0, 4) & "/" & nombre_adjunto & "[']>[=]"
                                                     End If
                                                 Else
                                                     ' This link is relative to the chapter page and
                                                     ' matches the folder used for copying above.
-                                                    str = str & "[»][»][»]<a href=[']" & codigoConcepto & "/" & azj & "[']>[=]"
+                                                    str = str & "[»][»][»]<a href=[']" & codigoConcepto & "/" & nombre_adjunto & "[']>[=]"
                                                 End If
                                             End If
 
 
-                                            If azj.StartsWith("http") Then
+                                            If nombre_adjunto.StartsWith("http") Then
                                                 urlArchivo = "url.png"
-                                            ElseIf azj.ToLower().EndsWith(".doc") Or azj.ToLower().EndsWith(".rtf") Then
+                                            ElseIf nombre_adjunto.ToLower().EndsWith(".doc") Or nombre_adjunto.ToLower().EndsWith(".rtf") Then
                                                 urlArchivo = "DOCfile16.gif"
-                                            ElseIf azj.ToLower().EndsWith(".xls") Or azj.ToLower().EndsWith(".xlsx") Then
+                                            ElseIf nombre_adjunto.ToLower().EndsWith(".xls") Or nombre_adjunto.ToLower().EndsWith(".xlsx") Then
                                                 urlArchivo = "XLSfile16.gif"
-                                            ElseIf azj.ToLower().EndsWith(".gif") Or azj.ToLower().EndsWith(".jpg") Then
+                                            ElseIf nombre_adjunto.ToLower().EndsWith(".gif") Or nombre_adjunto.ToLower().EndsWith(".jpg") Then
                                                 urlArchivo = "GIFfile16.gif"
-                                            ElseIf azj.ToLower().EndsWith(".pdf") Then
+                                            ElseIf nombre_adjunto.ToLower().EndsWith(".pdf") Then
                                                 urlArchivo = "PDFfile16.gif"
                                             Else
                                                 urlArchivo = ""
-                                                logNormativa &= vbCrLf & "Error: Extensión no reconocida (" & codigoConcepto & ")" & azj
+                                                logNormativa &= vbCrLf & "Error: Extensión no reconocida (" & codigoConcepto & ")" & nombre_adjunto
                                             End If
-                                            str = str & "[»][»][»]<img style=[']width:16px['] border=[']0['] alt=[']" & azj & "['] " & "src=[']../../img/" & urlArchivo & "[']/></a></td>[=]"
+                                            str = str & "[»][»][»]<img style=[']width:16px['] border=[']0['] alt=[']" & nombre_adjunto & "['] " & "src=[']../../img/" & urlArchivo & "[']/></a></td>[=]"
 
                                         Next
                                     End If

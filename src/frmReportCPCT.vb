@@ -123,32 +123,32 @@ Public Class frmReportCPCT
             End If
 
             'cargar calificativos
-            Dim aux1 As String = GetSetting("NORNEDOR", "Variables", "tipoA", "REAL")
+            Dim tipoA As String = GetSetting("NORNEDOR", "Variables", "tipoA", "REAL")
             ' Any other stored value keeps the designer default, "Real".
-            If aux1 = "REAL" Then
+            If tipoA = "REAL" Then
                 rbTipoA1.Checked = True
-            ElseIf aux1 = "TIPO" Then
+            ElseIf tipoA = "TIPO" Then
                 rbTipoA2.Checked = True
-            ElseIf aux1 = "CERT" Then
+            ElseIf tipoA = "CERT" Then
                 rbTipoA3.Checked = True
             End If
 
-            Dim aux As String = GetSetting("NORNEDOR", "Variables", "tipoB", "REAL")
-            If aux = "REAL" Then
+            Dim tipoB As String = GetSetting("NORNEDOR", "Variables", "tipoB", "REAL")
+            If tipoB = "REAL" Then
                 rbTipoB1.Checked = True
-            ElseIf aux = "TIPO" Then
+            ElseIf tipoB = "TIPO" Then
                 rbTipoB2.Checked = True
-            ElseIf aux = "CERT" Then
+            ElseIf tipoB = "CERT" Then
                 rbTipoB3.Checked = True
             End If
 
 
-            Dim aux2 As String = GetSetting("NORNEDOR", "Variables", "tipoC", "REAL")
-            If aux2 = "REAL" Then
+            Dim tipoC As String = GetSetting("NORNEDOR", "Variables", "tipoC", "REAL")
+            If tipoC = "REAL" Then
                 rbTipoC1.Checked = True
-            ElseIf aux2 = "TIPO" Then
+            ElseIf tipoC = "TIPO" Then
                 rbTipoC2.Checked = True
-            ElseIf aux2 = "CERT" Then
+            ElseIf tipoC = "CERT" Then
                 rbTipoC3.Checked = True
             End If
 
@@ -569,14 +569,14 @@ Public Class frmReportCPCT
         cbCab2.Text = pmt.GetOtrosDatos("cab2", "")
 
         cbCab3.Items.Add(pmt.titulo)
-        Dim aux2 As String = pmt.GetOtrosDatos("NombreCabecera", "")
-        If aux2 <> "" Then
+        Dim nombre_cabecera As String = pmt.GetOtrosDatos("NombreCabecera", "")
+        If nombre_cabecera <> "" Then
             ' An empty stored value means never saved, so the budget title is used. "#Null#" means
             ' the user cleared it.
-            If aux2 = "#Null#" Then
+            If nombre_cabecera = "#Null#" Then
                 cbCab3.Text = ""
             Else
-                cbCab3.Text = aux2
+                cbCab3.Text = nombre_cabecera
             End If
         Else
             cbCab3.Text = pmt.titulo

@@ -510,7 +510,7 @@ Partial Public Class frmReportRC
         ' A zero or non-numeric value disables the matching scope combo. The value is kept as a
         ' string for UpdateOtrosDatos. The texts are placed before the totals are recalculated.
         If Not IsNumeric(tbNP1.Text) Then
-            np1 = CStr(0)
+            np1 = "0"
             cbANP1.Enabled = False
         Else
             np1 = CStr(TDec(tbNP1.Text))
@@ -541,7 +541,7 @@ Partial Public Class frmReportRC
     Private Sub tbNP2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbNP2.TextChanged
         ' Same rule as tbNP1, for the second new percentage and cbANP2.
         If Not IsNumeric(tbNP2.Text) Then
-            np2 = CStr(0)
+            np2 = "0"
             cbANP2.Enabled = False
         Else
             np2 = CStr(TDec(tbNP2.Text))
@@ -572,7 +572,7 @@ Partial Public Class frmReportRC
     Private Sub tbND1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbND1.TextChanged
         ' Same rule as tbNP1, for the first new discount and cbAND1.
         If Not IsNumeric(tbND1.Text) Then
-            nd1 = CStr(0)
+            nd1 = "0"
             cbAND1.Enabled = False
         Else
             nd1 = CStr(TDec(tbND1.Text))

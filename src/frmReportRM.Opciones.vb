@@ -542,7 +542,7 @@ Partial Public Class frmReportRM
         If IsNumeric(tbNP1.Text) = False Then
             ' The percentage is kept as text. Non-numeric input stores "0" and disables the scope
             ' combo, which is enabled only while a number is present.
-            np1 = CStr(0)
+            np1 = "0"
             cbANP1.Enabled = False
         Else
             np1 = CStr(TDec(tbNP1.Text))
@@ -572,7 +572,7 @@ Partial Public Class frmReportRM
 
     Private Sub tbNP2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbNP2.TextChanged
         If IsNumeric(tbNP2.Text) = False Then
-            np2 = CStr(0)
+            np2 = "0"
             cbANP2.Enabled = False
         Else
             np2 = CStr(TDec(tbNP2.Text))
@@ -602,7 +602,7 @@ Partial Public Class frmReportRM
 
     Private Sub tbND1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbND1.TextChanged
         If IsNumeric(tbND1.Text) = False Then
-            nd1 = CStr(0)
+            nd1 = "0"
             cbAND1.Enabled = False
         Else
             nd1 = CStr(TDec(tbND1.Text))
@@ -632,7 +632,7 @@ Partial Public Class frmReportRM
 
     Private Sub tbND2_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tbND2.TextChanged
         If IsNumeric(tbND2.Text) = False Then
-            nd2 = CStr(0)
+            nd2 = "0"
             cbAND2.Enabled = False
         Else
             nd2 = CStr(TDec(tbND2.Text))

@@ -469,7 +469,7 @@ Partial Module modWeb
                 palabra = palabra & letra
             Else
                 ' Line breaks are not in this list, so a word can hold one.
-                If " .,\@/¿?()<>[]-*:¡!&+;""".Contains(letra) Then
+                If DELIMITADORES.Contains(letra) Then
                     salir = True
                 Else
                     palabra = palabra & letra
@@ -500,7 +500,6 @@ Partial Module modWeb
     Function AddWord(ByVal texto As String, ByVal palabra As String) As String
         ' The list is lower-case and unaccented. A match needs the word already passed through
         ' DeltaCase.
-        Dim listaPalabras = "<un><uno><una><unos><unas><de><del><con><al><no><si><y><o><en><este><el><la><los><las><mi><tu><su><mis><tus><sus><desde><hasta><que><como>"
 
         'si la palabra ya está en el texto o tiene una sola letra, no añadir
         If texto.Contains("<" & palabra & ">") Or palabra.Length = 1 Then
@@ -508,7 +507,7 @@ Partial Module modWeb
         End If
 
         'si es una palabra excluida, no añadir
-        If listaPalabras.Contains("<" & palabra & ">") Then
+        If palabras_comunes.Contains("<" & palabra & ">") Then
             Return texto
         End If
 

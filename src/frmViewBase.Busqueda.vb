@@ -160,7 +160,7 @@ Partial Public Class frmViewBase
                 Dim word As String = word_list(i)
                 ' Listed short words are dropped. A word must equal an entry exactly to be
                 ' dropped.
-                If Not "<un><uno><una><unos><unas><de><del><con><al><no><si><y><o><en><este><el><la><los><las><mi><tu><su><mis><tus><sus><desde><hasta><que><como>".Contains("<" & word & ">") Then
+                If Not palabras_comunes.Contains("<" & word & ">") Then
                     word_count += 1
                     If word_count = 1 Then
                         filter = "([codigo] LIKE ? OR [textocorto] LIKE ? OR [textolargo] LIKE ?)"

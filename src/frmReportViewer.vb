@@ -396,14 +396,10 @@ Public Class frmReportViewer
         '
         ' Definimos los valores por defecto para cada listado
         '
-        Dim margenes_superior() As String = Split("0,90 0,50 0,90 0,50 0,50 0,90 0,90 0,50 0,50 0,42 " _
-        + "0,90 0,90 0,90 0,50 0,90 0,50 0,50 0,50 0,50", " ")
-        Dim margenes_inferior() As String = Split("1,20 1,20 1,20 1,20 0,80 1,20 1,20 1,20 1,20 0,80 " _
-        + "1,20 1,20 1,20 0,80 1,20 1,20 1,20 1,20 1,20", " ")
-        Dim margenes_izquierdo() As String = Split("1,30 0,90 1,30 0,90 1,00 6,00 1,50 1,10 1,10 0,25 " _
-            + "1,30 1,30 1,30 1,00 1,30 1,00 1,00 0,90 0,90", " ")
-        Dim margenes_derecho() As String = Split("0,10 0,00 0,10 0,00 0,00 0,60 0,00 0,00 0,00 0,18 " _
-            + "0,10 0,10 0,10 0,40 0,10 1,00 1,00 0,00 0,00", " ")
+        Dim margenes_superior() As String = Split(MARGEN_SUP, " ")
+        Dim margenes_inferior() As String = Split(MARGEN_INF, " ")
+        Dim margenes_izquierdo() As String = Split(MARGEN_IZQ, " ")
+        Dim margenes_derecho() As String = Split(MARGEN_DER, " ")
 
         ' Each margin is the user's stored value for this listing (the key suffix is
         ' numero_listado), or else the default list entry. The value is in centimetres and is

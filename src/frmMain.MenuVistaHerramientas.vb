@@ -191,10 +191,10 @@ Partial Public Class frmMain
         Try
             ' The guide is downloaded only when it is missing locally. A failed download ends in
             ' the catch, and the file is not opened.
-            If Not ExisteArchivo(My.Application.Info.DirectoryPath & "\Ayuda\Guía del Usuario NORNEDOR 2017v10.0.pdf") Then
-                DescargarArchivo("http://www.pelvoro.es/pub/guia_usuario2017.pdf", My.Application.Info.DirectoryPath & "\Ayuda\Guía del Usuario NORNEDOR 2017v10.0.pdf")
+            If Not ExisteArchivo(My.Application.Info.DirectoryPath & "\Ayuda\" & GUIA_USUARIO) Then
+                DescargarArchivo("http://www.pelvoro.es/pub/guia_usuario2017.pdf", My.Application.Info.DirectoryPath & "\Ayuda\" & GUIA_USUARIO)
             End If
-            EjecutarArchivo(My.Application.Info.DirectoryPath & "\Ayuda\Guía del Usuario NORNEDOR 2017v10.0.pdf")
+            EjecutarArchivo(My.Application.Info.DirectoryPath & "\Ayuda\" & GUIA_USUARIO)
         Catch ex As Exception
             AddLog("frmMain.mnuHelpContents_Click: " & ex.Message)
             MessageBox.Show("No se pudo completar la operación. Consulte al servicio técnico.")

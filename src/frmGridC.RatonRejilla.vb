@@ -100,7 +100,7 @@ Partial Public Class frmGridC
                     mnuOpcionesRejillaTipo3.Enabled = True
 
                     Dim linea_actual As clsLineaC : linea_actual = pmt.LineaC(id_linea_actual)
-                    If linea_actual.GetDataInteger("tipo") = 3 Then
+                    If linea_actual.GetDataInteger("tipo") = ETipoLinea.Formula Then
                         mnuOpcionesRejillaTipo0.CheckState = CheckState.Unchecked
                         mnuOpcionesRejillaTipo3.CheckState = CheckState.Checked
                     Else

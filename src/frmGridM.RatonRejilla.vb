@@ -127,7 +127,7 @@ Partial Public Class frmGridM
                     Dim l As clsLineaM = pmt.LineaM(id_linea_actual)
                     ' Type 3 is the formula type and type 0 the normal one. The two check marks
                     ' are kept mutually exclusive.
-                    If l.GetDataInteger("tipo") = 3 Then
+                    If l.GetDataInteger("tipo") = ETipoLinea.Formula Then
                         mnuOpcionesRejillaTipo0.CheckState = CheckState.Unchecked
                         mnuOpcionesRejillaTipo3.CheckState = CheckState.Checked
                     Else
@@ -464,7 +464,7 @@ Partial Public Class frmGridM
         Try
             If id_linea_actual = 0 Then Exit Sub
             Dim l As clsLineaM = pmt.LineaM(id_linea_actual)
-            If l.GetDataInteger("tipo") = 0 Then Exit Sub
+            If l.GetDataInteger("tipo") = ETipoLinea.Normal Then Exit Sub
             NuevoCambio("frmGridM")
             texto_anterior = l.GetDataString("descripcion")
             ' Drops the first character, the "=" that the formula switch prepends. An empty
@@ -488,7 +488,7 @@ Partial Public Class frmGridM
         Try
             If id_linea_actual = 0 Then Exit Sub
             Dim l As clsLineaM = pmt.LineaM(id_linea_actual)
-            If l.GetDataInteger("tipo") = 3 Then Exit Sub
+            If l.GetDataInteger("tipo") = ETipoLinea.Formula Then Exit Sub
             NuevoCambio("frmGridM")
             texto_anterior = l.GetDataString("descripcion")
             ' A leading "=" is what turns the description into a formula line.

@@ -267,7 +267,7 @@ Partial Public Class frmGridC
                     ' Pasted lines are marked modified with the current certification number, or 1
                     ' when num_cert is 0.
                     If num_cert = 0 Then
-                        linea.SetDataInteger("modificado", 1)
+                        linea.SetDataInteger("modificado", STATE.ACTUALIZADO)
                     Else
                         linea.SetDataInteger("modificado", num_cert)
                     End If

@@ -331,7 +331,7 @@ Partial Public Class frmGrid1
                             uso = clConcepto.GetDataInteger("uso")
                             ' The stored uso value is one above what is shown. A stored 1 shows
                             ' "-" and a stored 3 shows 2.
-                            If uso = 1 Then
+                            If uso = clsConcepto.Uso.baseprecios Then
                                 FlexGrid.SetData(fila, "uso", "-")
 
                             Else

@@ -12,8 +12,7 @@ Partial Public Class frmGrid1
     ''' decides which highlight shows.
     ''' </summary>
     Private Sub RestaurarEstilo(ByVal fila As Integer)
-        Dim uu As String
-        Dim kk As Integer
+        Dim importancia As String
         Dim row As Integer
         Dim col As Integer
         Dim idx As Integer
@@ -74,15 +73,15 @@ Partial Public Class frmGrid1
             End If
 
             If version_super_usuario And pmt.esBasePrecios Then
-                uu = c.GetDataImportancia
-                If uu = "Alta" Then
+                importancia = c.GetDataImportancia
+                If importancia = "Alta" Then
                     col = FlexGrid.Cols("codigo").Index
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle2")
                     col = FlexGrid.Cols("textocorto").Index
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle2")
                     col = FlexGrid.Cols("resumen").Index
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle2")
-                ElseIf uu = "Media" Then
+                ElseIf importancia = "Media" Then
                     col = FlexGrid.Cols("codigo").Index
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle11")
                     col = FlexGrid.Cols("textocorto").Index
@@ -134,8 +133,8 @@ Partial Public Class frmGrid1
             End If
             col = FlexGrid.Cols("codigo").Index
             If version_super_usuario And pmt.esBasePrecios Then
-                uu = c.GetDataImportancia
-                If uu = "Alta" Then
+                importancia = c.GetDataImportancia
+                If importancia = "Alta" Then
                     col = FlexGrid.Cols("codigo").Index
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle2")
                     col = FlexGrid.Cols("ud").Index
@@ -147,7 +146,7 @@ Partial Public Class frmGrid1
                     col = FlexGrid.Cols("info").Index
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle2")
 
-                ElseIf uu = "Media" Then
+                ElseIf importancia = "Media" Then
                     col = FlexGrid.Cols("codigo").Index
                     FlexGrid.SetCellStyle(fila, col, "CustomStyle3")
                     col = FlexGrid.Cols("ud").Index
@@ -209,9 +208,7 @@ Partial Public Class frmGrid1
                     If FlexGrid.Cols(col).Visible Then
                         certificados = p.GetDataInteger("cg" & idx)
 
-                        kk = TInt(certificados.ToString)
-
-                        Select Case kk
+                        Select Case certificados
                             Case 0
                                 FlexGrid.SetCellStyle(fila, col, "CustomStyle13")
                             Case 1

@@ -119,7 +119,7 @@ Partial Public Class frmGridM
                     pegando_datos = True
                     Dim n_array As Integer = 0
                     ' Pasting stops at the "parcial" column, so fields beyond it are dropped.
-                    Dim nombre_coman As Integer = Me.FlexGrid.Cols("parcial").Index
+                    Dim col_parcial As Integer = Me.FlexGrid.Cols("parcial").Index
                     Dim datos_array(0) As String
                     While campos_a_pegar <> ""
                         ReDim Preserve datos_array(n_array)
@@ -142,7 +142,7 @@ Partial Public Class frmGridM
                         ' A hidden column is skipped without using up a field. A visible read-only
                         ' column uses up a field but is left unchanged. For example, "1<tab>2"
                         ' from a visible column 5 with column 6 hidden writes columns 5 and 7.
-                        While m <= nombre_coman And a < arreglo.Length
+                        While m <= col_parcial And a < arreglo.Length
                             If Me.FlexGrid.Cols(m).Visible Then
                                 Dim nuevo_valor As String = arreglo(a).Trim()
                                 If Me.FlexGrid.Cols(m).AllowEditing Then

@@ -78,11 +78,11 @@ Partial Public Class frmGridM
                     Exit Sub
                 End If
                 Dim rect As Rectangle = FlexGrid.GetCellRect(FlexGrid.Row, FlexGrid.Col)
-                Dim h_fla As Integer = rect.Height
+                Dim alto_fila As Integer = rect.Height
                 ' j estimates the row under the pointer from the current cell's height. With e.Y
                 ' 45 pixels below row 2 and 20-pixel rows, 45 \ 20 gives 2, plus TopRow. It
                 ' only gates the use of MouseRow.
-                Dim j As Integer = (e.Y - FlexGrid.Rows(2).Top) \ h_fla + FlexGrid.TopRow
+                Dim j As Integer = (e.Y - FlexGrid.Rows(2).Top) \ alto_fila + FlexGrid.TopRow
                 If j < FlexGrid.Rows.Count Then FlexGrid.Row = FlexGrid.MouseRow
                 ' Seleccionar un campo de datos "lateral".
                 If e.X > FlexGrid.Cols("descripcion").Left And e.X < FlexGrid.Cols("parcial").Right Then
@@ -392,7 +392,7 @@ Partial Public Class frmGridM
         Dim result As Decimal
         Dim i_row As Integer
         Dim ud As String
-        Dim msg_stri As String
+        Dim formato As String
         Dim idx As Long
         Dim valor As Decimal
 
@@ -413,8 +413,8 @@ Partial Public Class frmGridM
             ud = frmGrid1.FlexGrid.GetDataDisplay(frmGrid1.FlexGrid.Row, "ud")
             ' With decDS = 2 the mask is "###,###,###,###,##0.00", so 1234.5 shows with two
             ' decimals and grouping. The separators follow the current culture.
-            msg_stri = "###,###,###,###,##0." & StrDup(decDS, "0")
-            MessageBox.Show("Las líneas de medición seleccionadas suman un total de: " & Format(result, msg_stri) & " " & ud, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            formato = "###,###,###,###,##0." & StrDup(decDS, "0")
+            MessageBox.Show("Las líneas de medición seleccionadas suman un total de: " & Format(result, formato) & " " & ud, "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
             AddLogReload("frmGridM", "mnuOpcionesRejillaSuma_Click", ex.Message)
         End Try

@@ -19,7 +19,7 @@ Partial Public Class frmGrid1
         Dim c As clsConcepto
         Dim style As CellStyle
         Dim hijo As Long
-        Dim proy As Long
+        Dim id_partida As Long
         Dim notas As String
         Dim certificados As Integer
         Dim codigo As String
@@ -37,11 +37,11 @@ Partial Public Class frmGrid1
                 FlexGrid.SetCellStyle(fila, col, style)
             End If
         Next col
-        proy = FlexGrid.GetData(fila, "idx")
+        id_partida = FlexGrid.GetData(fila, "idx")
         ' A row whose idx is zero or negative has no budget line behind it, so it keeps only the
         ' totals styles.
-        If proy <= 0 Then Exit Sub
-        p = pmt.Partida(proy)
+        If id_partida <= 0 Then Exit Sub
+        p = pmt.Partida(id_partida)
         hijo = FlexGrid.GetData(fila, "hijo")
         c = pmt.Concepto(hijo)
         codigo = c.GetDataCodigo

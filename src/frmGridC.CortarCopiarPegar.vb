@@ -16,7 +16,7 @@ Partial Public Class frmGridC
             If id_linea_actual = 0 Then Exit Sub
             Dim linea As clsLineaC = pmt.LineaC(id_linea_actual)
             Dim tipo As Integer = linea.GetDataInteger("tipo")
-            If tipo = 0 Then Exit Sub
+            If tipo = ETipoLinea.Normal Then Exit Sub
             NuevoCambio("frmGridC")
 
             texto_anterior = linea.GetDataString("descripcion")
@@ -37,7 +37,7 @@ Partial Public Class frmGridC
             If id_linea_actual = 0 Then Exit Sub
             Dim linea As clsLineaC = pmt.LineaC(id_linea_actual)
             Dim tipo As Integer = linea.GetDataInteger("tipo")
-            If tipo = 3 Then Exit Sub
+            If tipo = ETipoLinea.Formula Then Exit Sub
             NuevoCambio("frmGridC")
 
             texto_anterior = linea.GetDataString("descripcion")

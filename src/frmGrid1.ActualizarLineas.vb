@@ -374,7 +374,7 @@ Partial Public Class frmGrid1
         Try
             Dim cant_cert, cant_real, cant_tipo, longitud As Decimal
             Dim i, pos, confirmar As Integer
-            Dim idPartida, idOrigen, idDestino, acierto As Long
+            Dim idPartida, idOrigen, idDestino, idLineaC As Long
             Dim lc As clsLineaC
             Dim lcs As clsLineasCertificacion
             Dim lms As clsLineasMedicion
@@ -445,8 +445,8 @@ Partial Public Class frmGrid1
                                 ' The new line goes after the current last position, so existing
                                 ' lines keep their order.
                                 pos = lcs.ultimaPosicion + 1
-                                acierto = pmt.CrearNuevaLineaC(idPartida, pos)
-                                lc = pmt.LineaC(acierto)
+                                idLineaC = pmt.CrearNuevaLineaC(idPartida, pos)
+                                lc = pmt.LineaC(idLineaC)
                                 lc.SetDataDecimal("longitud", longitud)
                                 lc.SetDataDecimal("parcial", longitud)
                                 lc.SetDataInteger("tipo", 1)

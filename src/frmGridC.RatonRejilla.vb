@@ -190,16 +190,16 @@ Partial Public Class frmGridC
 #Region "Métodos públicos"
 
     Public Sub CogerTextoSuperior()
-        Dim row, tipo As Integer, texto As String
+        Dim row, posicion As Integer, texto As String
         If Not FlexGrid.Cols.Item(FlexGrid.Col).AllowEditing Then Exit Sub
 
-        tipo = CInt(FlexGrid.GetData(FlexGrid.Row, "posicion"))
+        posicion = CInt(FlexGrid.GetData(FlexGrid.Row, "posicion"))
         ' posicion 0 takes the text of the last data row. posicion 1 has no line above it and gets
         ' an empty text. Otherwise the row above is used.
-        If tipo = 0 Then
+        If posicion = 0 Then
             row = FlexGrid.Rows.Count - 2
             texto = FlexGrid.GetDataDisplay(row, FlexGrid.Col)
-        ElseIf tipo > 1 Then
+        ElseIf posicion > 1 Then
             texto = FlexGrid.GetDataDisplay(FlexGrid.Row - 1, FlexGrid.Col)
         Else
             texto = ""

@@ -253,7 +253,7 @@ Partial Public Class frmGrid1
     ''' is asked first only when the setting and preguntar allow it.
     ''' </summary>
     Public Sub EliminarSeleccion(ByVal preguntar As Boolean)
-        Dim i, col_acierto As Integer
+        Dim i, fila_eliminada As Integer
         Dim codigo As String
         Dim idLinea, hijo As Long
         Dim continuar As Boolean = True
@@ -312,7 +312,7 @@ Partial Public Class frmGrid1
                 If FlexGrid.Rows(i).Selected Then
                     ' The loop descends, so this ends as the lowest deleted row. The view is
                     ' refreshed there.
-                    col_acierto = i
+                    fila_eliminada = i
                     hijo = FlexGrid.GetData(i, "idx")
                     ' Rows with no idx have no budget line, so only positions are adjusted.
                     If hijo > 0 Then
@@ -330,8 +330,7 @@ Partial Public Class frmGrid1
             For i = 2 To FlexGrid.Rows.Count - 2
                 ' Positions are renumbered from the rows that remain. After deleting the row at
                 ' position 2 from rows 2..5, rows 2..4 get positions 1..3.
-                Dim pos As Integer = i - 1
-                FlexGrid.SetData(i, "posicion", pos)
+                FlexGrid.SetData(i, "posicion", i - 1)
             Next
 
             ' At the top level there is no parent concept to flag or recalculate.
@@ -346,7 +345,7 @@ Partial Public Class frmGrid1
             pmt.UpdateDataSet("PMT")
             pmt.ClearDataSet("PMT")
 
-            ActualizarVista(col_acierto, col)
+            ActualizarVista(fila_eliminada, col)
 
             If isOpen("frmGrid2") Then
                 ActualizarDescomposicion()

@@ -39,7 +39,7 @@ Partial Public Class frmTimePlanning
             ' days per seven calendar days, counted from the resume date if there is one,
             ' otherwise from the start date. For example, 10 working days from a Monday gives 14
             ' calendar days, so the end falls on the Monday two weeks later.
-            Dim fch_final As Date = CType(fch_reanu.AddDays(CType((dur_inicio / 5) * 7, Double)), Date)
+            Dim fch_final As Date = fch_reanu.AddDays(CType((dur_inicio / 5) * 7, Double))
             ' Raised while the picker and text are filled from stored data.
             readingFechas = True
             dtpFinalCapitulo.Value = fch_final

@@ -381,7 +381,7 @@ Partial Public Class frmGrid1
             pConcepto = db_pmt.Concepto(strCodigo)
             If pConcepto.esCapitulo Then
                 pDescomposicion = pConcepto.Descomposicion()
-                For i = CInt(0) To pDescomposicion.numeroHijos - 1
+                For i = 0 To pDescomposicion.numeroHijos - 1
                     ' Each child is looked up by its id from the "hijo" column, not by its code.
                     id_concepto = CLng(pDescomposicion.data_view(i)("hijo"))
                     hConcepto = db_pmt.Concepto(id_concepto)

@@ -265,7 +265,7 @@ Partial Public Class frmGrid2
                         lineaactual = pmt.Partida(id_linea_actual)
                         id_linea_actual2 = lineaactual.GetDataLong("hijo")
                         With pmt.Concepto(id_linea_actual2)
-                            Dim temporal As String = CStr(.GetDataTipo)
+                            Dim temporal As String = .GetDataTipo
                             ' The checks run in the order 1, 2, 3, so a type holding more than one
                             ' of these digits maps to the lowest.
                             If temporal.Contains("1") Then
@@ -288,7 +288,7 @@ Partial Public Class frmGrid2
                             If id_linea_fila > 0 Then
                                 id_linea_actual2 = CLng(FlexGrid.GetData(f, "hijo"))
                                 With pmt.Concepto(id_linea_actual2)
-                                    temp = CStr(.GetDataTipo)
+                                    temp = .GetDataTipo
                                     If temp.Contains("1") Then
                                         temp = "1"
                                     ElseIf temp.Contains("2") Then
@@ -298,7 +298,7 @@ Partial Public Class frmGrid2
                                     Else
                                         temp = "0"
                                     End If
-                                    If Not tipo_nat = CStr(temp) Then
+                                    If Not tipo_nat = temp Then
                                         tipo_nat = ""
                                     End If
                                 End With
@@ -323,7 +323,7 @@ Partial Public Class frmGrid2
                     lineaactual = pmt.Partida(id_linea_actual)
                     Dim id_linea_actual2 As Long = lineaactual.GetDataLong("hijo")
                     With pmt.Concepto(id_linea_actual2)
-                        Dim tipo_nat As String = CStr(.GetDataTipo)
+                        Dim tipo_nat As String = .GetDataTipo
                         'SUPER USUARIO
                         If version_super_usuario And pmt.esBasePrecios And .GetDataCodigo.StartsWith("U") Then
                             mnuOpcionesRejillaEnviar.Text = "Añadir a su capítulo de unitarios"

@@ -337,7 +337,7 @@ Partial Public Class frmTimePlanning
                 Else
                     dtpInicioCapitulo.Visible = True
                     tbInicioCapitulo.Visible = True
-                    dtpInicioCapitulo.Value = CType(inicioCapitulo, Date)
+                    dtpInicioCapitulo.Value = inicioCapitulo
                     tbInicioCapitulo.Text = DateToString(dtpInicioCapitulo.Value)
                     btAsignarInicioCapitulo.Text = "Modificar"
                     btAsignarInicioCapitulo.Left = 107
@@ -374,7 +374,7 @@ Partial Public Class frmTimePlanning
                 Else
                     dtpReanudacionCapitulo.Visible = True
                     tbReanudacionCapitulo.Visible = True
-                    dtpReanudacionCapitulo.Value = CType(reanuCapitulo, Date)
+                    dtpReanudacionCapitulo.Value = reanuCapitulo
                     tbReanudacionCapitulo.Text = DateToString(dtpReanudacionCapitulo.Value)
                     btAsignarReanudacionCapitulo.Text = "Modificar"
                     btAsignarReanudacionCapitulo.Left = 107

@@ -287,8 +287,7 @@ Partial Public Class frmGrid2
     Public Sub Copiar()
         Dim i As Integer
         Dim j As Integer
-        Dim v1 As String
-        Dim v2 As String
+        Dim ids As String
         Dim hojas() As String
         Dim valores() As String
         Dim valor As String
@@ -330,7 +329,7 @@ Partial Public Class frmGrid2
 
             ' Builds a slash-delimited list of idx values, e.g. rows with idx 12 and 40 give
             ' "/12/40/". A bare "/" means nothing was copied.
-            v1 = "/"
+            ids = "/"
             For i = 2 To FlexGrid.Rows.Count() - 2
                 If FlexGrid.Rows(i).Selected Then
                     idx = FlexGrid.GetData(i, "idx")
@@ -341,12 +340,12 @@ Partial Public Class frmGrid2
                         If concepto = "" Then
                             'partida de medición o certificación
                         Else
-                            v1 = v1 & idx & "/"
+                            ids = ids & idx & "/"
                         End If
                     End If
                 End If
             Next
-            SaveSetting("NORNEDOR", "CopyPaste", "lineasD_origen", v1)
+            SaveSetting("NORNEDOR", "CopyPaste", "lineasD_origen", ids)
             ' These lists are reset to "/" so a later paste carries only breakdown lines.
             SaveSetting("NORNEDOR", "CopyPaste", "lineasMC_origen", "/")
             SaveSetting("NORNEDOR", "CopyPaste", "conceptos_origen", "/")
@@ -361,8 +360,7 @@ Partial Public Class frmGrid2
         Dim j As Integer
         Dim c As Integer
         Dim v As Integer
-        Dim v1 As String
-        Dim v2 As String
+        Dim texto_pegado As String
         Dim hojas() As String
         Dim valores() As String
         Dim valor As String
@@ -379,31 +377,31 @@ Partial Public Class frmGrid2
             fila_i = FlexGrid.Selection.r1
             fila_f = FlexGrid.Selection.r2
 
-            v1 = Clipboard.GetText.Replace("     ", vbTab)
-            v1 = Clipboard.GetText()
+            texto_pegado = Clipboard.GetText.Replace("     ", vbTab)
+            texto_pegado = Clipboard.GetText()
 
             ' A single target cell with single-line, tab-free text is put into the open editor
             ' without FinishEditing, so the user still confirms the edit.
-            If col_i = col_f And fila_i = fila_f And Not v1.Contains(vbCr) And Not v1.Contains(vbTab) Then
+            If col_i = col_f And fila_i = fila_f And Not texto_pegado.Contains(vbCr) And Not texto_pegado.Contains(vbTab) Then
                 If FlexGrid.Cols(FlexGrid.Col).AllowEditing Then
                     FlexGrid.StartEditing()
                     ' editando_celda tells whether the editor actually opened.
                     If editando_celda Then
-                        FlexGrid.Editor.Text = v1
+                        FlexGrid.Editor.Text = texto_pegado
                     End If
                 End If
             Else
                 j = 0
                 ReDim hojas(0)
-                Do While v1 <> ""
+                Do While texto_pegado <> ""
                     ReDim Preserve hojas(j)
-                    If v1.Contains(vbNewLine) Then
-                        hojas(j) = v1.Substring(0, v1.IndexOf(vbNewLine))
+                    If texto_pegado.Contains(vbNewLine) Then
+                        hojas(j) = texto_pegado.Substring(0, texto_pegado.IndexOf(vbNewLine))
                         ' Adds 2 to skip the CR LF pair.
-                        v1 = v1.Substring(v1.IndexOf(vbNewLine) + 2)
+                        texto_pegado = texto_pegado.Substring(texto_pegado.IndexOf(vbNewLine) + 2)
                     Else
-                        hojas(j) = v1
-                        v1 = ""
+                        hojas(j) = texto_pegado
+                        texto_pegado = ""
                     End If
                     j += 1
                 Loop

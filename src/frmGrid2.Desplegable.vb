@@ -169,7 +169,7 @@ Partial Public Class frmGrid2
     End Sub
 
     Private Sub RellenarLista()
-        Dim codigo_hijo As Long
+        Dim id_hijo As Long
         Dim precio As Decimal
         Dim cmd As OleDbCommand
         Dim sql As String
@@ -206,8 +206,8 @@ Partial Public Class frmGrid2
 
                     For i = 0 To desc.numeroHijos - 1
 
-                        codigo_hijo = desc.data_view(i)("hijo")
-                        regHijo = pmt.Concepto(codigo_hijo)
+                        id_hijo = desc.data_view(i)("hijo")
+                        regHijo = pmt.Concepto(id_hijo)
 
                         ' inserta todos los hijos del capitulo
                         codigo = regHijo.GetDataCodigo.PadRight(10)
@@ -275,8 +275,8 @@ Partial Public Class frmGrid2
 
                     For i = 0 To desc.numeroHijos - 1
 
-                        codigo_hijo = desc.data_view(i)("hijo")
-                        regHijo = db_pmt.Concepto(codigo_hijo)
+                        id_hijo = desc.data_view(i)("hijo")
+                        regHijo = db_pmt.Concepto(id_hijo)
 
                         ' inserta todos los hijos del capitulo
                         codigo = regHijo.GetDataCodigo.PadRight(10)

@@ -72,9 +72,9 @@ Partial Public Class frmGrid2
                 ruta_grid2 = GetLeftRoute(ruta_grid2)
                 ruta_pos2 = GetLeftRoute(ruta_pos2)
                 ' Holds the column index of "codigo" and is passed as the column.
-                Dim intFila As Integer = FlexGrid.Cols.Item("codigo").Index
+                Dim col_codigo As Integer = FlexGrid.Cols.Item("codigo").Index
                 ' Row is position + 1, so coming back from a child at position 3 selects row 4.
-                ActualizarVista(intPosAux + 1, intFila)
+                ActualizarVista(intPosAux + 1, col_codigo)
             End If
         Catch ex As Exception
             frmMain.Cursor = Cursors.Default
@@ -211,8 +211,8 @@ Partial Public Class frmGrid2
         ' More than 150 rows in Descomposiciones blocks every edit. The view is reloaded to drop
         ' the typed value.
         If version_estudiantes Then
-            Dim strSql7 As String = "SELECT COUNT(*) AS total FROM Descomposiciones"
-            Dim objCMD As New OleDb.OleDbCommand(strSql7, pmt.cnn)
+            Dim strSql As String = "SELECT COUNT(*) AS total FROM Descomposiciones"
+            Dim objCMD As New OleDb.OleDbCommand(strSql, pmt.cnn)
             If CInt(objCMD.ExecuteScalar) > 150 Then
                 MessageBox.Show("Ha llegado al número máximo de conceptos para la versión demostrativa." & vbNewLine &
                                 "Si desea adquirir la versión completa seleccione la opción correspondiente" & vbNewLine &

@@ -22,9 +22,6 @@ Partial Public Class frmGrid1
         vista_capitulos = False
         vista_partidas = True
 
-        Dim dr_copia As DataRow
-        Dim parida_recalcular_total As Long
-
         Me.Text = " Partidas del capítulo " & pmt.ShowTextRoute(ruta_grid1)
 
         Dim cConcepto, descCodigo, descResumen, descInfo, dd1, dd2, stextoCorto As String

@@ -452,8 +452,8 @@ Partial Public Class frmGrid1
     ''' <param name="codigo">Código identificador de la partida a pegar</param>
     Public Sub PegarConcepto(ByVal codigo As String)
         ' Falls back to the current budget when no source was recorded.
-        Dim pmtCodigoOrigen As String = GetSetting("NORNEDOR", "CopyPaste", "pmt_origen", pmt.rutaPresupuesto)
-        Dim pmtOrigen As New clsPMTv8(pmtCodigoOrigen, pmtCodigoOrigen)
+        Dim rutaPmtOrigen As String = GetSetting("NORNEDOR", "CopyPaste", "pmt_origen", pmt.rutaPresupuesto)
+        Dim pmtOrigen As New clsPMTv8(rutaPmtOrigen, rutaPmtOrigen)
         Dim concepto As clsConcepto = Nothing
 
         frmMain.Cursor = System.Windows.Forms.Cursors.WaitCursor

@@ -22,9 +22,6 @@ Partial Public Class frmGrid1
         vista_capitulos = False
         vista_partidas = True
 
-        Dim dr_copia As DataRow
-        Dim parida_recalcular_total As Long
-
         Me.Text = " Partidas del capítulo " & pmt.ShowTextRoute(ruta_grid1)
 
         Dim cConcepto, descCodigo, descResumen, descInfo, dd1, dd2, stextoCorto As String
@@ -331,7 +328,7 @@ Partial Public Class frmGrid1
                             uso = clConcepto.GetDataInteger("uso")
                             ' The stored uso value is one above what is shown. A stored 1 shows
                             ' "-" and a stored 3 shows 2.
-                            If uso = 1 Then
+                            If uso = clsConcepto.Uso.baseprecios Then
                                 FlexGrid.SetData(fila, "uso", "-")
 
                             Else

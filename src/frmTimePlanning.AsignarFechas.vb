@@ -39,7 +39,7 @@ Partial Public Class frmTimePlanning
             ' days per seven calendar days, counted from the resume date if there is one,
             ' otherwise from the start date. For example, 10 working days from a Monday gives 14
             ' calendar days, so the end falls on the Monday two weeks later.
-            Dim fch_final As Date = CType(fch_reanu.AddDays(CType((dur_inicio / 5) * 7, Double)), Date)
+            Dim fch_final As Date = fch_reanu.AddDays(CType((dur_inicio / 5) * 7, Double))
             ' Raised while the picker and text are filled from stored data.
             readingFechas = True
             dtpFinalCapitulo.Value = fch_final
@@ -337,7 +337,7 @@ Partial Public Class frmTimePlanning
                 Else
                     dtpInicioCapitulo.Visible = True
                     tbInicioCapitulo.Visible = True
-                    dtpInicioCapitulo.Value = CType(inicioCapitulo, Date)
+                    dtpInicioCapitulo.Value = inicioCapitulo
                     tbInicioCapitulo.Text = DateToString(dtpInicioCapitulo.Value)
                     btAsignarInicioCapitulo.Text = "Modificar"
                     btAsignarInicioCapitulo.Left = 107
@@ -374,7 +374,7 @@ Partial Public Class frmTimePlanning
                 Else
                     dtpReanudacionCapitulo.Visible = True
                     tbReanudacionCapitulo.Visible = True
-                    dtpReanudacionCapitulo.Value = CType(reanuCapitulo, Date)
+                    dtpReanudacionCapitulo.Value = reanuCapitulo
                     tbReanudacionCapitulo.Text = DateToString(dtpReanudacionCapitulo.Value)
                     btAsignarReanudacionCapitulo.Text = "Modificar"
                     btAsignarReanudacionCapitulo.Left = 107

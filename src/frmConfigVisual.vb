@@ -25,45 +25,45 @@ Public Class frmConfigVisual
         ' Each group is read with the same pattern. Every button is set from a comparison with the
         ' stored letter, so only the matching one ends up checked. If the stored value matches
         ' none of the letters, every button in that group is left unchecked.
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_12", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_12", "A")
         rb12a.Checked = Tipo = "A"
         rb12b.Checked = Tipo = "B"
 
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_1M", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_1M", "A")
         rb1Ma.Checked = Tipo = "A"
         rb1Mb.Checked = Tipo = "B"
 
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_1C", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_1C", "A")
         rb1Ca.Checked = Tipo = "A"
         rb1Cb.Checked = Tipo = "B"
 
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_1B", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_1B", "A")
         rb1Ba.Checked = Tipo = "A"
         rb1Bb.Checked = Tipo = "B"
 
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_1S", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_1S", "A")
         rb1Sa.Checked = Tipo = "A"
         rb1Sb.Checked = Tipo = "B"
 
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_1M2", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_1M2", "A")
         rb1M2a.Checked = Tipo = "A"
         rb1M2b.Checked = Tipo = "B"
         rb1M2c.Checked = Tipo = "C"
         rb1M2d.Checked = Tipo = "D"
 
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_1MC", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_1MC", "A")
         rb1MCa.Checked = Tipo = "A"
         rb1MCb.Checked = Tipo = "B"
         rb1MCc.Checked = Tipo = "C"
         rb1MCd.Checked = Tipo = "D"
 
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_1C2", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_1C2", "A")
         rb12Ca.Checked = Tipo = "A"
         rb12Cb.Checked = Tipo = "B"
         rb12Cc.Checked = Tipo = "C"
         rb12Cd.Checked = Tipo = "D"
 
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_1B2", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_1B2", "A")
         rb12Ba.Checked = Tipo = "A"
         rb12Bb.Checked = Tipo = "B"
         rb12Bc.Checked = Tipo = "C"
@@ -71,25 +71,25 @@ Public Class frmConfigVisual
 
         ' This key defaults to "C" rather than "A", which matches the designer's initial check on
         ' rb12MCc.
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_12MC", "C"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_12MC", "C")
         rb12MCa.Checked = Tipo = "A"
         rb12MCb.Checked = Tipo = "B"
         rb12MCc.Checked = Tipo = "C"
         rb12MCd.Checked = Tipo = "D"
 
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_12MB", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_12MB", "A")
         rb12MBa.Checked = Tipo = "A"
         rb12MBb.Checked = Tipo = "B"
         rb12MBc.Checked = Tipo = "C"
         rb12MBd.Checked = Tipo = "D"
 
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_12CB", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_12CB", "A")
         rb12CBa.Checked = Tipo = "A"
         rb12CBb.Checked = Tipo = "B"
         rb12CBc.Checked = Tipo = "C"
         rb12CBd.Checked = Tipo = "D"
 
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_1MCB", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_1MCB", "A")
         rb1MCBa.Checked = Tipo = "A"
         rb1MCBb.Checked = Tipo = "B"
         rb1MCBc.Checked = Tipo = "C"
@@ -97,7 +97,7 @@ Public Class frmConfigVisual
 
         ' This group has only three layouts, A to C, so a stored "D" leaves it with nothing
         ' checked.
-        Tipo = CStr(GetSetting("NORNEDOR", "Settings", "conf_12MCB", "A"))
+        Tipo = GetSetting("NORNEDOR", "Settings", "conf_12MCB", "A")
         rb12MCBa.Checked = Tipo = "A"
         rb12MCBb.Checked = Tipo = "B"
         rb12MCBc.Checked = Tipo = "C"

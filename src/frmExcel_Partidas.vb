@@ -23,15 +23,15 @@ Public Class frmExcel_Partidas
         End With
 
         'Guardamos los ajustes
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_codigo_partida", CStr(Me.tbCodigo.Text.ToUpper))
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_codigo_partida", Me.tbCodigo.Text.ToUpper)
         ' These are saved before validation, so entries rejected below still come back the next
         ' time the form loads.
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_unidades_partida", CStr(Me.tbUnidades.Text.ToUpper))
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_textocorto_partida", CStr(Me.tbTextoCorto.Text.ToUpper))
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_textolargo_partida", CStr(Me.tbTextoLargo.Text.ToUpper))
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_medicion_partida", CStr(Me.tbMedicion.Text.ToUpper))
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_precio_partida", CStr(Me.tbPrecio.Text.ToUpper))
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_importe_partida", CStr(Me.tbImporte.Text.ToUpper))
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_unidades_partida", Me.tbUnidades.Text.ToUpper)
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_textocorto_partida", Me.tbTextoCorto.Text.ToUpper)
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_textolargo_partida", Me.tbTextoLargo.Text.ToUpper)
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_medicion_partida", Me.tbMedicion.Text.ToUpper)
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_precio_partida", Me.tbPrecio.Text.ToUpper)
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_importe_partida", Me.tbImporte.Text.ToUpper)
 
         'Si hay datos mal introducidos o incompletos salta un Error
         If Me.tbCodigo.Text.Length = 1 Or Me.tbUnidades.Text.Length = 1 Or _
@@ -96,13 +96,13 @@ Public Class frmExcel_Partidas
     ''' </summary>
     Private Sub frmExcel_Partidas_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         'Guardamos los ajustes
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_codigo_partida", CStr(Me.tbCodigo.Text.ToUpper))
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_unidades_partida", CStr(Me.tbUnidades.Text.ToUpper))
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_textocorto_partida", CStr(Me.tbTextoCorto.Text.ToUpper))
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_textolargo_partida", CStr(Me.tbTextoLargo.Text.ToUpper))
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_medicion_partida", CStr(Me.tbMedicion.Text.ToUpper))
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_precio_partida", CStr(Me.tbPrecio.Text.ToUpper))
-        SaveSetting("NORNEDOR", "CfgXLS", "celda_importe_partida", CStr(Me.tbImporte.Text.ToUpper))
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_codigo_partida", Me.tbCodigo.Text.ToUpper)
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_unidades_partida", Me.tbUnidades.Text.ToUpper)
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_textocorto_partida", Me.tbTextoCorto.Text.ToUpper)
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_textolargo_partida", Me.tbTextoLargo.Text.ToUpper)
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_medicion_partida", Me.tbMedicion.Text.ToUpper)
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_precio_partida", Me.tbPrecio.Text.ToUpper)
+        SaveSetting("NORNEDOR", "CfgXLS", "celda_importe_partida", Me.tbImporte.Text.ToUpper)
     End Sub
 
     Private Sub frmExcel_Partidas_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

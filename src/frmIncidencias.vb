@@ -91,8 +91,8 @@ Public Class frmIncidencias
                         ' The code and unit shown belong to the child concept of the item line.
                         id_padre = .GetDataLong("hijo")
                         With pmt.Concepto(id_padre)
-                            codigo = CStr(.GetDataCodigo)
-                            unidades = CStr(.GetDataUnidades)
+                            codigo = .GetDataCodigo
+                            unidades = .GetDataUnidades
                         End With
                     End With
                     Me.FlexGrid.SetData(i, "codigo", codigo)
@@ -233,13 +233,13 @@ Public Class frmIncidencias
                     codigo_padre = "<RAIZ>"
                 Else
                     With pmt.Concepto(id_padre)
-                        codigo_padre = CStr(.GetDataCodigo)
+                        codigo_padre = .GetDataCodigo
                     End With
                 End If
 
                 id_hijo = .GetDataLong("hijo")
                 With pmt.Concepto(id_hijo)
-                    codigo_hijo = CStr(.GetDataCodigo)
+                    codigo_hijo = .GetDataCodigo
                 End With
 
                 posicion = .GetDataPosicion()
@@ -262,13 +262,13 @@ Public Class frmIncidencias
 
         End If
 
-        Me.tbDescripcion.Text = CStr(Me.FlexGrid.GetDataDisplay(Me.FlexGrid.Row, "textocorto"))
+        Me.tbDescripcion.Text = Me.FlexGrid.GetDataDisplay(Me.FlexGrid.Row, "textocorto")
 
-        Me.tbCantidad.Text = CStr(Me.FlexGrid.GetDataDisplay(Me.FlexGrid.Row, "cantidad"))
+        Me.tbCantidad.Text = Me.FlexGrid.GetDataDisplay(Me.FlexGrid.Row, "cantidad")
 
-        Me.tbPrecio.Text = CStr(Me.FlexGrid.GetDataDisplay(Me.FlexGrid.Row, "precio"))
+        Me.tbPrecio.Text = Me.FlexGrid.GetDataDisplay(Me.FlexGrid.Row, "precio")
 
-        Me.tbImporte.Text = CStr(Me.FlexGrid.GetDataDisplay(Me.FlexGrid.Row, "importe"))
+        Me.tbImporte.Text = Me.FlexGrid.GetDataDisplay(Me.FlexGrid.Row, "importe")
 
         Finally
             leyendo_incidencias = False
@@ -508,7 +508,7 @@ Public Class frmIncidencias
 
             idx_hijo = CLng(dv(i).Item("hijo"))
             With pmt.Concepto(idx_hijo)
-                codigo = CStr(.GetDataCodigo)
+                codigo = .GetDataCodigo
             End With
 
             ' cbPartida_TextChanged parses this exact format back into a position and a code. Both

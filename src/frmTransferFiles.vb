@@ -49,20 +49,20 @@ Public Class frmTransferFiles
             tvHermanos.Nodes.Clear()
             tvHijos.Nodes.Clear()
 
-            Dim cdgConcepto, cdgConcepto_aux, cdgHijo As String
+            Dim cdgConcepto, cdgHermano, cdgHijo As String
             Dim pmtConcepto As clsConcepto
             Dim pmtConcepto_descomposicion As clsDescomposicion
             'hermanos
-            Dim idxConcepto_aux, idxHijo As Long
+            Dim idxHijo As Long
             Dim i As Integer
 
             cdgConcepto = frmGrid1.FlexGrid.GetDataDisplay(frmGrid1.FlexGrid.Row, "codigo")
             ' Rows 0 and 1 and the last row are never read. Empty codes and the current item's own
             ' code are skipped, so the current item is not listed as its own sibling.
             For i = 2 To frmGrid1.FlexGrid.Rows.Count - 2
-                cdgConcepto_aux = frmGrid1.FlexGrid.GetDataDisplay(i, "codigo")
-                If cdgConcepto_aux <> "" And cdgConcepto_aux <> cdgConcepto Then
-                    tvHermanos.Nodes.Add(cdgConcepto_aux)
+                cdgHermano = frmGrid1.FlexGrid.GetDataDisplay(i, "codigo")
+                If cdgHermano <> "" And cdgHermano <> cdgConcepto Then
+                    tvHermanos.Nodes.Add(cdgHermano)
                 End If
             Next
             '-------------------------
@@ -97,18 +97,17 @@ Public Class frmTransferFiles
     Private Sub btTrasmitir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btTrasmitir.Click
         If transfiriendo Then Exit Sub
         Try
-            Dim idx_ca As Long
             Dim idx_ca_str As String
             Dim pmtConcepto As clsConcepto
             Dim dtvLista As DataView
             Dim ok As Boolean
             Dim i As Integer
             Dim idx As Long
-            Dim codigo, ruta_rel As String
-            Dim codigo_aux, idxConcepto_str, sql As String
+            Dim ruta_archivo, ruta_rel As String
+            Dim mascara_codigo, codigoConcepto, sql As String
             Dim idxConcepto As Long
             Dim j As Integer
-            Dim mascara, mascara_aux As String
+            Dim mascara As String
             Dim posicion As Integer
             Dim args() As String
             Dim url_rel As String
@@ -130,8 +129,8 @@ Public Class frmTransferFiles
 
             For i = 0 To tvHermanos.Nodes.Count - 1
                 If tvHermanos.Nodes.Item(i).Checked Then
-                    idxConcepto_str = tvHermanos.Nodes.Item(i).Text
-                    pmtConcepto = pmt.Concepto(idxConcepto_str)
+                    codigoConcepto = tvHermanos.Nodes.Item(i).Text
+                    pmtConcepto = pmt.Concepto(codigoConcepto)
                     idxConcepto = pmtConcepto.GetDataLong("idx")
                     textocorto = pmtConcepto.GetDataTextoCorto.ToUpper
                     ' An empty mask accepts every target. Otherwise, for example, "MURO" matches a
@@ -164,18 +163,18 @@ Public Class frmTransferFiles
                                 If ord_alf = "#" Then
                                     idx = idxConcepto
                                     url_rel = ""
-                                    codigo = ruta_rel
+                                    ruta_archivo = ruta_rel
                                 ElseIf frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag IsNot Nothing Then
-                                    codigo = ""
+                                    ruta_archivo = ""
                                     url_rel = frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag
                                 Else
                                     args = {pmt.rutaAdjuntos, "\", idx, "\", ruta_rel}
-                                    codigo = String.Concat(args)
+                                    ruta_archivo = String.Concat(args)
                                     ' The URL list is read by node position j, so it must stay in
                                     ' the same order as the tree's nodes.
                                     url_rel = frmAA.url_archivos_adjuntos(j)
                                 End If
-                                pmtConcepto.AñadirArchivoAdjunto(idx, codigo, posicion, ord_alf, url_rel)
+                                pmtConcepto.AñadirArchivoAdjunto(idx, ruta_archivo, posicion, ord_alf, url_rel)
                             End If
                         Next
                     End If
@@ -185,8 +184,8 @@ Public Class frmTransferFiles
             'hijos
             For i = 0 To tvHijos.Nodes.Count - 1
                 If tvHijos.Nodes.Item(i).Checked Then
-                    idxConcepto_str = tvHijos.Nodes.Item(i).Text
-                    pmtConcepto = pmt.Concepto(idxConcepto_str)
+                    codigoConcepto = tvHijos.Nodes.Item(i).Text
+                    pmtConcepto = pmt.Concepto(codigoConcepto)
                     idxConcepto = pmtConcepto.GetDataLong("idx")
                     textocorto = pmtConcepto.GetDataTextoCorto.ToUpper
                     If mascara <> "" Then
@@ -207,16 +206,16 @@ Public Class frmTransferFiles
                                 If ord_alf = "#" Then
                                     idx = idxConcepto
                                     url_rel = ""
-                                    codigo = ruta_rel
+                                    ruta_archivo = ruta_rel
                                 ElseIf frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag IsNot Nothing Then
-                                    codigo = ""
+                                    ruta_archivo = ""
                                     url_rel = frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag
                                 Else
                                     args = {pmt.rutaAdjuntos, "\", idx, "\", ruta_rel}
-                                    codigo = String.Concat(args)
+                                    ruta_archivo = String.Concat(args)
                                     url_rel = frmAA.url_archivos_adjuntos(j)
                                 End If
-                                pmtConcepto.AñadirArchivoAdjunto(idx, codigo, posicion, ord_alf, url_rel)
+                                pmtConcepto.AñadirArchivoAdjunto(idx, ruta_archivo, posicion, ord_alf, url_rel)
                             End If
                         Next
                     End If
@@ -228,8 +227,8 @@ Public Class frmTransferFiles
                 ' The parent is looked up by code, so its index is read again from the concept
                 ' returned for that code.
                 idxConcepto = CLng(GetLastNode(ruta_grid1))
-                idxConcepto_str = pmt.Concepto(idxConcepto).GetDataCodigo
-                pmtConcepto = pmt.Concepto(idxConcepto_str)
+                codigoConcepto = pmt.Concepto(idxConcepto).GetDataCodigo
+                pmtConcepto = pmt.Concepto(codigoConcepto)
                 idxConcepto = pmtConcepto.GetDataLong("idx")
                 textocorto = pmtConcepto.GetDataTextoCorto.ToUpper
                 If mascara <> "" Then
@@ -250,27 +249,27 @@ Public Class frmTransferFiles
                             If ord_alf = "#" Then
                                 idx = idxConcepto
                                 url_rel = ""
-                                codigo = ruta_rel
+                                ruta_archivo = ruta_rel
                             ElseIf frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag IsNot Nothing Then
-                                codigo = ""
+                                ruta_archivo = ""
                                 url_rel = frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag
                             Else
                                 args = {pmt.rutaAdjuntos, "\", idx, "\", ruta_rel}
-                                codigo = String.Concat(args)
+                                ruta_archivo = String.Concat(args)
                                 url_rel = frmAA.url_archivos_adjuntos(j)
                             End If
-                            pmtConcepto.AñadirArchivoAdjunto(idx, codigo, posicion, ord_alf, url_rel)
+                            pmtConcepto.AñadirArchivoAdjunto(idx, ruta_archivo, posicion, ord_alf, url_rel)
                         End If
                     Next
                 End If
             End If
             '------------------------
             'concepto determinado
-            codigo_aux = tbCodigo.Text.Replace("*", "%").Replace("?", "_")
-            If codigo_aux <> "" Then
+            mascara_codigo = tbCodigo.Text.Replace("*", "%").Replace("?", "_")
+            If mascara_codigo <> "" Then
                 ' Only a '*' or '%' in the code sends it to the LIKE query. A code containing only
                 ' '?' is looked up exactly as typed.
-                If codigo_aux.Contains("%") Then
+                If mascara_codigo.Contains("%") Then
                     If mascara <> "" Then
                         ' The mask is applied here by the database, not by the in-memory
                         ' check used elsewhere.
@@ -281,7 +280,7 @@ Public Class frmTransferFiles
                     Dim cmd As New OleDbCommand(sql, pmt.cnn)
                     ' OleDb binds parameters by position, not by name. They must be added in the
                     ' same order as the '?' markers.
-                    cmd.Parameters.AddWithValue("@codigo", codigo_aux)
+                    cmd.Parameters.AddWithValue("@codigo", mascara_codigo)
                     If mascara <> "" Then
                         ' The mask is wrapped in '%' so it matches anywhere in the short text.
                         cmd.Parameters.AddWithValue("@textocorto", "%" & mascara & "%")
@@ -308,16 +307,16 @@ Public Class frmTransferFiles
                                 If ord_alf = "#" Then
                                     idx = idxConcepto
                                     url_rel = ""
-                                    codigo = ruta_rel
+                                    ruta_archivo = ruta_rel
                                 ElseIf frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag IsNot Nothing Then
-                                    codigo = ""
+                                    ruta_archivo = ""
                                     url_rel = frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag
                                 Else
                                     args = {pmt.rutaAdjuntos, "\", idx, "\", ruta_rel}
-                                    codigo = String.Concat(args)
+                                    ruta_archivo = String.Concat(args)
                                     url_rel = frmAA.url_archivos_adjuntos(j)
                                 End If
-                                pmtConcepto.AñadirArchivoAdjunto(idx, codigo, posicion, ord_alf, url_rel)
+                                pmtConcepto.AñadirArchivoAdjunto(idx, ruta_archivo, posicion, ord_alf, url_rel)
                             End If
                         Next
                         ' This lets the window repaint between targets. It also lets other queued
@@ -350,16 +349,16 @@ Public Class frmTransferFiles
                                     If ord_alf = "#" Then
                                         idx = idxConcepto
                                         url_rel = ""
-                                        codigo = ruta_rel
+                                        ruta_archivo = ruta_rel
                                     ElseIf frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag IsNot Nothing Then
-                                        codigo = ""
+                                        ruta_archivo = ""
                                         url_rel = frmAA.tvArchivosAdjuntos.Nodes.Item(j).Tag
                                     Else
                                         args = {pmt.rutaAdjuntos, "\", idx, "\", ruta_rel}
-                                        codigo = String.Concat(args)
+                                        ruta_archivo = String.Concat(args)
                                         url_rel = frmAA.url_archivos_adjuntos(j)
                                     End If
-                                    pmtConcepto.AñadirArchivoAdjunto(idx, codigo, posicion, ord_alf, url_rel)
+                                    pmtConcepto.AñadirArchivoAdjunto(idx, ruta_archivo, posicion, ord_alf, url_rel)
                                 End If
                             Next
                         End If

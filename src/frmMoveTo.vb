@@ -15,7 +15,7 @@ Public Class frmMoveTo
             Dim idEsteConcepto As Long ' Idx del concepto actual
             Dim idPadre, idAbuelo As Long ' Idx  padre y abuelo del concepto actual
             Dim idPartida As Long ' Idx de la partida seleccionada
-            Dim idHijoBis As Integer ' Pasaremos un Integer para que no reste 1
+            Dim fila As Integer ' Pasaremos un Integer para que no reste 1
             Dim oPartida As clsPartida
             Dim aadDatos As OleDb.OleDbDataAdapter
             Dim cjtDatos As DataSet
@@ -48,9 +48,9 @@ Public Class frmMoveTo
             Next
 
             ' Establemecemos el tamaño optimo del formulario
-            For idHijoBis = 2 To frmGrid1.FlexGrid.Rows.Count - 2
-                If frmGrid1.FlexGrid.Rows(idHijoBis).Selected Then
-                    idPartida = CLng(frmGrid1.FlexGrid.GetData(idHijoBis, "idx").ToString)
+            For fila = 2 To frmGrid1.FlexGrid.Rows.Count - 2
+                If frmGrid1.FlexGrid.Rows(fila).Selected Then
+                    idPartida = CLng(frmGrid1.FlexGrid.GetData(fila, "idx").ToString)
                     If idPartida > 0 Then
                         oPartida = pmt.Partida(idPartida)
                         idEsteConcepto = oPartida.GetDataLong("hijo")

@@ -6,7 +6,7 @@ Public Class frmConfigGral
     Private Sub frmConfigGral_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             Dim s As String
-            Dim z As Single
+            Dim tamaño_letra As Single
 
             ' DesactivarEntorno is undone only by ActivarEntorno in FormClosed. Every exit path
             ' must therefore close the form, not just hide it.
@@ -101,8 +101,8 @@ Public Class frmConfigGral
 
             ' A non-numeric stored size makes CSng throw. The catch then closes the form, so the
             ' dialog will not open until the value is valid.
-            z = CSng(GetSetting("NORNEDOR", "CfgUser", "confFontSize", "8"))
-            Me.tbFontSize.Text = z.ToString
+            tamaño_letra = CSng(GetSetting("NORNEDOR", "CfgUser", "confFontSize", "8"))
+            Me.tbFontSize.Text = tamaño_letra.ToString
 
             Me.Show()
         Catch ex As Exception

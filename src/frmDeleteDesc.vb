@@ -70,7 +70,7 @@ Public Class frmDeleteDesc
 
             Dim sSQL As String = ""
 
-            Dim oConTo As clsConcepto
+            Dim oConcepto As clsConcepto
             Dim codDesde As String
 
             ' This path returns before the backup, the orphan-concept delete and the grid refresh
@@ -89,8 +89,8 @@ Public Class frmDeleteDesc
 
                 If Me.rbCapitulos.Checked Then
                     codDesde = cbDesde.Text
-                    oConTo = modVarTypes.pmt.Concepto(codDesde)
-                    oConTo.EliminarDescomposiciones()
+                    oConcepto = modVarTypes.pmt.Concepto(codDesde)
+                    oConcepto.EliminarDescomposiciones()
                 End If
 
                 If Me.rbSeleccion.Checked Then
@@ -140,8 +140,8 @@ Public Class frmDeleteDesc
                         ' Only the child concept of each selected item loses its breakdowns. The
                         ' item row itself stays.
                         idHijo = oPartida.GetDataLong("hijo")
-                        oConTo = modVarTypes.pmt.Concepto(idHijo)
-                        oConTo.EliminarDescomposiciones()
+                        oConcepto = modVarTypes.pmt.Concepto(idHijo)
+                        oConcepto.EliminarDescomposiciones()
                     Next
                 End If
 

@@ -118,7 +118,7 @@ Public Class frmEnviarAA
             Dim index As Integer
             Dim nom_archivo As String
             Dim origen As String
-            Dim desde_activativo As Long
+            Dim id_referencia As Long
             Dim tit_archivo As String
             Dim link As String
 
@@ -132,11 +132,11 @@ Public Class frmEnviarAA
 
                     nom_archivo = CStr(dv(index).Item("nombre_archivo"))
                     tit_archivo = CStr(dv(index).Item("titulo"))
-                    desde_activativo = CLng(dv(index).Item("id_referencia"))
+                    id_referencia = CLng(dv(index).Item("id_referencia"))
                     '
 
                     If tit_archivo = "#" Then
-                        'Archivos obtenidos de v9 versiones anteriores con desde_activativo=0
+                        'Archivos obtenidos de v9 versiones anteriores con id_referencia=0
                         origen = nom_archivo
                         ' In "#" rows the stored file name is used directly as the source path,
                         ' and no link is carried over.
@@ -145,7 +145,7 @@ Public Class frmEnviarAA
                         ' The file path is rutaAdjuntos\id_referencia\nombre_archivo. For example,
                         ' with a base of C:\Adj, reference 15 and plano.pdf, the path is
                         ' C:\Adj\15\plano.pdf.
-                        origen = db_pmt.rutaAdjuntos & "\" & desde_activativo & "\" & nom_archivo
+                        origen = db_pmt.rutaAdjuntos & "\" & id_referencia & "\" & nom_archivo
                         link = CStr(dv(index).Item("url"))
 
                     End If

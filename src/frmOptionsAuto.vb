@@ -68,7 +68,7 @@ Public Class frmOptionsAuto
             Dim op_ant As Integer
             ' desactivar entorno:
             Me.Enabled = False
-            ' calcular la commtoolstripseleccionada anterior:
+            ' calcular la opción seleccionada anterior:
             op_ant = opcion - 1
             ' limpiar la lista:
             lbOpciones.Items.Clear()
@@ -84,7 +84,7 @@ Public Class frmOptionsAuto
             For indopc = 1 To op_ant - 1
                 existe = False
                 indtool = 0
-                ' buscar la opción en commToolStrip1:
+                ' buscar la opción en tsOpciones1:
                 While Not existe And indtool < tsOpciones1.Items.Count
                     ' Options are matched by Tag (the destino value), not by their visible text.
                     If CStr(tsOpciones1.Items(indtool).Tag) = opciones(indopc) Then
@@ -100,7 +100,7 @@ Public Class frmOptionsAuto
                     Siguiente()
                 Else
                     indtool = 0
-                    ' buscar la opción en commToolStrip2:
+                    ' buscar la opción en tsOpciones2:
                     While Not existe And indtool < tsOpciones2.Items.Count
                         If CStr(tsOpciones2.Items(indtool).Tag) = opciones(indopc) Then
                             existe = True

@@ -3,7 +3,7 @@ Imports Xunit
 
 Public Class ArchivoTests
 
-    ' J03: File > New asks for a name, creates the budget with its tables and opens it in frmGrid1, with no
+    ' File > New asks for a name, creates the budget with its tables and opens it in frmGrid1, with no
     ' "Cargando librerías..." window left over it even when the save dialog is left open a while.
     <Fact>
     Public Sub Nuevo_presupuesto_clasico_se_crea_y_se_abre()
@@ -76,7 +76,7 @@ Public Class ArchivoTests
     Private ReadOnly ObraEsperada As String() = {"C01|350", "C02|200", "C01|P01|10|20", "C01|P02|5|30", "C02|P03|2|100",
                                                  "P01|MO01|0.5|20", "P01|MQ01|0.2|50", "P02|MO01|1|20", "P02|MT01|2|5"}
 
-    ' J11: File > Import BC3 makes obra.pm7 beside the .bc3 with its chapters, items, decompositions and measurement lines;
+    ' File > Import BC3 makes obra.pm7 beside the .bc3 with its chapters, items, decompositions and measurement lines;
     ' then a real click on "Buscar en el presupuesto" lists the two concepts with "hormigon".
     <Fact>
     Public Sub Importar_BC3_crea_el_presupuesto()
@@ -104,7 +104,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J04: the /o switch (what frmNew's price-base button starts beside an open budget) creates a base
+    ' The /o switch (what frmNew's price-base button starts beside an open budget) creates a base
     ' (OtrosDatos esBasePrecios=SI) and opens it.
     <Fact>
     Public Sub Nueva_base_de_precios_se_crea_y_se_abre()
@@ -123,7 +123,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J05 and J09: File > Close greys the budget menus out and drops the lock; File > Open, the first
+    ' File > Close greys the budget menus out and drops the lock; File > Open, the first
     ' recent file and a .pm7 dropped on frmMain each open the budget again.
     <Fact>
     Public Sub Cerrar_y_abrir_por_menu_recientes_y_arrastre()
@@ -166,7 +166,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J05: a missing file, a file with another extension and a file that is no budget are refused with their message.
+    ' A missing file, a file with another extension and a file that is no budget are refused with their message.
     <Fact>
     Public Sub Abrir_rechaza_archivo_inexistente_extension_y_formato()
         IniciarTrasLicencia("/z")
@@ -190,7 +190,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J06: with guardarLive=NO the budget is edited on a copy; File > Save writes the change into the original.
+    ' With guardarLive=NO the budget is edited on a copy; File > Save writes the change into the original.
     <Fact>
     Public Sub Guardar_en_modo_diferido_escribe_el_original()
         IniciarTrasLicencia("/z")
@@ -224,7 +224,7 @@ Public Class ArchivoTests
         End Try
     End Function
 
-    ' J06: closing an edited working copy asks to save: No leaves the original as it was, Yes writes it.
+    ' Closing an edited working copy asks to save: No leaves the original as it was, Yes writes it.
     <Fact>
     Public Sub Cerrar_con_cambios_pregunta_si_guardar()
         IniciarTrasLicencia("/z")
@@ -260,7 +260,7 @@ Public Class ArchivoTests
         g.FinishEditing()
     End Sub
 
-    ' J07: File > Save as copies the budget under the new name, with the text typed just before, and opens the
+    ' File > Save as copies the budget under the new name, with the text typed just before, and opens the
     ' copy. On a working copy (guardarLive NO) the original, answered No, keeps its text, and the copy closes
     ' without asking to save. Answered Cancel, there is no copy and the original stays open and editable.
     <Fact>
@@ -301,7 +301,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J07/J05: saved as .pmt the copy is a v6 budget (no Entidades) and the original stays open; opening
+    ' Saved as .pmt the copy is a v6 budget (no Entidades) and the original stays open; opening
     ' the .pmt converts it to .pm7 keeping a .pmt.v6 copy. Saving onto an existing name is refused.
     <Fact>
     Public Sub Guardar_como_pmt_y_nombre_existente()
@@ -344,7 +344,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J08: File > Rename closes the budget (saving the text typed just before, releasing its .cap) and reopens
+    ' File > Rename closes the budget (saving the text typed just before, releasing its .cap) and reopens
     ' it under the new name.
     <Fact>
     Public Sub Renombrar_presupuesto()
@@ -373,7 +373,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J08: a name already taken or with a character files can't have renames nothing.
+    ' A name already taken or with a character files can't have renames nothing.
     <Fact>
     Public Sub Renombrar_rechaza_nombre_existente_o_invalido()
         IniciarTrasLicencia("/z")
@@ -401,7 +401,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J14: File > General configuration: the ticked "save on a copy" box stores guardarLive=NO and, with no
+    ' File > General configuration: the ticked "save on a copy" box stores guardarLive=NO and, with no
     ' budget open, shows the Save button; "Editar columnas" gives the window back when closed, and the unticked
     ' type column stays hidden in a budget that stores no choice of its own. The unticked auxiliary materials box
     ' is stored; a font size that is no number is not, and the window stays open to correct it.
@@ -453,7 +453,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J15: File > Budget configuration shows the budget's folder and stores the overheads percentage in OtrosDatos;
+    ' File > Budget configuration shows the budget's folder and stores the overheads percentage in OtrosDatos;
     ' more than 4 decimals is refused with its message, and a non-numeric percentage leaves the stored one as it was.
     ' Its logo is copied into the budget's new attachments folder 0, and its folder button hands the folder to xdg-open.
     <Fact>
@@ -508,7 +508,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J10: Help > Recover copies the file as it was when the session began to "<name>[original].pm7"
+    ' Help > Recover copies the file as it was when the session began to "<name>[original].pm7"
     ' and starts the program with /w on it.
     <Fact>
     Public Sub Recuperar_version_inicial()
@@ -528,7 +528,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J11: a BC3 dropped on an open budget is merged into it and totalled (C09 48 of 598, 8 %); records that
+    ' A BC3 dropped on an open budget is merged into it and totalled (C09 48 of 598, 8 %); records that
     ' point at missing concepts (~D/~M to P99/P98, ~T to NOEXISTE) or have no code are left out and the rest is imported.
     <Fact>
     Public Sub Importar_BC3_en_el_abierto_y_registros_erroneos()
@@ -563,7 +563,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J12: File > Export BC3 (real) writes <title>.bc3; imported again (J11) it gives the same chapters,
+    ' File > Export BC3 (real) writes <title>.bc3; imported again it gives the same chapters,
     ' items, quantities and prices; accented texts go both ways in code page 1252.
     <Fact>
     Public Sub Exportar_BC3_real_y_volver_a_importar()
@@ -604,7 +604,7 @@ Public Class ArchivoTests
         End Try
     End Sub
 
-    ' J12: the type export (no measurement lines) and the certification export (type 3 in ~V, named
+    ' The type export (no measurement lines) and the certification export (type 3 in ~V, named
     ' "<title>.(Certificación).bc3"); declining to overwrite leaves an existing file as it was.
     <Fact>
     Public Sub Exportar_BC3_tipo_certificacion_y_no_sobrescribir()

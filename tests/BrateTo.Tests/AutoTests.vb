@@ -140,7 +140,7 @@ Public Class AutoTests
         GetType(ToolStrip).GetMethod("OnItemClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(barra, {New ToolStripItemClickedEventArgs(item)})
     End Sub
 
-    ' J16: from frmInitAuto's first step (Pruebas) through the wizard to the budget modTDB makes from
+    ' From frmInitAuto's first step (Pruebas) through the wizard to the budget modTDB makes from
     ' the downloaded type database, posted back to the server and opened.
     <Fact>
     Public Sub Asistente_de_automaticos_genera_el_presupuesto()
@@ -182,7 +182,7 @@ Public Class AutoTests
         End Try
     End Sub
 
-    ' J16, reforms (H03): the surface of each room, the works done in each and their share there
+    ' Reforms (H03): the surface of each room, the works done in each and their share there
     ' take the place of the single surface and the questions; modTDB prices the items from them.
     <Fact>
     Public Sub Asistente_de_reformas_usa_superficies_y_trabajos()
@@ -233,7 +233,7 @@ Public Class AutoTests
         End Try
     End Sub
 
-    ' J16's gate: a server that serves no automatics shows its notice, no answer is a connection error;
+    ' The wizard's gate: a server that serves no automatics shows its notice, no answer is a connection error;
     ' the wizard stays closed either way.
     <Fact>
     Public Sub Sin_automaticos_el_asistente_no_abre()
@@ -255,7 +255,7 @@ Public Class AutoTests
         End Try
     End Sub
 
-    ' J17: Help > browse automatics opens the list over frmInitAuto, which stays locked meanwhile.
+    ' Help > browse automatics opens the list over frmInitAuto, which stays locked meanwhile.
     <Fact>
     Public Sub Consultar_automaticos_muestra_la_lista()
         IniciarTrasLicencia()
@@ -275,7 +275,7 @@ Public Class AutoTests
         End Try
     End Sub
 
-    ' J18: the OA listing lists the options an automatic budget was made with.
+    ' The OA listing lists the options an automatic budget was made with.
     <Fact>
     Public Sub Listado_de_opciones_del_automatico()
         IniciarTrasLicencia()
@@ -298,7 +298,7 @@ Public Class AutoTests
         End Try
     End Sub
 
-    ' J68: Help > Update compares the program's version with the server's.
+    ' Help > Update compares the program's version with the server's.
     <Fact>
     Public Sub Actualizar_avisa_solo_de_una_version_nueva()
         IniciarTrasLicencia()

@@ -48,7 +48,7 @@ Public Class BaseTests
         End Try
     End Sub
 
-    ' J43: Tools > "Cambiar base fuente" > "(seleccionar nueva base)" takes the base chosen in the
+    ' Tools > "Cambiar base fuente" > "(seleccionar nueva base)" takes the base chosen in the
     ' dialog as the source base, stores it and shows its name on the toolbar.
     <Fact>
     Public Sub Cambiar_base_fuente_elige_la_base_del_dialogo()
@@ -72,7 +72,7 @@ Public Class BaseTests
                       End Sub)
     End Sub
 
-    ' J43: a file that is no base is refused and the source base stays as it was; a missing file
+    ' A file that is no base is refused and the source base stays as it was; a missing file
     ' changes nothing.
     <Fact>
     Public Sub Cambiar_base_fuente_rechaza_lo_que_no_es_base()
@@ -92,7 +92,7 @@ Public Class BaseTests
                       End Sub)
     End Sub
 
-    ' J44: Tools > "Importar base de precios en BC3" makes Bases\<name>.pm7 from the file and, on
+    ' Tools > "Importar base de precios en BC3" makes Bases\<name>.pm7 from the file and, on
     ' Yes, takes it as the source base and shows its chapters.
     <Fact>
     Public Sub Importar_base_BC3_crea_la_base_y_la_muestra()
@@ -122,7 +122,7 @@ Public Class BaseTests
                       End Sub)
     End Sub
 
-    ' J45: Base > "Editar base de precios" opens the source base itself for editing and leaves
+    ' Base > "Editar base de precios" opens the source base itself for editing and leaves
     ' the empty base as source meanwhile.
     <Fact>
     Public Sub Editar_base_fuente_abre_la_base()
@@ -144,7 +144,7 @@ Public Class BaseTests
                       End Sub)
     End Sub
 
-    ' J46: "Ver base fuente" lists the base's chapters; "Insertar en el capítulo actual"
+    ' "Ver base fuente" lists the base's chapters; "Insertar en el capítulo actual"
     ' (Insertar1) copies the chapter with its items into the open budget; Buscar opens a found item in the tree.
     <Fact>
     Public Sub Ver_base_e_insertar_capitulo_en_el_presupuesto()
@@ -177,7 +177,7 @@ Public Class BaseTests
                       End Sub)
     End Sub
 
-    ' J47: "Enviar todas las partidas nuevas" copies the budget's N-coded items into chapter N of
+    ' "Enviar todas las partidas nuevas" copies the budget's N-coded items into chapter N of
     ' the source base; a second send finds nothing new.
     <Fact>
     Public Sub Enviar_partidas_nuevas_a_la_base()

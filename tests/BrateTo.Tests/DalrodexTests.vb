@@ -37,7 +37,7 @@ Public Class DalrodexTests
         Return ruta
     End Function
 
-    ' J58: "Comprobar integridad del presupuesto actual" logs an item that hangs from no chapter
+    ' "Comprobar integridad del presupuesto actual" logs an item that hangs from no chapter
     ' in <budget>.inf and marks it unused.
     <Fact>
     Public Sub Integridad_del_presupuesto_anota_la_partida_sin_padre()
@@ -63,7 +63,7 @@ Public Class DalrodexTests
         End Try
     End Sub
 
-    ' J58: the check deletes, when asked, the certification lines whose item is gone, keeps those
+    ' The check deletes, when asked, the certification lines whose item is gone, keeps those
     ' with a negative partida, and gives the menus back, also when it stops at a 6.0.1 budget.
     <Fact>
     Public Sub Integridad_del_presupuesto_borra_solo_las_lineas_perdidas()
@@ -97,7 +97,7 @@ Public Class DalrodexTests
         End Try
     End Sub
 
-    ' J58: "Comprobar integridad de la base de precios" opens frmBaseCheck; left, it is kept with
+    ' "Comprobar integridad de la base de precios" opens frmBaseCheck; left, it is kept with
     ' its results and "Ver errores" brings it back with the environment off. The menu shows it again with
     ' the summary read anew; the base closed, the window and "Ver errores" go.
     <Fact>
@@ -137,7 +137,7 @@ Public Class DalrodexTests
         End Try
     End Sub
 
-    ' J58: "Revisar condiciones y fórmulas" reports each bad formula and condition with its parent
+    ' "Revisar condiciones y fórmulas" reports each bad formula and condition with its parent
     ' and child, and passes over good ones.
     <Fact>
     Public Sub Revisar_condiciones_informa_de_las_mal_formadas()
@@ -161,7 +161,7 @@ Public Class DalrodexTests
         End Try
     End Sub
 
-    ' J59 (developer tools, started with the developer argument): "Ver partidas del presupuesto
+    ' Developer tools (started with the developer argument): "Ver partidas del presupuesto
     ' automático" lists the chapters that hold items.
     <Fact>
     Public Sub Partidas_del_presupuesto_automatico_se_listan()
@@ -180,7 +180,7 @@ Public Class DalrodexTests
         End Try
     End Sub
 
-    ' J59: "Probar presupuesto automático" writes the type's tables as XML beside it and opens
+    ' "Probar presupuesto automático" writes the type's tables as XML beside it and opens
     ' the optimiser for the type named by the title.
     <Fact>
     Public Sub Probar_presupuesto_automatico_escribe_sus_tablas()
@@ -202,7 +202,7 @@ Public Class DalrodexTests
         End Try
     End Sub
 
-    ' J66: "Operaciones especiales" needs the parametric DLL (32-bit Windows); without it the
+    ' "Operaciones especiales" needs the parametric DLL (32-bit Windows); without it the
     ' routine ends with its message and the budget stays as it was.
     <Fact>
     Public Sub Base_completa_sin_la_DLL_acaba_sin_romper()
@@ -221,7 +221,7 @@ Public Class DalrodexTests
         End Try
     End Sub
 
-    ' J67: Help > "Guía del usuario" hands the guide already in <app>\Ayuda, not downloaded again, to xdg-open.
+    ' Help > "Guía del usuario" hands the guide already in <app>\Ayuda, not downloaded again, to xdg-open.
     <Fact>
     Public Sub Guia_del_usuario_abre_el_archivo_local()
         IniciarTrasLicencia("/z")
@@ -243,7 +243,7 @@ Public Class DalrodexTests
         End Try
     End Sub
 
-    ' J69: Help > "Acerca de NORNEDOR" shows the version, the product's serial and the user id.
+    ' Help > "Acerca de NORNEDOR" shows the version, the product's serial and the user id.
     <Fact>
     Public Sub Acerca_de_muestra_la_version()
         IniciarTrasLicencia("/z")

@@ -83,7 +83,7 @@ Public Class DalrodexWebTests
              End Sub)
     End Sub
 
-    ' J60: from a previous base, "Recuperar vínculos" copies each resumen, "Recuperar importancia"
+    ' From a previous base, "Recuperar vínculos" copies each resumen, "Recuperar importancia"
     ' the tipo of the concepts marked A or B, and "Recuperar archivos adjuntos" the attachments,
     ' to the concepts of the same code in the open base.
     <Fact>
@@ -131,7 +131,7 @@ Public Class DalrodexWebTests
         End Try
     End Sub
 
-    ' J60: the recoveries need the destination open in frmGrid1, and the open file is never its
+    ' The recoveries need the destination open in frmGrid1, and the open file is never its
     ' own source.
     <Fact>
     Public Sub Recuperar_pide_el_destino_abierto_y_otro_origen()
@@ -156,7 +156,7 @@ Public Class DalrodexWebTests
         End Try
     End Sub
 
-    ' J61: "Generar archivos adjuntos" copies each attachment (and an image's thumbnail) to
+    ' "Generar archivos adjuntos" copies each attachment (and an image's thumbnail) to
     ' adjuntos\<date>\<code>\, "Generar URL" points each url there, and "Corregir posiciones"
     ' renumbers the attachments from 1.
     <Fact>
@@ -189,7 +189,7 @@ Public Class DalrodexWebTests
             Terminar()
         End Try
     End Sub
-    ' J62: "Generación Web" with mask "E0*" writes the catalogue's update script for the codes it
+    ' "Generación Web" with mask "E0*" writes the catalogue's update script for the codes it
     ' covers, and, with BC3 checked, a partial BC3 file and an HTML page for each decomposed item.
     <Fact>
     Public Sub Generacion_web_escribe_el_catalogo()
@@ -231,7 +231,7 @@ Public Class DalrodexWebTests
         End Try
     End Sub
 
-    ' J63: "Catalogar directorio de imágenes" without a catalogue open makes a new one and turns
+    ' "Catalogar directorio de imágenes" without a catalogue open makes a new one and turns
     ' each folder into a chapter whose images are its attachments; a file that is no image is
     ' reported. "Crear miniaturas" then makes the thumbnails, and "Sincronizar" asks for the
     ' catalogue first.
@@ -270,7 +270,7 @@ Public Class DalrodexWebTests
         End Try
     End Sub
 
-    ' J64: "PREOC . Crear archivos índice CTE" builds the folder tree of the chapters, once (a
+    ' "PREOC . Crear archivos índice CTE" builds the folder tree of the chapters, once (a
     ' second run asks to remove it first); "Web todos los conceptos" writes the product index;
     ' the other PREOC indices run to their end.
     <Fact>
@@ -326,7 +326,7 @@ Public Class DalrodexWebTests
         End Try
     End Sub
 
-    ' J65: "PREOC . Exportar listado CTE" lists each chapter with its items; the tome listings
+    ' "PREOC . Exportar listado CTE" lists each chapter with its items; the tome listings
     ' ask for the chapters to be selected first.
     <Fact>
     Public Sub Listado_de_documentacion_PREOC()

@@ -69,7 +69,7 @@ Public Class EdicionTests
              End Sub)
     End Sub
 
-    ' J19: F10 on chapter C01 shows its two items; F9 returns to the chapters; F11 goes on to C02.
+    ' F10 on chapter C01 shows its two items; F9 returns to the chapters; F11 goes on to C02.
     <Fact>
     Public Sub Navegar_por_el_arbol()
         IniciarTrasLicencia("/z")
@@ -92,7 +92,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J20: a new item typed on the append row of C01 (code, unit, text, quantity, price) is
+    ' A new item typed on the append row of C01 (code, unit, text, quantity, price) is
     ' stored and the chapter's amount recalculated; Insert adds an empty row, Edit > Delete removes P02.
     <Fact>
     Public Sub Editar_partidas_en_la_rejilla()
@@ -139,7 +139,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J20: the code of an existing item typed on the append row of the root is refused, also where
+    ' The code of an existing item typed on the append row of the root is refused, also where
     ' chapters may mix items and subchapters, as items go in chapters; the root keeps its two
     ' chapters and P03 its one line.
     <Fact>
@@ -174,7 +174,7 @@ Public Class EdicionTests
         Formas.frmGrid1.BajarNivel()
     End Sub
 
-    ' J24: with P01 certified, "Siguiente certificación" keeps a copy of certification 1 and
+    ' With P01 certified, "Siguiente certificación" keeps a copy of certification 1 and
     ' numCert goes to 2.
     <Fact>
     Public Sub Siguiente_certificacion()
@@ -209,7 +209,7 @@ Public Class EdicionTests
                End Sub
     End Function
 
-    ' J25: P01 copied in C01 and pasted in C02 of the same budget, and in another budget.
+    ' P01 copied in C01 and pasted in C02 of the same budget, and in another budget.
     <Fact>
     Public Sub Copiar_y_pegar_partidas()
         IniciarTrasLicencia("/z")
@@ -249,7 +249,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J25: Pegado especial (super user) of chapter D01 into a base replaces the base's D01A (MO1 1) by
+    ' Pegado especial (super user) of chapter D01 into a base replaces the base's D01A (MO1 1) by
     ' the source's, with its own lines: MO1 2 + MT1 10 = 31,5; and the base's parametric D01P$ (10/20 cm)
     ' by the source's, with its own options (15/25/35 cm) and no parameter rows left over.
     <Fact>
@@ -300,7 +300,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J26: a price typed in the grid is undone and redone from the Edit menu.
+    ' A price typed in the grid is undone and redone from the Edit menu.
     <Fact>
     Public Sub Deshacer_y_rehacer()
         IniciarTrasLicencia("/z")
@@ -324,7 +324,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J26: P02, with a file attached, deleted from the grid, undone and redone: the redo takes the
+    ' P02, with a file attached, deleted from the grid, undone and redone: the redo takes the
     ' attachment from it again, as the delete did.
     <Fact>
     Public Sub Deshacer_y_rehacer_el_borrado_de_una_partida_con_adjunto()
@@ -359,7 +359,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J27: P01 moved from C01 to C02 with "Mover a ...".
+    ' P01 moved from C01 to C02 with "Mover a ...".
     <Fact>
     Public Sub Mover_partida_a_otro_capitulo()
         IniciarTrasLicencia("/z")
@@ -387,7 +387,7 @@ Public Class EdicionTests
         Return String.Join(",", n.Cast(Of TreeNode).Select(Function(x) x.Text.Trim.Split(" "c)(0) & If(x.Nodes.Count > 0, "(" & Nodos(x.Nodes) & ")", "")))
     End Function
 
-    ' J28: "tres" searched from the toolbar box lists P03 under C02, and so does "tr*s"; clicking it opens C02 at P03.
+    ' "tres" searched from the toolbar box lists P03 under C02, and so does "tr*s"; clicking it opens C02 at P03.
     ' In a price base the same search goes through BuscarTextoBase.
     <Fact>
     Public Sub Buscar_en_presupuesto_y_base()
@@ -430,7 +430,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J38: "Transformar cantidades", Real -> Certificado copied for the chapter range C02 to C02: the
+    ' "Transformar cantidades", Real -> Certificado copied for the chapter range C02 to C02: the
     ' certified total equals C02's real amount.
     <Fact>
     Public Sub Transformar_cantidades()
@@ -456,7 +456,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J40: "Eliminar descomposiciones", all: P01 loses its line MT1 (and MT1 goes) and keeps its price.
+    ' "Eliminar descomposiciones", all: P01 loses its line MT1 (and MT1 goes) and keeps its price.
     <Fact>
     Public Sub Eliminar_descomposiciones()
         IniciarTrasLicencia("/z")
@@ -482,7 +482,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J41: "Eliminar precios (presupuesto ciego)": every price and amount goes to 0, quantities stay.
+    ' "Eliminar precios (presupuesto ciego)": every price and amount goes to 0, quantities stay.
     <Fact>
     Public Sub Presupuesto_ciego()
         IniciarTrasLicencia("/z")
@@ -501,7 +501,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J42: File > "Generar archivos adjuntos" fetches an item's attachment that has only its URL into
+    ' File > "Generar archivos adjuntos" fetches an item's attachment that has only its URL into
     ' the budget's attachment folder and records it as stored (MD5 set, URL cleared).
     <Fact>
     Public Sub Generar_archivos_adjuntos_descarga_los_enlazados()
@@ -531,7 +531,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J34: unticking "columnas de presupuesto real" hides cant_real/imp_real and stores NO in the
+    ' Unticking "columnas de presupuesto real" hides cant_real/imp_real and stores NO in the
     ' budget, which keeps it when opened again.
     <Fact>
     Public Sub Columnas_de_presupuesto_real()
@@ -561,7 +561,7 @@ Public Class EdicionTests
         End Try
     End Sub
 
-    ' J20 rules: no price or quantity on a chapter, no unit over 3 characters, no empty code, no
+    ' Editing rules: no price or quantity on a chapter, no unit over 3 characters, no empty code, no
     ' code equal to its chapter's; each is refused with its message and the value kept.
     <Fact>
     Public Sub Reglas_de_edicion()

@@ -41,7 +41,7 @@ Public Class EditFormsTests
         Respuesta = DialogResult.OK
     End Sub
 
-    ' J36: Tools > Multiply prices by a factor: every price is multiplied once, so the total
+    ' Tools > Multiply prices by a factor: every price is multiplied once, so the total
     ' changes by the factor (P01 stands in two chapters).
     <Fact>
     Public Sub Multiplicar_precios_cambia_el_total_por_el_factor()
@@ -62,7 +62,7 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J36 error path: a factor that is no number gives a message and changes nothing.
+    ' Multiply prices, error path: a factor that is no number gives a message and changes nothing.
     <Fact>
     Public Sub Factor_no_numerico_avisa_y_no_cambia_nada()
         IniciarTrasLicencia("/z")
@@ -83,7 +83,7 @@ Public Class EditFormsTests
         Assert.Contains(Mensajes, Function(m) m.Contains("numérico"))
     End Sub
 
-    ' J35: Tools > Adjust the budget reaches the amount typed within the tolerance.
+    ' Tools > Adjust the budget reaches the amount typed within the tolerance.
     <Fact>
     Public Sub Ajustar_presupuesto_alcanza_el_importe()
         IniciarTrasLicencia("/z")
@@ -102,7 +102,7 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J39: Tools > Delete quantities, real ones chosen and confirmed: they are zero afterwards.
+    ' Tools > Delete quantities, real ones chosen and confirmed: they are zero afterwards.
     <Fact>
     Public Sub Eliminar_cantidades_reales_las_deja_a_cero()
         IniciarTrasLicencia("/z")
@@ -125,7 +125,7 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J37: Tools > Apply data from the source base takes the base's price of each item.
+    ' Tools > Apply data from the source base takes the base's price of each item.
     <Fact>
     Public Sub Aplicar_base_toma_los_precios_de_la_base()
         IniciarTrasLicencia("/z")
@@ -154,7 +154,7 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J19: Edit > Go to > Code takes the grid to the item typed.
+    ' Edit > Go to > Code takes the grid to the item typed.
     <Fact>
     Public Sub Ir_a_codigo_lleva_la_rejilla_a_la_partida()
         IniciarTrasLicencia("/z")
@@ -181,7 +181,7 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J29: Edit > Replace changes the text in the short texts of every concept.
+    ' Edit > Replace changes the text in the short texts of every concept.
     <Fact>
     Public Sub Reemplazar_texto_en_los_conceptos()
         IniciarTrasLicencia("/z")
@@ -201,7 +201,7 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J31: View > Long text: the text typed in the editor is saved to the item when File > Close closes the
+    ' View > Long text: the text typed in the editor is saved to the item when File > Close closes the
     ' editor, and on a working copy (guardarLive NO) it counts for the save question; so does a line's note
     ' pending in View > Notes. Edit > Delete at a line's end joins the lines, as the Delete key does.
     <Fact>
@@ -244,7 +244,7 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J32: Attach files (grid menu) adds the file chosen to the item's attachments in frmAA; with two
+    ' Attach files (grid menu) adds the file chosen to the item's attachments in frmAA; with two
     ' web links added through "URL", Abrir hands each address and the file's local path to xdg-open;
     ' "Copiar a otras partidas" gives the sibling and the parent the same file and links.
     <Fact>
@@ -319,7 +319,7 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J20/J25: pasting an item whose decomposition differs asks through frmReplaceDP; "keep"
+    ' Pasting an item whose decomposition differs asks through frmReplaceDP; "keep"
     ' leaves the budget's own, "replace" takes the pasted one.
     <Fact>
     Public Sub Pegar_partida_mantiene_o_reemplaza_su_descomposicion()
@@ -375,7 +375,7 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J20: an item pasted into its own breakdown is refused; the lines keep their positions and the
+    ' An item pasted into its own breakdown is refused; the lines keep their positions and the
     ' item its use count.
     <Fact>
     Public Sub Pegar_partida_en_su_propia_descomposicion_no_cambia_nada()
@@ -408,7 +408,7 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J33: the parametric price dialog lists the options of the item's parameters, works out the
+    ' The parametric price dialog lists the options of the item's parameters, works out the
     ' price and points the budget line at the instance of the chosen option.
     <Fact>
     Public Sub Precio_parametrico_genera_la_instancia_elegida()
@@ -448,7 +448,7 @@ Public Class EditFormsTests
              End Sub)
     End Sub
 
-    ' J48: Base > Configure stores the data typed in the source base; with no base loaded it says
+    ' Base > Configure stores the data typed in the source base; with no base loaded it says
     ' so and does not stay open.
     <Fact>
     Public Sub Configurar_base_guarda_sus_datos()

@@ -4,7 +4,7 @@ Imports Xunit
 
 Public Class ExcelTests
 
-    ' J13: the cells entered are stored in CfgXLS and the command registered for .xls is launched with
+    ' The cells entered are stored in CfgXLS and the command registered for .xls is launched with
     ' the import template (a script stands in for Excel).
     <Fact>
     Public Sub Importar_de_Excel_guarda_las_celdas_y_abre_la_plantilla()

@@ -76,7 +76,7 @@ Public Class GridFormsTests
         pmt = New clsPMTv8(ruta, ruta)
     End Sub
 
-    ' J21: a decomposition line typed into frmGrid2 under an item sets the item's price.
+    ' A decomposition line typed into frmGrid2 under an item sets the item's price.
     <Fact>
     Public Sub Linea_de_descomposicion_cambia_el_precio_de_la_partida()
         IniciarTrasLicencia("/z")
@@ -105,7 +105,7 @@ Public Class GridFormsTests
              End Sub)
     End Sub
 
-    ' J21: an item can't hold itself: its own code typed as a line is refused and nothing is made.
+    ' An item can't hold itself: its own code typed as a line is refused and nothing is made.
     <Fact>
     Public Sub Descomposicion_rechaza_el_codigo_de_la_propia_partida()
         IniciarTrasLicencia("/z")
@@ -123,7 +123,7 @@ Public Class GridFormsTests
              End Sub)
     End Sub
 
-    ' J22: measurement lines typed into frmGridM, one by dimensions and one by formula, give the
+    ' Measurement lines typed into frmGridM, one by dimensions and one by formula, give the
     ' item's measured quantity, and the form shows them when it opens again; a line deleted after
     ' a decomposition line was deleted in frmGrid2 takes its share off the item's quantity and amount.
     <Fact>
@@ -157,7 +157,7 @@ Public Class GridFormsTests
              End Sub)
     End Sub
 
-    ' J23: certification lines typed into frmGridC give the item's certified quantity, also when
+    ' Certification lines typed into frmGridC give the item's certified quantity, also when
     ' typed or deleted after a decomposition line was deleted in frmGrid2.
     <Fact>
     Public Sub Linea_de_certificacion_da_la_cantidad_certificada()
@@ -185,7 +185,7 @@ Public Class GridFormsTests
              End Sub)
     End Sub
 
-    ' J22/J23: a malformed formula is refused and measures nothing; a formula line lets only the
+    ' A malformed formula is refused and measures nothing; a formula line lets only the
     ' dimensions it names be typed.
     <Fact>
     Public Sub Formulas_mal_escritas_o_sin_la_variable_se_rechazan()
@@ -223,7 +223,7 @@ Public Class GridFormsTests
              End Sub)
     End Sub
 
-    ' J50: milestones added in frmHitos (opened from the time planning), each dated through frmDate,
+    ' Milestones added in frmHitos (opened from the time planning), each dated through frmDate,
     ' are saved to the budget and listed in date order.
     <Fact>
     Public Sub Hitos_de_la_obra_se_guardan_por_fecha()

@@ -29,7 +29,7 @@ Public Class GridJobsTests
         Return ids
     End Function
 
-    ' J19: the budget grid shows the chapters at the root and the items inside a chapter.
+    ' The budget grid shows the chapters at the root and the items inside a chapter.
     <Fact>
     Public Sub Rejilla_muestra_capitulos_y_partidas_del_presupuesto()
         IniciarTrasLicencia("/z")
@@ -51,7 +51,7 @@ Public Class GridJobsTests
              End Sub)
     End Sub
 
-    ' J20: text typed in a cell of the grid is saved to the budget's concept (AfterEdit).
+    ' Text typed in a cell of the grid is saved to the budget's concept (AfterEdit).
     <Fact>
     Public Sub Edicion_de_una_celda_llega_al_presupuesto()
         IniciarTrasLicencia("/z")

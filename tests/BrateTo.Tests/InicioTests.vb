@@ -2,7 +2,7 @@ Imports Xunit
 
 Public Class InicioTests
 
-    ' J01/J02: without a key the start stops at the registration window, which refuses a wrong
+    ' Without a key the start stops at the registration window, which refuses a wrong
     ' key and stores nothing.
     <Fact>
     Public Sub Sin_clave_el_inicio_solo_muestra_el_alta_y_rechaza_una_clave_incorrecta()
@@ -24,7 +24,7 @@ Public Class InicioTests
         End Try
     End Sub
 
-    ' J01: past the licence check, /z opens the main window with the scratch bases ready.
+    ' Past the licence check, /z opens the main window with the scratch bases ready.
     <Fact>
     Public Sub Tras_la_licencia_z_abre_la_ventana_principal()
         IniciarTrasLicencia("/z")
@@ -34,7 +34,7 @@ Public Class InicioTests
              End Sub)
     End Sub
 
-    ' J01: with no argument, the start menu is shown while showMenuInicial is "SI".
+    ' With no argument, the start menu is shown while showMenuInicial is "SI".
     <Fact>
     Public Sub Sin_argumentos_muestra_el_menu_de_inicio()
         Dim valor As String = GetSetting("NORNEDOR", "CfgUser", "showMenuInicial", "SI")

@@ -45,7 +45,7 @@ Public Class KernelTests
         Assert.True(modVarTypes.error_en_expresion)
     End Sub
 
-    ' J10: the budget as opened is kept and Help - Recover copies it back after later changes.
+    ' The budget as opened is kept and Help - Recover copies it back after later changes.
     <Fact>
     Public Sub Presupuesto_original_se_guarda_y_se_recupera()
         Dim dir As String = Path.Combine(Path.GetTempPath(), "brateto_j10_" & Guid.NewGuid.ToString("N"))

@@ -96,7 +96,7 @@ Public Class ListadosTests
         Return informe_ds.Tables(tabla).Rows.Cast(Of DataRow).Select(Function(r) Convert.ToString(r(campo), Globalization.CultureInfo.InvariantCulture)).ToList
     End Function
 
-    ' J51 (MD) and J53 (CD): the measurement and the certification listings carry each line.
+    ' MD and CD: the measurement and the certification listings carry each line.
     <Fact>
     Public Sub Mediciones_y_certificacion_llegan_al_visor()
         IniciarTrasLicencia()
@@ -114,7 +114,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J52 (RM), J53 (RC) and J55 (RP): the summary sheets carry each chapter's amount; the signature's bottom line
+    ' RM, RC and RP: the summary sheets carry each chapter's amount; the signature's bottom line
     ' is stored again as it was.
     <Fact>
     Public Sub Resumenes_llevan_el_importe_de_cada_capitulo()
@@ -146,7 +146,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J52 (LC1): the combined summary + measurements listing gives its main part its own rows, with the open
+    ' LC1: the combined summary + measurements listing gives its main part its own rows, with the open
     ' budget's heading data, not the listing's before (budget B's, "Cliente B", no percentages).
     <Fact>
     Public Sub Listado_conjunto_lleva_sus_datos_en_la_parte_principal()
@@ -174,7 +174,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J56 (DD): the decomposed prices list each item of the budget.
+    ' DD: the decomposed prices list each item of the budget.
     <Fact>
     Public Sub Descompuestos_listan_cada_partida()
         IniciarTrasLicencia()
@@ -187,7 +187,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J54 (FC): the invoice of the last certification lists the budget's chapters.
+    ' FC: the invoice of the last certification lists the budget's chapters.
     <Fact>
     Public Sub Factura_lista_lo_certificado()
         IniciarTrasLicencia()
@@ -200,7 +200,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J51: the viewer's Export > HTML writes the listing's rows to the file chosen.
+    ' The viewer's Export > HTML writes the listing's rows to the file chosen.
     <Fact>
     Public Sub Exportar_escribe_las_filas_del_listado()
         IniciarTrasLicencia()
@@ -243,7 +243,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J51 (NTCI): the offer carries each item's amount and each chapter's summary line.
+    ' NTCI: the offer carries each item's amount and each chapter's summary line.
     <Fact>
     Public Sub Oferta_NTCI_lleva_partidas_y_resumen()
         IniciarTrasLicencia()
@@ -260,7 +260,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J57 (IP and AP): the item details and the contradictory price record take the item selected in frmGrid1;
+    ' IP and AP: the item details and the contradictory price record take the item selected in frmGrid1;
     ' the signature's bottom line is stored again as it was.
     <Fact>
     Public Sub Detalles_y_precio_contradictorio_de_la_partida_seleccionada()
@@ -313,7 +313,7 @@ Public Class ListadosTests
         NuevoPresupuesto()
     End Sub
 
-    ' J55 (CP and CT): the open budget against B, in amounts (viewer) and in long texts (HTML in the attachments folder).
+    ' CP and CT: the open budget against B, in amounts (viewer) and in long texts (HTML in the attachments folder).
     <Fact>
     Public Sub Comparativas_con_el_presupuesto_B()
         IniciarTrasLicencia()
@@ -340,7 +340,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J57 (LI): the image listing, written in the budget's attachments folder, shows the picture attached to P01.
+    ' LI: the image listing, written in the budget's attachments folder, shows the picture attached to P01.
     <Fact>
     Public Sub Listado_de_imagenes_muestra_la_imagen_de_la_partida()
         IniciarTrasLicencia()
@@ -362,7 +362,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J55 (CO): the offers comparison is exported to Temp\listados\excel_*.xls for the Excel template, which
+    ' CO: the offers comparison is exported to Temp\listados\excel_*.xls for the Excel template, which
     ' is not to be had here (its message is shown; the file dialog that follows is cancelled).
     <Fact>
     Public Sub Comparativa_de_ofertas_exporta_el_listado()
@@ -380,7 +380,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J57 (VC): Imprimir in the special view lists its concepts (all the items shown, with none marked).
+    ' VC: Imprimir in the special view lists its concepts (all the items shown, with none marked).
     <Fact>
     Public Sub Vista_especial_imprime_sus_conceptos()
         IniciarTrasLicencia()
@@ -397,7 +397,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J49 (PT): the time plan's print lists each chapter with its start; the Excel export asked next is cancelled.
+    ' PT: the time plan's print lists each chapter with its start; the Excel export asked next is cancelled.
     <Fact>
     Public Sub Plan_de_tiempos_imprime_sus_capitulos()
         IniciarTrasLicencia()
@@ -417,7 +417,7 @@ Public Class ListadosTests
         End Try
     End Sub
 
-    ' J52 (RY): the project summary adds up the budgets of the open budget's folder (two .pm7 here).
+    ' RY: the project summary adds up the budgets of the open budget's folder (two .pm7 here).
     <Fact>
     Public Sub Resumen_de_proyecto_suma_los_presupuestos_de_la_carpeta()
         IniciarTrasLicencia()

@@ -3,7 +3,7 @@ Imports Xunit
 
 Public Class OleDbJobsTests
 
-    ' J03: a new budget file gets the tables every budget has.
+    ' A new budget file gets the tables every budget has.
     <Fact>
     Public Sub Presupuesto_nuevo_tiene_sus_tablas()
         Dim ruta As String = Path.Combine(CarpetaTemporal(), "Obra.pm7")
@@ -22,7 +22,7 @@ Public Class OleDbJobsTests
         End Try
     End Sub
 
-    ' J05/J06: a concept written through the program is there after closing and opening again.
+    ' A concept written through the program is there after closing and opening again.
     <Fact>
     Public Sub Concepto_guardado_se_lee_al_reabrir()
         Dim ruta As String = Path.Combine(CarpetaTemporal(), "Obra.pm7")
@@ -47,7 +47,7 @@ Public Class OleDbJobsTests
         End Try
     End Sub
 
-    ' J20: a listing builds its scratch base (ADOX) and loads its tables from it.
+    ' A listing builds its scratch base (ADOX) and loads its tables from it.
     <Fact>
     Public Sub Listado_crea_su_base_de_trabajo()
         IniciarTrasLicencia()

@@ -36,7 +36,7 @@ Public Class ViewFormsTests
         Return lista
     End Function
 
-    ' J30: the special view lists the budget's concepts and its filter keeps one nature; clicks on
+    ' The special view lists the budget's concepts and its filter keeps one nature; clicks on
     ' a list of one row or none don't fail.
     <Fact>
     Public Sub Listado_de_conceptos_filtra_por_naturaleza()
@@ -74,7 +74,7 @@ Public Class ViewFormsTests
              End Sub)
     End Sub
 
-    ' J49: the time plan lists the chapters and stores the duration typed for one, in working days.
+    ' The time plan lists the chapters and stores the duration typed for one, in working days.
     <Fact>
     Public Sub Plan_de_tiempos_guarda_la_duracion_del_capitulo()
         IniciarTrasLicencia("/z")
@@ -97,7 +97,7 @@ Public Class ViewFormsTests
              End Sub)
     End Sub
 
-    ' J14: the column widths typed in the column configuration are stored on Aceptar.
+    ' The column widths typed in the column configuration are stored on Aceptar.
     <Fact>
     Public Sub Configuracion_de_columnas_se_guarda()
         IniciarTrasLicencia("/z")

@@ -551,7 +551,7 @@ Public Class ArchivoTests
                      Assert.Equal(598D, pmt.totalReal)
                      Assert.Contains("añadido correctamente", Mensajes.Last)
                      Dim g = Formas.frmGrid1.FlexGrid
-                     Assert.Equal("8 %", Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).Where(Function(i) CStr(g.GetDataDisplay(i, "codigo")) = "C09").Select(Function(i) CStr(g.GetDataDisplay(i, "desv_tipo"))).Single)
+                     Assert.Equal("8 %", Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).Where(Function(i) g.GetDataDisplay(i, "codigo") = "C09").Select(Function(i) g.GetDataDisplay(i, "desv_tipo")).Single)
                      Dim obtenidas As List(Of String) = Estructura(pmt).Where(Function(x) Not x.StartsWith("C09|") OrElse x.Contains("P09")).ToList
                      Assert.Equal(ObraEsperada.Concat({"C09|P09|4|12"}).OrderBy(Function(x) x.Split("|"c).Length.ToString & x, StringComparer.Ordinal),
                                   obtenidas.OrderBy(Function(x) x.Split("|"c).Length.ToString & x, StringComparer.Ordinal))

@@ -46,7 +46,7 @@ Public Class EdicionTests
         Dim g = Formas.frmGrid1.FlexGrid
         Dim r As New Dictionary(Of String, Integer)
         For i As Integer = g.Rows.Fixed To g.Rows.Count - 1
-            Dim codigo As String = CStr(g.GetDataDisplay(i, "codigo"))
+            Dim codigo As String = g.GetDataDisplay(i, "codigo")
             If codigo <> "" Then r(codigo) = i
         Next
         Return r

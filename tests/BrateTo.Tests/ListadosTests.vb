@@ -73,7 +73,7 @@ Public Class ListadosTests
     ''' <summary>Enters chapter C01 in frmGrid1 (it reopens at the level last shown) and selects the row of item P01, as the grid's context menu is used.</summary>
     Private Sub SeleccionarP01()
         Dim g = Formas.frmGrid1.FlexGrid
-        Dim fila = Function(codigo As String) Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).First(Function(i) CStr(g.GetDataDisplay(i, "codigo")) = codigo)
+        Dim fila = Function(codigo As String) Enumerable.Range(g.Rows.Fixed, g.Rows.Count - g.Rows.Fixed).First(Function(i) g.GetDataDisplay(i, "codigo") = codigo)
         If ruta_grid1 = "/" Then
             g.Select(fila("C01"), g.Cols("codigo").Index, True)
             Formas.frmGrid1.BajarNivel()

@@ -935,7 +935,7 @@ Public Class clsConcepto
         row.Item("tabla") = "Conceptos"
         ' The operacion codes used in this class are 2 for a single-field change, 8 for a full
         ' SetDatos update and 1 for a deletion.
-        row.Item("operacion") = 2
+        row.Item("operacion") = dhMODIFICAR
         row.Item("campos") = xml_anterior
         row.Item("subId") = numDH_subId
         row.EndEdit()
@@ -1025,7 +1025,7 @@ Public Class clsConcepto
         row.Item("idx") = idx_deshacer
         row.Item("id") = numUndo
         row.Item("tabla") = "Conceptos"
-        row.Item("operacion") = 8
+        row.Item("operacion") = dhACTUALIZAR
         row.Item("campos") = campos
         row.Item("subId") = numDH_subId
         row.EndEdit()
@@ -1091,7 +1091,7 @@ Public Class clsConcepto
         row.BeginEdit()
         row.Item("idx") = idx_deshacer
         row.Item("id") = numUndo
-        row.Item("operacion") = 1
+        row.Item("operacion") = dhELIMINAR
         row.Item("tabla") = "Conceptos"
         row.Item("campos") = campos
         row.Item("subId") = numDH_subId

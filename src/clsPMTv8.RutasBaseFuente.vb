@@ -63,7 +63,7 @@ Partial Public Class clsPMTv8
         row("id") = modVarTypes.numUndo
         row("tabla") = "Conceptos"
         ' Operation 0 marks an addition. campos holds the ids needed to undo it, as tagged text.
-        row("operacion") = 0
+        row("operacion") = dhAÑADIR
         row("campos") = campos
         row("subId") = modVarTypes.numDH_subId
         row.EndEdit()
@@ -92,7 +92,7 @@ Partial Public Class clsPMTv8
         row("idx") = idx_dh
         row("id") = modVarTypes.numUndo
         row("tabla") = "Descomposiciones"
-        row("operacion") = 0
+        row("operacion") = dhAÑADIR
         row("campos") = campos
         row("subId") = modVarTypes.numDH_subId
         row.EndEdit()
@@ -115,7 +115,7 @@ Partial Public Class clsPMTv8
         row("idx") = idx_dh
         row("id") = modVarTypes.numUndo
         row("tabla") = "LineasMedicion"
-        row("operacion") = 0
+        row("operacion") = dhAÑADIR
         row("campos") = campos
         row("subId") = modVarTypes.numDH_subId
         row.EndEdit()
@@ -138,7 +138,7 @@ Partial Public Class clsPMTv8
         row("idx") = idx_dh
         row("id") = modVarTypes.numUndo
         row("tabla") = "LineasCertificacion"
-        row("operacion") = 0
+        row("operacion") = dhAÑADIR
         row("campos") = campos
         row("subId") = modVarTypes.numDH_subId
         row.EndEdit()

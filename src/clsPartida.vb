@@ -446,7 +446,7 @@ Public Class clsPartida
         RowDESHACER("idx") = idx_deshacer
         RowDESHACER("id") = numUndo
         RowDESHACER("tabla") = "Descomposiciones"
-        RowDESHACER("operacion") = 2
+        RowDESHACER("operacion") = dhMODIFICAR
         RowDESHACER("campos") = datos
         ' Entries from a single action share numUndo, and subId grows by one with each entry so
         ' every entry has its own place. idx_deshacer is the row key and is advanced after every
@@ -496,7 +496,7 @@ Public Class clsPartida
         RowDESHACER("idx") = idx_deshacer
         RowDESHACER("id") = numUndo
         RowDESHACER("tabla") = "Descomposiciones"
-        RowDESHACER("operacion") = 1
+        RowDESHACER("operacion") = dhELIMINAR
         RowDESHACER("campos") = datos
         RowDESHACER("subId") = numDH_subId
         RowDESHACER.EndEdit()
@@ -555,7 +555,7 @@ Public Class clsPartida
         RowDESHACER("idx") = idx_deshacer
         RowDESHACER("id") = numUndo
         RowDESHACER("tabla") = "Descomposiciones"
-        RowDESHACER("operacion") = 8
+        RowDESHACER("operacion") = dhACTUALIZAR
         RowDESHACER("campos") = datos
         RowDESHACER("subId") = numDH_subId
         RowDESHACER.EndEdit()

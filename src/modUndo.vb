@@ -53,21 +53,21 @@ Module modUndo
                 ' position routine from the one RestoreRedo uses for them. Unlisted codes are
                 ' skipped.
                 Select Case CInt(data_row("operacion"))
-                    Case 2 'Modificar
+                    Case dhMODIFICAR 'Modificar
                         RestoreUndoModificar(data_row)
-                    Case 8
+                    Case dhACTUALIZAR
                         RestoreUndoActualizar(data_row)
-                    Case 1 'Eliminar
+                    Case dhELIMINAR 'Eliminar
                         RestoreUndoEliminar(data_row)
-                    Case 3 'Truncar
+                    Case dhTRUNCAR 'Truncar
                         RestoreUndoTruncar(data_row)
-                    Case 0  'Añadir registro
+                    Case dhAÑADIR  'Añadir registro
                         RestoreEliminarRegistro(data_row)
-                    Case 7  'Incrementar posiciones
+                    Case dhDECREMENTAR_POSICIONES  'Incrementar posiciones
                         RestoreIncrementarPosiciones(data_row)
-                    Case 6  'Decrementar posiciones
+                    Case dhINCREMENTAR_POSICIONES  'Decrementar posiciones
                         RestoreDecrementarPosiciones(data_row)
-                    Case 9
+                    Case dhBACKUP_PMT
                         ' A backup restore replaces the whole file and sets the counters and
                         ' buttons itself. The renumbering and grid restore below are skipped.
                         RestoreUndoBackupPMT(data_row)
@@ -187,21 +187,21 @@ Module modUndo
                 ' Redo applies each operation as recorded: a delete (1) removes the record again
                 ' and an add (0) recreates it. Codes 6 and 7 are swapped relative to RestoreUndo.
                 Select Case CInt(data_row("operacion"))
-                    Case 2 'Modificar
+                    Case dhMODIFICAR 'Modificar
                         RestoreRedoModificar(data_row)
-                    Case 8
+                    Case dhACTUALIZAR
                         RestoreRedoActualizar(data_row)
-                    Case 1 'Eliminar
+                    Case dhELIMINAR 'Eliminar
                         RestoreEliminarRegistro(data_row)
-                    Case 3 'Truncar
+                    Case dhTRUNCAR 'Truncar
                         RestoreRedoTruncar(data_row)
-                    Case 0  'Añadir
+                    Case dhAÑADIR  'Añadir
                         RestoreRedoAñadir(data_row)
-                    Case 6  'Incrementar posiciones
+                    Case dhINCREMENTAR_POSICIONES  'Incrementar posiciones
                         RestoreIncrementarPosiciones(data_row)
-                    Case 7  'Decrementar posiciones
+                    Case dhDECREMENTAR_POSICIONES  'Decrementar posiciones
                         RestoreDecrementarPosiciones(data_row)
-                    Case 9
+                    Case dhBACKUP_PMT
                         ' A backup restore sets the counters and buttons itself, so the rest of
                         ' this routine is skipped.
                         RestoreRedoBackupPMT(data_row)
@@ -917,7 +917,7 @@ Module modUndo
         data_row_.Item("idx") = idx_deshacer
         data_row_.Item("id") = numRedo
         data_row_.Item("tabla") = "CambiosDH"
-        data_row_.Item("operacion") = 9
+        data_row_.Item("operacion") = dhBACKUP_PMT
         data_row_.Item("campos") = campos
         ' This is the only row of the redo step and there is no subId 0 row. That is enough,
         ' because case 9 exits before any grid state is read.
@@ -1597,7 +1597,7 @@ Module modUndo
             data_row.BeginEdit()
             data_row.Item("idx") = idx
             data_row.Item("id") = numUndo
-            data_row.Item("operacion") = 4
+            data_row.Item("operacion") = dhRECUPERAR_ESTADO
             data_row.Item("campos") = payload
             data_row.Item("subId") = 0
             data_row.EndEdit()

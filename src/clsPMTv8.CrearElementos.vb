@@ -550,7 +550,7 @@ Partial Public Class clsPMTv8
                         .datos.anchura = TDec(fila_linea("anchura").ToString)
                         .datos.altura = TDec(fila_linea("altura").ToString)
                         .datos.parcial = TDec(fila_linea("parcial").ToString)
-                        .datos.tipo = 0
+                        .datos.tipo = ETipoLinea.Normal
                         .datos.modificado = 0
                         .datos.adjuntos = ""
                         linea_medicion.SetDatos()
@@ -574,7 +574,7 @@ Partial Public Class clsPMTv8
                         .datos.anchura = TDec(fila_linea("anchura").ToString)
                         .datos.altura = TDec(fila_linea("altura").ToString)
                         .datos.parcial = TDec(fila_linea("parcial").ToString)
-                        .datos.tipo = 0
+                        .datos.tipo = ETipoLinea.Normal
                         .datos.modificado = 0
                         .datos.adjuntos = ""
                         linea_certificacion.SetDatos()

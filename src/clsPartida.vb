@@ -670,7 +670,7 @@ Public Class clsPartida
                         ' replaced by the value GetParcial works out, and cantidad_real is
                         ' corrected by the difference. For example, a copied 10 that works out to
                         ' 12 leaves the total 2 higher than a plain copy would.
-                        If linea_medicion.datos.tipo = 3 And linea_medicion.datos.descripcion.Contains("<") Then
+                        If linea_medicion.datos.tipo = ETipoLinea.Formula And linea_medicion.datos.descripcion.Contains("<") Then
                             cantidad_real -= linea_medicion.datos.parcial
                             Dim importe_interpretado As Decimal = linea_medicion.GetParcial
                             linea_medicion.SetDataDecimal("parcial", importe_interpretado)
@@ -722,7 +722,7 @@ Public Class clsPartida
                         ' This is the same correction as in "CR": for a type-3 line containing
                         ' "<", the certified total drops the copied parcial and adds the value
                         ' GetParcial works out instead.
-                        If linea_certificacion.datos.tipo = 3 And linea_certificacion.datos.descripcion.Contains("<") Then
+                        If linea_certificacion.datos.tipo = ETipoLinea.Formula And linea_certificacion.datos.descripcion.Contains("<") Then
                             cantidad_certificada -= linea_certificacion.datos.parcial
                             Dim importe_interpretado As Decimal = linea_certificacion.GetParcial
                             linea_certificacion.SetDataDecimal("parcial", importe_interpretado)

@@ -204,7 +204,7 @@ Public Class clsLineasCertificacion
                     ' regard to case; each substring length equals its keyword's length. For
                     ' example, "< Igual 01.02" leaves "01.02". With no keyword the length is not
                     ' re-evaluated, but the cycle check still runs on the remaining text.
-                    If tipo = 3 And descripcionRef.Contains("<") Then
+                    If tipo = ETipoLinea.Formula And descripcionRef.Contains("<") Then
                         rutaRef = descripcionRef.Substring(1).TrimStart
                         If rutaRef.ToUpper.StartsWith("IGUAL") Then
                             rutaRef = rutaRef.Substring(5).TrimStart
@@ -234,7 +234,7 @@ Public Class clsLineasCertificacion
                         ' the marker description and parcial 0, so it adds nothing to GetSuma.
                         If contieneReferenciaCiclica(rutaRef, codigo_partida, "CERT") Then
                             linea_c.SetDataString("descripcion", "_error_en_referencia_")
-                            linea_c.SetDataInteger("tipo", 0)
+                            linea_c.SetDataInteger("tipo", ETipoLinea.Normal)
                             parcial = 0
                         Else
                             parcial = linea_c.GetParcial()
@@ -266,7 +266,7 @@ Public Class clsLineasCertificacion
                     ' Certification-to-certification references are handled only for a positive
                     ' partida. The length is re-evaluated only when the source is another budget;
                     ' within the same budget the copied longitud is kept.
-                    If tipo = 3 And descripcionRef.Contains("<") And partida > 0 Then
+                    If tipo = ETipoLinea.Formula And descripcionRef.Contains("<") And partida > 0 Then
                         rutaRef = descripcionRef.Substring(1).TrimStart
                         If pmt_origen_temp.rutaPresupuesto <> pmt_padre.rutaPresupuesto Then
                             If rutaRef.ToUpper.StartsWith("IGUAL") Then
@@ -294,7 +294,7 @@ Public Class clsLineasCertificacion
                         End If
                         If contieneReferenciaCiclica(rutaRef, codigo_partida, "CERT") Then
                             linea_c.SetDataString("descripcion", "_error_en_referencia_")
-                            linea_c.SetDataInteger("tipo", 0)
+                            linea_c.SetDataInteger("tipo", ETipoLinea.Normal)
                             parcial = 0
                         Else
                             parcial = linea_c.GetParcial()
@@ -572,7 +572,7 @@ Public Class clsLineasMedicion
                     ' Measurement-to-measurement references need a positive partida and are
                     ' re-evaluated only when the source is another budget; within the same budget
                     ' the copied longitud is kept.
-                    If tipo = 3 And descripcionRef.Contains("<") And partida > 0 Then
+                    If tipo = ETipoLinea.Formula And descripcionRef.Contains("<") And partida > 0 Then
                         rutaRef = descripcionRef.Substring(1).TrimStart
                         If pmt_origen_temp.rutaPresupuesto <> pmt_padre.rutaPresupuesto Then
                             If rutaRef.ToUpper.StartsWith("IGUAL") Then
@@ -600,7 +600,7 @@ Public Class clsLineasMedicion
                         End If
                         If contieneReferenciaCiclica(rutaRef, codigo_partida, "REAL") Then
                             linea_m.SetDataString("descripcion", "_error_en_referencia_")
-                            linea_m.SetDataInteger("tipo", 0)
+                            linea_m.SetDataInteger("tipo", ETipoLinea.Normal)
                             parcial = 0
                         Else
                             parcial = linea_m.GetParcial()
@@ -630,7 +630,7 @@ Public Class clsLineasMedicion
 
                     ' Lines copied from certification always have their reference re-evaluated,
                     ' whatever the budget or partida.
-                    If tipo = 3 And descripcionRef.Contains("<") Then
+                    If tipo = ETipoLinea.Formula And descripcionRef.Contains("<") Then
                         rutaRef = descripcionRef.Substring(1).TrimStart
                         If rutaRef.ToUpper.StartsWith("IGUAL") Then
                             rutaRef = rutaRef.Substring(5).TrimStart
@@ -656,7 +656,7 @@ Public Class clsLineasMedicion
                         End If
                         If contieneReferenciaCiclica(rutaRef, codigo_partida, "REAL") Then
                             linea_m.SetDataString("descripcion", "_error_en_referencia_")
-                            linea_m.SetDataInteger("tipo", 0)
+                            linea_m.SetDataInteger("tipo", ETipoLinea.Normal)
                             parcial = 0
                         Else
                             parcial = linea_m.GetParcial()

@@ -268,7 +268,7 @@ Partial Public Class clsPMTv8
                     .datos.precio = precio
                     .datos.es_capitulo = False
                     .datos.contiene_subcapitulos = False
-                    .datos.tipo = CStr(0)
+                    .datos.tipo = "0"
                     .datos.profundidad = 0
                     .datos.adjuntos = ""
                     .datos.info = ""

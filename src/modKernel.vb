@@ -663,7 +663,7 @@ Module modKernel
         Else
 
             ' A grid code that does not exist in pmt is treated as no selection.
-            Dim codigo As String = CStr(frmGrid1.FlexGrid.GetDataDisplay(frmGrid1.FlexGrid.Row, "codigo"))
+            Dim codigo As String = frmGrid1.FlexGrid.GetDataDisplay(frmGrid1.FlexGrid.Row, "codigo")
             If codigo <> "" Then
                 If pmt.ExisteConcepto(codigo) = False Then codigo = ""
             End If
@@ -814,7 +814,7 @@ Module modKernel
         Dim codigo_subcapitulo As String
         Dim concepto As clsConcepto
 
-        Dim codigoCap As String = CStr(frmGrid1.FlexGrid.GetDataDisplay(frmGrid1.FlexGrid.Row, "codigo"))
+        Dim codigoCap As String = frmGrid1.FlexGrid.GetDataDisplay(frmGrid1.FlexGrid.Row, "codigo")
         If codigoCap <> "" Then
             If pmt.ExisteConcepto(codigoCap) = False Then codigoCap = ""
         End If

@@ -808,7 +808,7 @@ Module modTDB
             modVarTypes.pmt.SetOtrosDatos("supConstruida", modVarTypes.respuestas(0))
             pemTotal = modVarTypes.pmt.totalTipo
         End If
-        modVarTypes.pmt.SetOtrosDatos("DS", CStr(2))
+        modVarTypes.pmt.SetOtrosDatos("DS", "2")
         modVarTypes.pmt.SetOtrosDatos("presupuestoTipo", Format(modVarTypes.pmt.totalTipo, "0.00"))
         modVarTypes.pmt.SetOtrosDatos("baseTipo", modVarTypes.base_tipo)
         modVarTypes.pmt.SetOtrosDatos("tituloObra", modVarTypes.pmt.titulo)

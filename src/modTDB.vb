@@ -146,12 +146,12 @@ Module modTDB
 
             Dim importe_real As Decimal
 
-            Dim sSuperficie_in_LispScript, sLispScript As String
+            Dim sSuperficie_in_PHPScript, sPHPScript As String
             Dim sp_cmd As String
             Dim cmd As OleDbCommand
 
-            sSuperficie_in_LispScript = ""
-            sLispScript = ""
+            sSuperficie_in_PHPScript = ""
+            sPHPScript = ""
             Dim nueva_formula, nueva_codigo, condiciones As String
             Dim cod_concepto_tipo As clsConcepto
             Dim cod_concepto As clsConcepto
@@ -172,7 +172,7 @@ Module modTDB
             Dim descr As DataSet
             Dim da As OleDbDataAdapter
             Dim superficie_sIni, superficie_sCal As Decimal
-            Dim superficie_data, postres, postres_aux, id_superficie_tipo As String
+            Dim superficie_data, js_capitulo, php_capitulo, id_superficie_tipo As String
             Dim pc As Decimal
 
             If modVarTypes.version_desarrolladores = True Then
@@ -205,8 +205,8 @@ Module modTDB
             posicion_may = 0
 
             For i As Integer = 0 To auxDsc_view.Count - 1
-                postres = ""
-                postres_aux = ""
+                js_capitulo = ""
+                php_capitulo = ""
                 bGeneraNuevoConcepto = False
                 frmMain.AsignarPorcentajeProgreso(i * 100)
 
@@ -237,7 +237,7 @@ Module modTDB
                     posicion_may += 1
                     partida_tipo.SetDataLong("posicion", posicion_may)
                     partida_tipo.SetDataDecimal("imp_real", 0)
-                    postres_aux &= "// " & nueva_codigo & " " & cod_concepto_tipo.GetDataTextoCorto & vbCrLf
+                    php_capitulo &= "// " & nueva_codigo & " " & cod_concepto_tipo.GetDataTextoCorto & vbCrLf
 
                     auxDsc = cod_concepto_tipo.Descomposicion
                     posicion = 0
@@ -275,30 +275,30 @@ Module modTDB
                         Else
                             If rev = "" Then
                                 If modVarTypes.base_tipo = "H03" And condiciones <> "" Then
-                                    postres &= "if (" & condiciones & ") importe += (Math.round((Math.round(" & tCantPem & " * superficie * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                    postres_aux &= "if (" & condiciones & ") $importe += round2ok(round2ok(" & tCantPem & " * $superficie) * " & preciop_tipo & ");" & vbCrLf
+                                    js_capitulo &= "if (" & condiciones & ") importe += (Math.round((Math.round(" & tCantPem & " * superficie * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                    php_capitulo &= "if (" & condiciones & ") $importe += round2ok(round2ok(" & tCantPem & " * $superficie) * " & preciop_tipo & ");" & vbCrLf
                                 Else
-                                    postres &= "importe += (Math.round((Math.round(" & tCantPem & " * superficie * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                    postres_aux &= "$importe += round2ok(round2ok(" & tCantPem & " * $superficie) * " & preciop_tipo & ");" & vbCrLf
+                                    js_capitulo &= "importe += (Math.round((Math.round(" & tCantPem & " * superficie * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                    php_capitulo &= "$importe += round2ok(round2ok(" & tCantPem & " * $superficie) * " & preciop_tipo & ");" & vbCrLf
                                 End If
                                 tCantPem = modTools.RoundDec(tCantPem * superficie_sIni, 2)
                             ElseIf rev = "=" Then
                                 If modVarTypes.base_tipo = "H03" And condiciones <> "" Then
-                                    postres &= "if (" & condiciones & ") importe += (Math.round((Math.round(" & tCantPem & " * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                    postres_aux &= "if (" & condiciones & ") $importe += round2ok(round2ok(" & tCantPem & ") * " & preciop_tipo & ");" & vbCrLf
+                                    js_capitulo &= "if (" & condiciones & ") importe += (Math.round((Math.round(" & tCantPem & " * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                    php_capitulo &= "if (" & condiciones & ") $importe += round2ok(round2ok(" & tCantPem & ") * " & preciop_tipo & ");" & vbCrLf
                                 Else
-                                    postres &= "importe += (Math.round((Math.round(" & tCantPem & " * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                    postres_aux &= "$importe += round2ok(round2ok(" & tCantPem & ") * " & preciop_tipo & ");" & vbCrLf
+                                    js_capitulo &= "importe += (Math.round((Math.round(" & tCantPem & " * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                    php_capitulo &= "$importe += round2ok(round2ok(" & tCantPem & ") * " & preciop_tipo & ");" & vbCrLf
                                 End If
                             ElseIf rev = "#" Then
-                                postres_aux &= "$cant = " & tCantPem & " * $superficie;" & vbCrLf
-                                postres_aux &= "if (($cant > 0) and ($cant < 1)) $cant = 1;" & vbCrLf
+                                php_capitulo &= "$cant = " & tCantPem & " * $superficie;" & vbCrLf
+                                php_capitulo &= "if (($cant > 0) and ($cant < 1)) $cant = 1;" & vbCrLf
                                 If modVarTypes.base_tipo = "H03" And condiciones <> "" Then
-                                    postres &= "if (" & condiciones & ") importe += (Math.round(Math.round(cant) * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                    postres_aux &= "if (" & condiciones & ") $importe += round2ok(round_ok($cant) * " & preciop_tipo & ");" & vbCrLf
+                                    js_capitulo &= "if (" & condiciones & ") importe += (Math.round(Math.round(cant) * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                    php_capitulo &= "if (" & condiciones & ") $importe += round2ok(round_ok($cant) * " & preciop_tipo & ");" & vbCrLf
                                 Else
-                                    postres &= "importe += (Math.round(Math.round(cant) * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                    postres_aux &= "$importe += round2ok(round_ok($cant) * " & preciop_tipo & ");" & vbCrLf
+                                    js_capitulo &= "importe += (Math.round(Math.round(cant) * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                    php_capitulo &= "$importe += round2ok(round_ok($cant) * " & preciop_tipo & ");" & vbCrLf
                                 End If
                                 tCantPem = tCantPem * superficie_sIni
                                 If tCantPem > 0 And tCantPem < 1 Then
@@ -312,11 +312,11 @@ Module modTDB
                                 If rev.StartsWith("#") Then
                                     rev = rev.Substring(1)
                                     If modVarTypes.base_tipo = "H03" And condiciones <> "" Then
-                                        postres &= "if (" & condiciones & ") importe += (Math.round(Math.round(" & rev & ") * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                        postres_aux &= "if (" & condiciones & ") $importe += round2ok(round_ok(" & rev & ") * " & preciop_tipo & ");" & vbCrLf
+                                        js_capitulo &= "if (" & condiciones & ") importe += (Math.round(Math.round(" & rev & ") * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                        php_capitulo &= "if (" & condiciones & ") $importe += round2ok(round_ok(" & rev & ") * " & preciop_tipo & ");" & vbCrLf
                                     Else
-                                        postres &= "importe += (Math.round(Math.round(" & rev & ") * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                        postres_aux &= "$importe += round2ok(round_ok(" & rev & ") * " & preciop_tipo & ");" & vbCrLf
+                                        js_capitulo &= "importe += (Math.round(Math.round(" & rev & ") * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                        php_capitulo &= "$importe += round2ok(round_ok(" & rev & ") * " & preciop_tipo & ");" & vbCrLf
                                     End If
                                     tCantPem = modTools.RoundDec(tCantPem * modExpressions.EvaluarExpresionFormula(rev, superficie_sIni, tCantPem), 2)
 
@@ -329,11 +329,11 @@ Module modTDB
                                     rev = rev.Substring(1)
 
                                     If modVarTypes.base_tipo = "H03" And condiciones <> "" Then
-                                        postres &= "if (" & condiciones & ") importe += (Math.round(Math.ceil(" & rev & ") * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                        postres_aux &= "if (" & condiciones & ") $importe += round2ok(ceil(" & rev & ") * " & preciop_tipo & ");" & vbCrLf
+                                        js_capitulo &= "if (" & condiciones & ") importe += (Math.round(Math.ceil(" & rev & ") * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                        php_capitulo &= "if (" & condiciones & ") $importe += round2ok(ceil(" & rev & ") * " & preciop_tipo & ");" & vbCrLf
                                     Else
-                                        postres &= "importe += (Math.round(Math.ceil(" & rev & ") * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                        postres_aux &= "$importe += round2ok(ceil(" & rev & ") * " & preciop_tipo & ");" & vbCrLf
+                                        js_capitulo &= "importe += (Math.round(Math.ceil(" & rev & ") * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                        php_capitulo &= "$importe += round2ok(ceil(" & rev & ") * " & preciop_tipo & ");" & vbCrLf
                                     End If
                                     tCantPem = modTools.RoundDec(tCantPem * modExpressions.EvaluarExpresionFormula(rev, superficie_sIni, tCantPem), 2)
                                     If tCantPem > 0 And tCantPem < 1 Then
@@ -346,11 +346,11 @@ Module modTDB
                                     cod_concepto.SetDataString("resumen", rev.Replace("""", ""))
                                 Else
                                     If modVarTypes.base_tipo = "H03" And condiciones <> "" Then
-                                        postres &= "if (" & condiciones & ") importe += (Math.round((Math.round(" & tCantPem & " * (" & rev & ") * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                        postres_aux &= "if (" & condiciones & ") $importe += round2ok(round2ok(" & tCantPem & " * (" & rev & ")) * " & preciop_tipo & ");" & vbCrLf
+                                        js_capitulo &= "if (" & condiciones & ") importe += (Math.round((Math.round(" & tCantPem & " * (" & rev & ") * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                        php_capitulo &= "if (" & condiciones & ") $importe += round2ok(round2ok(" & tCantPem & " * (" & rev & ")) * " & preciop_tipo & ");" & vbCrLf
                                     Else
-                                        postres &= "importe += (Math.round((Math.round(" & tCantPem & " * (" & rev & ") * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
-                                        postres_aux &= "$importe += round2ok(round2ok(" & tCantPem & " * (" & rev & ")) * " & preciop_tipo & ");" & vbCrLf
+                                        js_capitulo &= "importe += (Math.round((Math.round(" & tCantPem & " * (" & rev & ") * 100)/100) * " & preciop_tipo & " * 100)/100);" & vbCrLf
+                                        php_capitulo &= "$importe += round2ok(round2ok(" & tCantPem & " * (" & rev & ")) * " & preciop_tipo & ");" & vbCrLf
                                     End If
                                     tCantPem = modTools.RoundDec(tCantPem * modExpressions.EvaluarExpresionFormula(rev, superficie_sIni, tCantPem), 2)
                                 End If
@@ -383,23 +383,23 @@ Module modTDB
 
                     My.Application.DoEvents()
 
-                    postres_aux = postres_aux.Replace("S", "$superficie")
+                    php_capitulo = php_capitulo.Replace("S", "$superficie")
 
                     For k As Integer = 3000 To 31 Step -1
                         For h As Integer = 0 To 15
                             id_superficie_tipo = Chr(97 + h)
-                            postres = postres.Replace("X" & k & (id_superficie_tipo), "revestimiento" & k & "$" & id_superficie_tipo & "")
-                            postres_aux = postres_aux.Replace("X" & k & (id_superficie_tipo), "$revestimiento" & k & "#" & id_superficie_tipo & "")
-                            postres = postres.Replace(k & (id_superficie_tipo), "(trabajo" & k & "$" & id_superficie_tipo & ")")
-                            postres_aux = postres_aux.Replace(k & (id_superficie_tipo), "($trabajo" & k & "#" & id_superficie_tipo & ")")
+                            js_capitulo = js_capitulo.Replace("X" & k & (id_superficie_tipo), "revestimiento" & k & "$" & id_superficie_tipo & "")
+                            php_capitulo = php_capitulo.Replace("X" & k & (id_superficie_tipo), "$revestimiento" & k & "#" & id_superficie_tipo & "")
+                            js_capitulo = js_capitulo.Replace(k & (id_superficie_tipo), "(trabajo" & k & "$" & id_superficie_tipo & ")")
+                            php_capitulo = php_capitulo.Replace(k & (id_superficie_tipo), "($trabajo" & k & "#" & id_superficie_tipo & ")")
                         Next
                     Next
 
                     If bGeneraNuevoConcepto = True Then
                         My.Application.DoEvents()
-                        sLispScript &= postres_aux
+                        sPHPScript &= php_capitulo
                     Else
-                        sLispScript &= postres_aux
+                        sPHPScript &= php_capitulo
                     End If
                 End If
                 modVarTypes.pmt.UpdateDataSet("Descomposiciones")
@@ -408,30 +408,30 @@ Module modTDB
             Next
             frmMain.DesactivarBarraProgreso()
 
-            sLispScript = sLispScript.Replace("|", " or ")
-            sLispScript = sLispScript.Replace("&", " and ")
-            sLispScript = sLispScript.Replace("#", "")
-            sLispScript = sLispScript.Replace("{", "(")
-            sLispScript = sLispScript.Replace("}", ")")
-            sLispScript = sLispScript.Replace("¬", "!")
-            sLispScript = sLispScript.Replace("[", "(")
-            sLispScript = sLispScript.Replace("]", ")")
-            sLispScript = sLispScript.Replace(", ", "ç ")
-            sLispScript = sLispScript.Replace(",", ".")
-            sLispScript = sLispScript.Replace("ç", ",")
+            sPHPScript = sPHPScript.Replace("|", " or ")
+            sPHPScript = sPHPScript.Replace("&", " and ")
+            sPHPScript = sPHPScript.Replace("#", "")
+            sPHPScript = sPHPScript.Replace("{", "(")
+            sPHPScript = sPHPScript.Replace("}", ")")
+            sPHPScript = sPHPScript.Replace("¬", "!")
+            sPHPScript = sPHPScript.Replace("[", "(")
+            sPHPScript = sPHPScript.Replace("]", ")")
+            sPHPScript = sPHPScript.Replace(", ", "ç ")
+            sPHPScript = sPHPScript.Replace(",", ".")
+            sPHPScript = sPHPScript.Replace("ç", ",")
             If modVarTypes.base_tipo = "H03" Then
-                sLispScript = sLispScript.Replace("Z", "$Z")
+                sPHPScript = sPHPScript.Replace("Z", "$Z")
             Else
-                sLispScript = sLispScript.Replace("A", "$A")
-                sLispScript = sLispScript.Replace("B", "$B")
-                sLispScript = sLispScript.Replace("C", "$C")
-                sLispScript = sLispScript.Replace("D", "$D")
-                sLispScript = sLispScript.Replace("E", "$E")
-                sLispScript = sLispScript.Replace("F", "$F")
-                sLispScript = sLispScript.Replace("G", "$G")
+                sPHPScript = sPHPScript.Replace("A", "$A")
+                sPHPScript = sPHPScript.Replace("B", "$B")
+                sPHPScript = sPHPScript.Replace("C", "$C")
+                sPHPScript = sPHPScript.Replace("D", "$D")
+                sPHPScript = sPHPScript.Replace("E", "$E")
+                sPHPScript = sPHPScript.Replace("F", "$F")
+                sPHPScript = sPHPScript.Replace("G", "$G")
             End If
 
-            Debug.Print(sLispScript)
+            Debug.Print(sPHPScript)
 
             sp_cmd = "DELETE FROM Descomposiciones WHERE [modificado]=(-1)"
             modVarTypes.pmt.Ejecutar(sp_cmd)

@@ -1849,7 +1849,6 @@ Public Class clsConcepto
     Function padreVerdadero() As Long
         Dim sql As String
         Dim command As OleDb.OleDbCommand
-        Dim idx_padre As Long
         Dim i As Integer
         Dim dataset As DataSet
         Dim dataadapter As OleDb.OleDbDataAdapter
@@ -1869,8 +1868,7 @@ Public Class clsConcepto
         If filter.Count = 0 Then
             Return 0
         Else
-            idx_padre = filter.Item(i).Item("padre")
-            Return idx_padre
+            Return filter.Item(i).Item("padre")
         End If
     End Function
 

@@ -412,24 +412,24 @@ error_concepto:
         Dim data_view1 As New DataView(ds1.Tables("Descomposiciones"))
         Dim i1 As Integer
         Dim c As Long
-        Dim estada_ciclicas As Boolean
+        Dim estructura_ciclica As Boolean
         i1 = 0
-        estada_ciclicas = False
+        estructura_ciclica = False
         ' Every item that has id_padre as a child is checked, and the search stops at the first
         ' loop found.
-        Do While estada_ciclicas = False And i1 < data_view1.Count
+        Do While estructura_ciclica = False And i1 < data_view1.Count
             c = data_view1(i1)("padre")
             ' Rows with padre 0 are skipped.
             If c > 0 Then
                 If c = id_hijo Then
-                    estada_ciclicas = True
+                    estructura_ciclica = True
                 Else
-                    estada_ciclicas = esDescendiente(c, id_hijo)
+                    estructura_ciclica = esDescendiente(c, id_hijo)
                 End If
             End If
             i1 = i1 + 1
         Loop
-        Return estada_ciclicas
+        Return estructura_ciclica
     End Function
 
     ''' <summary>

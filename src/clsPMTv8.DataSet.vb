@@ -266,13 +266,13 @@ Partial Public Class clsPMTv8
                     Dim XMLTiemposTipo As String
                     XMLTiemposTipo = GetValueXML(XMLTiempos, "TIEMPOS_TIPO")
 
-                    Dim dureacionpredichareal, duracionpredichatipo As Decimal
+                    Dim duracionpredichareal, duracionpredichatipo As Decimal
                     Dim durinicio, durreanudacion As Decimal
                     Dim fechainicioplanif, fechareanudacionplanif As String
 
 
                     ' Durations pass through TDec, while the target columns are TEXT(255).
-                    dureacionpredichareal = TDec(GetValueXML(XMLTiemposReal, "DURACION_ESTIMADA"))
+                    duracionpredichareal = TDec(GetValueXML(XMLTiemposReal, "DURACION_ESTIMADA"))
                     duracionpredichatipo = TDec(GetValueXML(XMLTiemposTipo, "DURACION_ESTIMADA"))
 
 
@@ -295,7 +295,7 @@ Partial Public Class clsPMTv8
                     row.Item("duracion_inicio") = durinicio
                     row.Item("fecha_reanudacion") = fechareanudacionplanif
                     row.Item("duracion_reanudacion") = durreanudacion
-                    row.Item("duracionP_real") = dureacionpredichareal
+                    row.Item("duracionP_real") = duracionpredichareal
                     row.Item("duracionP_tipo") = duracionpredichatipo
                     row.EndEdit()
 

@@ -1063,7 +1063,7 @@ Module modKernel
             Case 0
                 MessageBox.Show("No se reconoce el formato del presupuesto. Consulte con el servicio técnico.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return
-            Case 3
+            Case PMTv3
                 MessageBox.Show("El proyecto pertenece a una versión anterior de NORNEDOR." & vbCrLf & _
                                 "A continuación se transformará al nuevo formato (pm7)," & vbCrLf & _
                                 "guardando una copia con extensión .v3", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -1083,7 +1083,7 @@ Module modKernel
                 pmt = New clsPMTv8(ruta_archivo, ruta_archivo)
                 pmt.ConvertirPMTv3()
                 pmt.Cerrar()
-            Case 5
+            Case PMTv5
                 MessageBox.Show("El proyecto pertenece a una versión anterior de NORNEDOR." & vbCrLf & _
                                 "A continuación se transformará al nuevo formato (pm7)," & vbCrLf & _
                                 "guardando una copia con extensión .v5", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -1099,7 +1099,7 @@ Module modKernel
                 pmt = New clsPMTv8(ruta_archivo, ruta_archivo)
                 pmt.ConvertirPMTv5()
                 pmt.Cerrar()
-            Case 6
+            Case PMTv6
                 ' Developer builds open v6 files without conversion.
                 If version_desarrolladores Then
                 Else
@@ -1121,7 +1121,7 @@ Module modKernel
                     pmt = New clsPMTv8(ruta_archivo, ruta_archivo)
                     pmt.Cerrar()
                 End If
-            Case 7
+            Case PMTv7
                 'Sin conversión
                 frmMain.Cursor = Cursors.WaitCursor
                 ' Version 7 files are compacted on every open.
@@ -1220,7 +1220,7 @@ Module modKernel
             sql = "SELECT COUNT(*) AS total FROM Entidades"
             da = New OleDb.OleDbDataAdapter(sql, cnn_temp)
             da.Fill(ds, "Entidades")
-            versionPMT = 7
+            versionPMT = PMTv7
         Catch ex As Exception
             '6
             Try
@@ -1231,7 +1231,7 @@ Module modKernel
                 sql = "SELECT COUNT(*) AS total FROM Descomposiciones"
                 da = New OleDb.OleDbDataAdapter(sql, cnn_temp)
                 da.Fill(ds, "Descomposiciones")
-                versionPMT = 6
+                versionPMT = PMTv6
             Catch ex2 As Exception
                 '3
                 Try
@@ -1239,7 +1239,7 @@ Module modKernel
                     sql = "SELECT COUNT(*) AS total FROM indice"
                     da = New OleDb.OleDbDataAdapter(sql, cnn_temp)
                     da.Fill(ds, "indice")
-                    versionPMT = 3
+                    versionPMT = PMTv3
                 Catch ex3 As Exception
                     '5
                     Try
@@ -1253,7 +1253,7 @@ Module modKernel
                         sql = "SELECT COUNT(*) AS total FROM otrosDatos"
                         da = New OleDb.OleDbDataAdapter(sql, cnn_temp)
                         da.Fill(ds, "otrosDatos")
-                        versionPMT = 5
+                        versionPMT = PMTv5
                     Catch ex4 As Exception
                         versionPMT = 0
                     End Try
@@ -1309,7 +1309,7 @@ Module modKernel
                 Case 0
                     MessageBox.Show("No se reconoce el formato de la base. Consulte con el servicio técnico.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Return
-                Case 3
+                Case PMTv3
                     Dim r As DialogResult
                     r = MessageBox.Show("La base que ha seleccionado pertenece a una versión anterior" & vbCrLf & _
                                     "de NORNEDOR. A continuación se convertirá al nuevo formato;" & vbCrLf & _
@@ -1325,7 +1325,7 @@ Module modKernel
                         db_pmt = New clsPMTv8(ruta, ruta)
                         Return
                     End If
-                Case 5
+                Case PMTv5
                     Dim r As DialogResult
                     r = MessageBox.Show("La base que ha seleccionado pertenece a una versión anterior" & vbCrLf & _
                                     "de NORNEDOR. A continuación se convertirá al nuevo formato;" & vbCrLf & _
@@ -1342,7 +1342,7 @@ Module modKernel
                         Return
                     End If
 
-                Case 6
+                Case PMTv6
                     Dim r As DialogResult
                     r = MessageBox.Show("La base que ha seleccionado pertenece a una versión anterior" & vbCrLf & _
                                     "de NORNEDOR. A continuación se convertirá al nuevo formato;" & vbCrLf & _
@@ -1362,7 +1362,7 @@ Module modKernel
                         Return
                     End If
 
-                Case 7
+                Case PMTv7
                     db_pmt = New clsPMTv8(db_fuente, db_fuente)
                     db_pmt.SetBasePrecios(True)
             End Select

@@ -163,7 +163,7 @@ Public Class clsLineaC
                 func = func.Replace("b", " " & longitud.ToString & " ")
                 func = func.Replace("c", " " & anchura.ToString & " ")
                 func = func.Replace("d", " " & altura.ToString & " ")
-                pi = 3.1415926
+                pi = modVarTypes.PI
                 func = func.Replace("p", " " & pi.ToString & " ")
                 ' Decimal commas, whether typed or written by ToString in the substitutions above,
                 ' become points before evaluation.

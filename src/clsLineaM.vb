@@ -152,7 +152,7 @@ Public Class clsLineaM
                 func = func.Replace("b", " " & longitud.ToString & " ")
                 func = func.Replace("c", " " & anchura.ToString & " ")
                 func = func.Replace("d", " " & altura.ToString & " ")
-                pi = 3.1415926
+                pi = modVarTypes.PI
                 func = func.Replace("p", " " & pi.ToString & " ")
                 ' Decimal commas become points before the text is passed to the evaluator.
                 func = func.Replace(",", ".")

@@ -22,7 +22,7 @@ Partial Public Class clsPMTv8
         ' The global holds a percentage and is turned into a fraction here, so 5 becomes 0.05.
         ' Both the global and the stored "CI" value are then set to zero so the same percentage is
         ' not spread twice.
-        costes_indirectos = CDec(modVarTypes.costes_indirectos / 100)
+        costes_indirectos = modVarTypes.costes_indirectos / 100
         modVarTypes.costes_indirectos = 0
         SetOtrosDatos("CI", "0")
 

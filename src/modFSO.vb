@@ -188,11 +188,11 @@ Public Class clsLineasCertificacion
                         ' Values copied into certification are rounded: ud to decDN, the three
                         ' dimensions to decDD and parcial to decDS decimals. clsLineasMedicion
                         ' copies them unrounded.
-                        .datos.ud = RoundDec(CDec(linea_m_origen.GetDataDecimal("ud")), decDN)
-                        .datos.longitud = RoundDec(CDec(linea_m_origen.GetDataDecimal("longitud")), decDD)
-                        .datos.anchura = RoundDec(CDec(linea_m_origen.GetDataDecimal("anchura")), decDD)
-                        .datos.altura = RoundDec(CDec(linea_m_origen.GetDataDecimal("altura")), decDD)
-                        .datos.parcial = RoundDec(CDec(linea_m_origen.GetDataDecimal("parcial")), decDS)
+                        .datos.ud = RoundDec(linea_m_origen.GetDataDecimal("ud"), decDN)
+                        .datos.longitud = RoundDec(linea_m_origen.GetDataDecimal("longitud"), decDD)
+                        .datos.anchura = RoundDec(linea_m_origen.GetDataDecimal("anchura"), decDD)
+                        .datos.altura = RoundDec(linea_m_origen.GetDataDecimal("altura"), decDD)
+                        .datos.parcial = RoundDec(linea_m_origen.GetDataDecimal("parcial"), decDS)
                         .datos.tipo = tipo
                         .datos.modificado = 0
                         .datos.adjuntos = ""
@@ -252,11 +252,11 @@ Public Class clsLineasCertificacion
 
                     With linea_c
                         .datos.descripcion = descripcionRef
-                        .datos.ud = RoundDec(CDec(linea_c_origen.GetDataDecimal("ud")), decDN)
-                        .datos.longitud = RoundDec(CDec(linea_c_origen.GetDataDecimal("longitud")), decDD)
-                        .datos.anchura = RoundDec(CDec(linea_c_origen.GetDataDecimal("anchura")), decDD)
-                        .datos.altura = RoundDec(CDec(linea_c_origen.GetDataDecimal("altura")), decDD)
-                        .datos.parcial = RoundDec(CDec(linea_c_origen.GetDataDecimal("parcial")), decDS)
+                        .datos.ud = RoundDec(linea_c_origen.GetDataDecimal("ud"), decDN)
+                        .datos.longitud = RoundDec(linea_c_origen.GetDataDecimal("longitud"), decDD)
+                        .datos.anchura = RoundDec(linea_c_origen.GetDataDecimal("anchura"), decDD)
+                        .datos.altura = RoundDec(linea_c_origen.GetDataDecimal("altura"), decDD)
+                        .datos.parcial = RoundDec(linea_c_origen.GetDataDecimal("parcial"), decDS)
                         .datos.tipo = tipo
                         .datos.modificado = 0
                         .datos.adjuntos = ""

@@ -73,7 +73,6 @@ Public Class clsConcepto
         Dim filter As New DataView(pmt_padre.dataset.Tables("Conceptos"))
         ' Single quotes are doubled so that a code containing an apostrophe still matches.
         filter.RowFilter = "[codigo]='" + Replace(codigo, "'", "''") + "'"
-        'BUG-PROG NORNEDOR-72 PROG NORNEDOR-99
         If filter.Count = 0 Then
             pmt_padre.FillDataSet("Conceptos", "SELECT * FROM Conceptos WHERE [codigo]='" + Replace(codigo, "'", "''") + "'")
             If filter.Count = 0 Then error_carga = New System.Exception("clsConcepto.New: " + codigo.ToString)
@@ -750,7 +749,6 @@ Public Class clsConcepto
             dataadapter.SelectCommand = command
             dataadapter.Fill(dataset, "Descomposiciones")
 
-            'BUG-PROGRAMACION NORNEDOR-159
             Dim filter As New DataView(dataset.Tables("Descomposiciones"))
 
             Dim iDes As Integer
@@ -768,7 +766,6 @@ Public Class clsConcepto
                     My.Application.DoEvents()
                 End If
 
-                'BUG-PROGRAMACION NORNEDOR-159
                 Dim idx_partida As Long = filter.Item(iDes).Item("idx")
 
                 Dim partida As clsPartida = pmt_padre.Partida(idx_partida)
@@ -1507,7 +1504,6 @@ Public Class clsConcepto
                     ' The same name with the same content is already attached to this concept,
                     ' so nothing is done.
                     If filter.Count > 0 Then Exit Sub ' El archivo ya existe
-                    'BUG NORNEDOR-3
                     sql = "SELECT * FROM Adjuntos WHERE [id_concepto]=" & idx & " AND [nombre_archivo]=?;"
                     '
                     command = New OleDb.OleDbCommand(sql, pmt_padre.cnn)

@@ -73,7 +73,6 @@ Public Class clsConcepto
         Dim filter As New DataView(pmt_padre.dataset.Tables("Conceptos"))
         ' Single quotes are doubled so that a code containing an apostrophe still matches.
         filter.RowFilter = "[codigo]='" + Replace(codigo, "'", "''") + "'"
-        'BUG-PROG NORNEDOR-72 PROG NORNEDOR-99
         If filter.Count = 0 Then
             pmt_padre.FillDataSet("Conceptos", "SELECT * FROM Conceptos WHERE [codigo]='" + Replace(codigo, "'", "''") + "'")
             If filter.Count = 0 Then error_carga = New System.Exception("clsConcepto.New: " + codigo.ToString)
@@ -750,7 +749,6 @@ Public Class clsConcepto
             dataadapter.SelectCommand = command
             dataadapter.Fill(dataset, "Descomposiciones")
 
-            'BUG-PROGRAMACION NORNEDOR-159
             Dim filter As New DataView(dataset.Tables("Descomposiciones"))
 
             Dim iDes As Integer
@@ -768,7 +766,6 @@ Public Class clsConcepto
                     My.Application.DoEvents()
                 End If
 
-                'BUG-PROGRAMACION NORNEDOR-159
                 Dim idx_partida As Long = filter.Item(iDes).Item("idx")
 
                 Dim partida As clsPartida = pmt_padre.Partida(idx_partida)
@@ -935,7 +932,7 @@ Public Class clsConcepto
         row.Item("tabla") = "Conceptos"
         ' The operacion codes used in this class are 2 for a single-field change, 8 for a full
         ' SetDatos update and 1 for a deletion.
-        row.Item("operacion") = 2
+        row.Item("operacion") = dhMODIFICAR
         row.Item("campos") = xml_anterior
         row.Item("subId") = numDH_subId
         row.EndEdit()
@@ -1025,7 +1022,7 @@ Public Class clsConcepto
         row.Item("idx") = idx_deshacer
         row.Item("id") = numUndo
         row.Item("tabla") = "Conceptos"
-        row.Item("operacion") = 8
+        row.Item("operacion") = dhACTUALIZAR
         row.Item("campos") = campos
         row.Item("subId") = numDH_subId
         row.EndEdit()
@@ -1091,7 +1088,7 @@ Public Class clsConcepto
         row.BeginEdit()
         row.Item("idx") = idx_deshacer
         row.Item("id") = numUndo
-        row.Item("operacion") = 1
+        row.Item("operacion") = dhELIMINAR
         row.Item("tabla") = "Conceptos"
         row.Item("campos") = campos
         row.Item("subId") = numDH_subId
@@ -1507,7 +1504,6 @@ Public Class clsConcepto
                     ' The same name with the same content is already attached to this concept,
                     ' so nothing is done.
                     If filter.Count > 0 Then Exit Sub ' El archivo ya existe
-                    'BUG NORNEDOR-3
                     sql = "SELECT * FROM Adjuntos WHERE [id_concepto]=" & idx & " AND [nombre_archivo]=?;"
                     '
                     command = New OleDb.OleDbCommand(sql, pmt_padre.cnn)
@@ -1849,7 +1845,6 @@ Public Class clsConcepto
     Function padreVerdadero() As Long
         Dim sql As String
         Dim command As OleDb.OleDbCommand
-        Dim idx_padre As Long
         Dim i As Integer
         Dim dataset As DataSet
         Dim dataadapter As OleDb.OleDbDataAdapter
@@ -1869,8 +1864,7 @@ Public Class clsConcepto
         If filter.Count = 0 Then
             Return 0
         Else
-            idx_padre = filter.Item(i).Item("padre")
-            Return idx_padre
+            Return filter.Item(i).Item("padre")
         End If
     End Function
 

@@ -261,7 +261,7 @@ Public Class frmReportCPCT
         Else
             version = versionPMT(tbRutaB.Text)
             ' Only files reporting version 7 are accepted.
-            If version <> 7 Then
+            If version <> PMTv7 Then
                 MessageBox.Show("El presupuesto B no tiene el formato correcto, " & vbCrLf & _
                 "Deberá abrir el presupuesto antes de utilizarlo.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
@@ -275,7 +275,7 @@ Public Class frmReportCPCT
                             Exit Sub
                         End If
                         version = versionPMT(tbRutaC.Text)
-                        If version <> 7 Then
+                        If version <> PMTv7 Then
                             MessageBox.Show("El presupuesto C no tiene el formato correcto, " & vbCrLf & _
                             "Deberá abrir el presupuesto antes de utilizarlo.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
                             Exit Sub

@@ -2024,7 +2024,7 @@ Module modKernel
     ''' </summary>
     Public Sub AbrirPlantillaXLS_PMT()
         Try
-            Dim ruta_xlt As String = My.Application.Info.DirectoryPath & "\Plantillas\plantillaXLS_PMT 2017v10.0.xls"
+            Dim ruta_xlt As String = My.Application.Info.DirectoryPath & "\Plantillas\" & PLANTILLA_XLS_PMT
             Dim extension, tipo As String
             Dim oLlave As RegistryKey
             Dim Pref As String
@@ -2062,7 +2062,7 @@ Module modKernel
     End Sub
     Public Sub AbrirPlantillaEXCEL()
         Try
-            Dim ruta_xlt As String = My.Application.Info.DirectoryPath & "\Plantillas\plantillaExcel 2017v10.0.xls"
+            Dim ruta_xlt As String = My.Application.Info.DirectoryPath & "\Plantillas\" & PLANTILLA_EXCEL
             Dim extension, tipo As String
             Dim oLlave As RegistryKey
             Dim Pref As String

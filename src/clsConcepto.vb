@@ -713,7 +713,6 @@ Public Class clsConcepto
             sql = "SELECT idx FROM Descomposiciones WHERE [hijo]=" & idx
 
             ' Actualización de partidas
-            ' I01-C49
             command = New OleDb.OleDbCommand(sql, pmt_padre.cnn)
             dataadapter.SelectCommand = command
             dataadapter.Fill(dataset, "Descomposiciones")
@@ -1110,7 +1109,7 @@ Public Class clsConcepto
         Dim concepto As clsConcepto
         Dim command As OleDb.OleDbCommand
 
-        ' Tarea I07-C74: Sólo aparece el capítulo unitario en el listado o exportar a .Word si es el último capítulo de la descomposición.
+        ' Sólo aparece el capítulo unitario en el listado o exportar a .Word si es el último capítulo de la descomposición.
         ' Devuelve el hijo que [posicion]=0 (ultimo capitulo y en caso de no tener hijos = Null)
         ' Devuelve verdadero si el elemento es capítulo y su capítulo último no tiene hijos
         '
@@ -1165,7 +1164,6 @@ Public Class clsConcepto
             idx_padre = partida.GetDataLong("padre")
             concepto_padre = pmt_padre.Concepto(idx_padre)
             cantidadPartida = partida.GetDataDecimal("cant_real")
-            ' EVOLUTIVO I02-C26
             If concepto_padre.esCapitulo Then
                 cantidad += cantidadPartida
             Else
@@ -1853,7 +1851,6 @@ Public Class clsConcepto
 
         ' Devuelve el padre Capítulo
         '
-        ' I02-B49: Penultimo partida, aparece idx=0 C: error
         ' ESTO ESTA HECHO PARA SACAR EL PADRE DEL ULTIMO NIVEL DE LES PARTIDAS
         sql = "SELECT padre FROM Descomposiciones WHERE ([hijo]=" & idx & ") AND padre IN (SELECT idx FROM Conceptos WHERE esCap=True)"
         command = New OleDb.OleDbCommand(sql, pmt_padre.cnn)
@@ -2014,7 +2011,7 @@ Public Class clsConcepto
         ' The root gets no attachments. Thumbs.db is skipped, and any non-image file is
         ' reported instead.
         If idx <> 0 Then
-            ' I02-C50: VISOR FIGURAS Y FACTURAS ABIERTAS EN EL PMT
+            ' VISOR FIGURAS Y FACTURAS ABIERTAS EN EL PMT
             nume = 0
             texto_corto = GetDataString("textocorto")
             ' Adjunta cómo imágenes los archivos

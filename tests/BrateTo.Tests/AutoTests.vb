@@ -249,6 +249,8 @@ Public Class AutoTests
             Assert.Equal(2, Mensajes.Count)
             Assert.Contains("no están disponibles", Mensajes(0))
             Assert.Contains("Error de conexión", Mensajes(1))
+            ' The wizard closes itself through BeginInvoke: its pending close runs first.
+            Esperar(500)
             Assert.DoesNotContain(Application.OpenForms.Cast(Of Form), Function(f) f.Name = "frmInitAuto" And f.Visible)
         Finally
             File.WriteAllText(ver, original)

@@ -309,36 +309,36 @@ Partial Public Class frmConfigPMT
                         decDC = CInt(tbDC.Text)
                         pmt.SetOtrosDatos("DC", tbDC.Text)
                     End If
-                    If IsNumeric(tbDUO.Text) Then 'siempre está actualizado el formulario a [documentos y aux]
+                    If ActualizarDUO Then 'siempre está actualizado el formulario a [documentos y aux]
                         decDUO = CInt(tbDUO.Text)
                         pmt.SetOtrosDatos("DUO", tbDUO.Text)
                     End If
 
-                    If IsNumeric(tbDS.Text) Then 'siempre está actualizado el formulario a [documentos y aux]
+                    If ActualizarDS Then 'siempre está actualizado el formulario a [documentos y aux]
                         decDS = CInt(tbDS.Text)
                         pmt.SetOtrosDatos("DS", tbDS.Text)
                     End If
-                    If IsNumeric(tbDN.Text) Then 'siempre está actualizado el formulario a [documentos y aux]
+                    If ActualizarDN Then 'siempre está actualizado el formulario a [documentos y aux]
                         decDN = CInt(tbDN.Text)
                         pmt.SetOtrosDatos("DN", tbDN.Text)
                     End If
-                    If IsNumeric(tbDD.Text) Then 'siempre está actualizado el formulario a [documentos y aux]
+                    If ActualizarDD Then 'siempre está actualizado el formulario a [documentos y aux]
                         decDD = CInt(tbDD.Text)
                         pmt.SetOtrosDatos("DD", tbDD.Text)
                     End If
-                    If IsNumeric(tbDRS.Text) Then 'siempre está actualizado el formulario a [documentos y aux]
+                    If ActualizarDRS Then 'siempre está actualizado el formulario a [documentos y aux]
                         decDRS = CInt(tbDRS.Text)
                         pmt.SetOtrosDatos("DRS", tbDRS.Text)
                     End If
-                    If IsNumeric(tbDES.Text) Then 'siempre está actualizado el formulario a [documentos y aux]
+                    If ActualizarDES Then 'siempre está actualizado el formulario a [documentos y aux]
                         decDES = CInt(tbDES.Text)
                         pmt.SetOtrosDatos("DES", tbDES.Text)
                     End If
-                    If IsNumeric(tbDEC.Text) Then 'siempre está actualizado el formulario a [documentos y aux]
+                    If ActualizarDEC Then 'siempre está actualizado el formulario a [documentos y aux]
                         decDEC = CInt(tbDEC.Text)
                         pmt.SetOtrosDatos("DEC", tbDEC.Text)
                     End If
-                    If IsNumeric(tbDI.Text) Then 'siempre está actualizado el formulario a [documentos y aux]
+                    If ActualizarDI Then 'siempre está actualizado el formulario a [documentos y aux]
                         decDI = CInt(tbDI.Text)
                         pmt.SetOtrosDatos("DI", tbDI.Text)
                     End If

@@ -597,7 +597,7 @@ Partial Public Class frmConfigPMT
                     End If 'DS
 
                     '-------------------------------------
-                    '* Cantidades Conceptos Simples SC DS
+                    '* Cantidades Conceptos Simples SC DRS
                     '
                     '-------------------------------------
 
@@ -633,8 +633,8 @@ Partial Public Class frmConfigPMT
                                 'Reajustar cantidad real de la partida
                                 PC = pmt.Partida(IDX_Partida)
                                 valor = PC.GetDataDecimal("cant_real")
-                                If valor <> RoundDec(valor, decDS) Then
-                                    PC.SetDataCantidad("cant_real", RoundDec(valor, decDS))
+                                If valor <> RoundDec(valor, decDRS) Then
+                                    PC.SetDataCantidad("cant_real", RoundDec(valor, decDRS))
                                 End If
                                 My.Application.DoEvents()
 

@@ -508,7 +508,7 @@ Partial Public Class frmConfigPMT
 
                     If ActualizarDES Then
                         '------------------------
-                        '* Precios unitarios DEC
+                        '* Precios unitarios DES
                         '------------------------
                         SQL = "SELECT idx FROM Conceptos WHERE ([esCap]=False) AND " & _
                               "([precio]<>0) AND " & _
@@ -525,8 +525,8 @@ Partial Public Class frmConfigPMT
                             IDX_Concepto = CLng(DV.Item(K).Item("idx"))
                             Concepto = pmt.Concepto(IDX_Concepto)
                             NewPrecio = Concepto.GetDataPrecio()
-                            If NewPrecio <> RoundDec(NewPrecio, decDEC) Then
-                                NewPrecio = RoundDec(NewPrecio, decDEC)
+                            If NewPrecio <> RoundDec(NewPrecio, decDES) Then
+                                NewPrecio = RoundDec(NewPrecio, decDES)
                             End If
                             Concepto.SetDataDecimal("precio", NewPrecio)
                             Concepto.SetDataBoolean("esNuevo", True)

@@ -508,6 +508,40 @@ Public Class ArchivoTests
         End Try
     End Sub
 
+    ' Confirmed precision changes round with their own setting: DES the stored prices of simple concepts
+    ' (MT01 5.25 to 5.3), DRS the yields in breakdowns (0.5 and 0.2 to 1 and 0); a DS above 4, refused
+    ' with its message, stays as it was.
+    <Fact>
+    Public Sub Configuracion_del_presupuesto_redondea_con_cada_precision()
+        IniciarTrasLicencia("/z")
+        Dim antes As Integer() = {decDS, decDRS, decDES}
+        Dim ds As String = Nothing
+        Try
+            ObraImportada()
+            Mensajes.Clear()
+            EnUI(Sub()
+                     pmt.Concepto("MT01").SetDataDecimal("precio", 5.25D)
+                     pmt.UpdateDataSet("Conceptos")
+                     ds = pmt.GetOtrosDatos("DS", "2")
+                     Formas.frmMain.mnuFileConfigPresupuesto.PerformClick()
+                     Formas.frmConfigPMT.tbDS.Text = "6"
+                     Formas.frmConfigPMT.tbDRS.Text = "0"
+                     Formas.frmConfigPMT.tbDES.Text = "1"
+                     Formas.frmConfigPMT.btAceptar.PerformClick()
+                 End Sub)
+            Esperar(300)
+            EnUI(Sub()
+                     Assert.Contains(Mensajes, Function(m) m.Contains("No se modificará el valor DS"))
+                     Assert.Equal(ds, pmt.GetOtrosDatos("DS", "2"))
+                     Assert.Equal({"5.3"}, Filas(pmt, "SELECT precio FROM Conceptos WHERE codigo='MT01'"))
+                     Assert.Equal({"P01|MO01|1|20", "P01|MQ01|0|50", "P02|MO01|1|20", "P02|MT01|2|5.3"}, Estructura(pmt).Where(Function(x) x.StartsWith("P")))
+                 End Sub)
+        Finally
+            CerrarTodo()
+            decDS = antes(0) : decDRS = antes(1) : decDES = antes(2)
+        End Try
+    End Sub
+
     ' Help > Recover copies the file as it was when the session began to "<name>[original].pm7"
     ' and starts the program with /w on it.
     <Fact>

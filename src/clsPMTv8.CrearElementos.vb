@@ -90,10 +90,10 @@ Partial Public Class clsPMTv8
                                 ' Without a space the first two characters are the unit and the
                                 ' third is dropped, e.g. "m2.Excavación" gives ud "m2" and text
                                 ' "Excavación". A first space after index 3 is handled the same
-                                ' way. This branch needs at least three characters.
+                                ' way. A shorter text is all unit: "m2" gives ud "m2" and no text.
                                 If textocorto.IndexOf(" ") = -1 Then
-                                    .datos.ud = textocorto.Substring(0, 2)
-                                    .datos.textocorto = textocorto.Substring(3).TrimStart(".")
+                                    .datos.ud = Left(textocorto, 2)
+                                    .datos.textocorto = Mid(textocorto, 4).TrimStart(".")
                                 ElseIf textocorto.IndexOf(" ") > 3 Then
                                     .datos.ud = textocorto.Substring(0, 2)
                                     .datos.textocorto = textocorto.Substring(3).TrimStart(".")

@@ -166,6 +166,37 @@ Public Class ArchivoTests
         End Try
     End Sub
 
+    ' Opening a 2003-2005 .pmt converts it to .pm7 and opens that. A short text with no space
+    ' shorter than three characters ("m2") is all unit, and the conversion goes on past it.
+    <Fact>
+    Public Sub Abrir_presupuesto_antiguo_lo_convierte()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        Using cnn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & dir & "/antigua.pmt;Version=3"), cmd = cnn.CreateCommand()
+            cnn.Open()
+            cmd.CommandText = "CREATE TABLE indice (Id, codigo, textocorto, importe, importeR, icertR);" &
+                "CREATE TABLE Partidas (id, codigo, textocorto, textolargo, precio, Capitulo, icert, totales, tcert, importe, importeR, icertR);" &
+                "CREATE TABLE DP (id, partida, codigo, ud, descripcion, textolargo, precio, cantidad, importe);" &
+                "CREATE TABLE DP2 (id, partida, codigo, ud, descripcion, textolargo, precio, cantidad, importe);" &
+                "CREATE TABLE DT (Id, capitulo, partida, descripcion, ud, longitud, anchura, altura, parcial);" &
+                "CREATE TABLE DC (id, capitulo, partida, descripcion, ud, longitud, anchura, altura, parcial);" &
+                "INSERT INTO indice VALUES (1, 'C01', 'Capítulo uno', 0, 0, 0);" &
+                "INSERT INTO Partidas VALUES (1, 'P01', 'm2', '', 10, 'C01', 0, 3, 0, 0, 30, 0);" &
+                "INSERT INTO Partidas VALUES (2, 'P02', 'm3 Hormigón', '', 5, 'C01', 0, 2, 0, 0, 10, 0)"
+            cmd.ExecuteNonQuery()
+        End Using
+        Try
+            EnUI(Sub()
+                     AbrirPresupuesto(dir & "/antigua.pmt")
+                     Assert.Equal(dir & "/antigua.pm7", pmt.rutaOriginal)
+                     Assert.Equal({"P01|m2|", "P02|m3|Hormigón"}, Filas(pmt, "SELECT codigo, ud, textocorto FROM Conceptos WHERE NOT esCap ORDER BY codigo"))
+                     Assert.Equal({"C01|P01|3", "C01|P02|2"}, Filas(pmt, "SELECT a.codigo, b.codigo, d.cant_real FROM Descomposiciones d, Conceptos a, Conceptos b WHERE d.padre=a.idx AND d.hijo=b.idx ORDER BY b.codigo"))
+                 End Sub)
+        Finally
+            CerrarTodo()
+        End Try
+    End Sub
+
     ' A missing file, a file with another extension and a file that is no budget are refused with their message.
     <Fact>
     Public Sub Abrir_rechaza_archivo_inexistente_extension_y_formato()

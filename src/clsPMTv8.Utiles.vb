@@ -309,7 +309,7 @@ Partial Public Class clsPMTv8
                             If familia_hijo <> "" Then
                                 BDC_BuscarOpcionesBEDEC(familia_hijo, cod_hijo, lista)
                                 precio_hijo = BDC_PrecioBEDEC(familia_hijo, lista)
-                                padre_g.SetDataDecimal("precio", precio_hijo)
+                                hijo_g.SetDataDecimal("precio", precio_hijo)
                             End If
                         End If
                     End If

@@ -1313,6 +1313,13 @@ Module modUndo
                 Dim id_concepto As Long = view(0).Item("id_concepto")
                 Dim posicion As Integer = view(0).Item("posicion")
 
+                ' The row takes the negated concept id, as a deleted concept's attachments do,
+                ' which is where RestoreUndoEliminar looks for it.
+                Dim negar As New OleDb.OleDbCommand("UPDATE Adjuntos SET [id_concepto]=? WHERE [idx]=?", pmt.cnn)
+                negar.Parameters.AddWithValue("@id_concepto", -id_concepto)
+                negar.Parameters.AddWithValue("@idx", idx)
+                negar.ExecuteNonQuery()
+
                 'Borramos el archivo
                 If id_concepto = id_referencia Then
                     Dim nombre_archivo As String = view(0).Item("nombre_archivo").ToString

@@ -359,6 +359,39 @@ Public Class EdicionTests
         End Try
     End Sub
 
+    ' Undoing the addition of P02's first attachment (or redoing its deletion) takes its row from P02,
+    ' under -P02 as a deleted concept's, and moves the second one up to position 1.
+    <Fact>
+    Public Sub Deshacer_un_adjunto_lo_quita_del_concepto()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        File.WriteAllText(Path.Combine(dir, "a.txt"), "a")
+        File.WriteAllText(Path.Combine(dir, "b.txt"), "b")
+        Try
+            EnUI(Sub()
+                     AbrirObra(dir)
+                     Dim p02 As clsConcepto = pmt.Concepto("P02")
+                     Dim idx As Long = p02.GetDataLong("idx")
+                     p02.AñadirArchivoAdjunto(0, Path.Combine(dir, "a.txt"), 0, "a", "")
+                     p02.AñadirArchivoAdjunto(0, Path.Combine(dir, "b.txt"), 0, "b", "")
+                     Dim consulta = pmt.cnn.CreateCommand()
+                     consulta.CommandText = "SELECT idx FROM Adjuntos WHERE nombre_archivo='a.txt'"
+                     Dim cambio As DataRow = pmt.dataset.Tables("CambiosDH").NewRow()
+                     cambio("tabla") = "Adjuntos"
+                     cambio("campos") = "<idx>" & CLng(consulta.ExecuteScalar()) & "</idx><id_referencia>" & idx & "</id_referencia>"
+                     RestoreEliminarRegistro(cambio)
+                     consulta.CommandText = "SELECT id_concepto || '|' || nombre_archivo || '|' || posicion FROM Adjuntos ORDER BY idx"
+                     Dim filas As New List(Of String)
+                     Using lector = consulta.ExecuteReader()
+                         While lector.Read() : filas.Add(lector.GetString(0)) : End While
+                     End Using
+                     Assert.Equal({-idx & "|a.txt|1", idx & "|b.txt|1"}, filas)
+                 End Sub)
+        Finally
+            Cerrar()
+        End Try
+    End Sub
+
     ' P01 moved from C01 to C02 with "Mover a ...".
     <Fact>
     Public Sub Mover_partida_a_otro_capitulo()

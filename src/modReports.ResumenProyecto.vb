@@ -138,6 +138,9 @@ Partial Module modReports
             ' The report database and its option rows are already written before this check.
             If ruta18 = "" Then
                 MessageBox.Show("No se encuentra el directorio origen", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                informe_cnn.Close()
+                frmMain.DesactivarBarraProgreso()
+                frmMain.Cursor = Cursors.Default
                 Exit Sub
             End If
 

@@ -439,6 +439,13 @@ Public Class ListadosTests
             Assert.Equal(3D, CDec(informe_ds.Tables("Coeficientes").Rows(0)("hp")))
             ' One row of options with the page number for the viewer, one without for the export.
             Assert.Equal({True, False}, {"Preferencias", "PreferenciasSP"}.Select(Function(t) CBool(informe_ds.Tables(t).Rows.Cast(Of DataRow).Single()("con_numero_pagina"))))
+            ' With no source folder stored, the listing stops at its notice and leaves no wait cursor or progress bar.
+            SaveSetting("NORNEDOR", "Variables", "rutaDir18", "")
+            EnUI(Sub()
+                     CargarListado_ResumenProyecto()
+                     Assert.Equal(Cursors.Default, Formas.frmMain.Cursor)
+                     Assert.False(Formas.frmMain.ProgressBar1.Visible)
+                 End Sub)
         Finally
             ' The listing stores its options under Variables: they are put back as they were.
             Dim antes As New Dictionary(Of String, String)

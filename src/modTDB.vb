@@ -38,7 +38,7 @@ Module modTDB
                                         vbTab & vbTab & "¿Desea continuar?", "NORNEDOR", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) = DialogResult.No Then
                         frmQualitiesAuto.Show()
                         Exit Sub
-                    Else
+                    ElseIf Not .FileName.StartsWith("\\") Then
                         modFileManager.EliminarArchivo(.FileName)
                     End If
                 End If

@@ -257,6 +257,31 @@ Public Class AutoTests
         End Try
     End Sub
 
+    ' A budget chosen on a server's disk (\\...) is refused: an existing file there, whose overwrite was confirmed, stays.
+    <Fact>
+    Public Sub Automatico_en_disco_de_servidor_deja_el_archivo_existente()
+        IniciarTrasLicencia()
+        Dim ruta As String = Path.Combine(CarpetaTemporal(), "Auto.pm7")
+        File.WriteAllText(ruta, "presupuesto")
+        ' The file named as the Windows dialog gives a share's file; MONO_IOMAP maps \\tmp\... to /tmp/...
+        Dim compartido As System.ComponentModel.CancelEventHandler = Sub(s, e) Formas.frmMain.sfdGuardar.FileName = "\" & ruta.Replace("/", "\")
+        Try
+            Mensajes.Clear()
+            Respuesta = DialogResult.Yes
+            RutaDialogo = ruta
+            EnUI(Sub()
+                     AddHandler Formas.frmMain.sfdGuardar.FileOk, compartido
+                     CrearPresupuestoAutomatico()
+                 End Sub)
+            Assert.Contains("servidores", Mensajes.Last)
+            Assert.True(File.Exists(ruta))
+        Finally
+            EnUI(Sub() RemoveHandler Formas.frmMain.sfdGuardar.FileOk, compartido)
+            RutaDialogo = Nothing
+            Respuesta = DialogResult.OK
+        End Try
+    End Sub
+
     ' Help > browse automatics opens the list over frmInitAuto, which stays locked meanwhile.
     <Fact>
     Public Sub Consultar_automaticos_muestra_la_lista()

@@ -64,14 +64,8 @@ Partial Module modExpressions
 
                 If lista_tokens(s).tipo = 2 Then
 
-                    ' A function token in the last position is rejected, so every function token
-                    ' must be followed by at least one more token.
-                    If i + 1 = total_tokens Then
-                        error_en_expresion = True
-                        ProcesarTokensParametricosSP = Resultado
-                        Exit Function
-                    End If
-
+                    ' A function token carries its own argument text, so it may stand last, alone
+                    ' or after an operator.
                     Select Case lista_tokens(s).subtipo
 
                         Case 0, 1, 3, 4, 5, 6, 7, 8, 10 ' Funciones: abs, int, sin, cos, tan, asin, acos, atan, raizc

@@ -35,6 +35,15 @@ Public Class KernelTests
         Assert.False(modVarTypes.error_en_expresion)
     End Sub
 
+    ' A function call carries its own argument, so it may end the expression or be all of it.
+    <Fact>
+    Public Sub Expresion_parametrica_que_termina_en_funcion()
+        Assert.Equal(3D, modExpressions.EvaluarExpresionParametricaDecimal("ABS(-3)", 0, "", Nothing))
+        Assert.False(modVarTypes.error_en_expresion)
+        Assert.Equal(5D, modExpressions.EvaluarExpresionParametricaDecimal("2+ABS(-3)", 0, "", Nothing))
+        Assert.False(modVarTypes.error_en_expresion)
+    End Sub
+
     <Fact>
     Public Sub Formula_mal_formada_marca_el_error()
         modExpressions.EvaluarExpresionAlgebraica("2+*3", "")

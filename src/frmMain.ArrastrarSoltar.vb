@@ -110,8 +110,8 @@ Partial Public Class frmMain
 
 
     ''' <summary>
-    ''' Returns False without a request when an argument is empty, and False when no response is
-    ''' received; True once the whole stream has been written.
+    ''' Returns False without a request when an argument is empty; when no response is received
+    ''' the error is passed on to the caller. True once the whole stream has been written.
     ''' </summary>
     Private Function DescargarArchivo(url As String, ruta_destino As String) As Boolean
         Cursor = Cursors.WaitCursor
@@ -146,7 +146,7 @@ Partial Public Class frmMain
             response = fichWeb.GetResponse()
         Catch ex As Exception
             Cursor = Cursors.Default
-            Return False
+            Throw
         End Try
 
         streamFichWeb = response.GetResponseStream()

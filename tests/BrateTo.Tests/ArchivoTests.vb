@@ -190,6 +190,26 @@ Public Class ArchivoTests
         End Try
     End Sub
 
+    ' A dropped link that cannot be reached is reported as the failed operation it is; no missing
+    ' download is then opened.
+    <Fact>
+    Public Sub Arrastrar_enlace_inalcanzable_avisa_del_fallo()
+        IniciarTrasLicencia("/z")
+        Try
+            Mensajes.Clear()
+            EnUI(Sub()
+                     If isOpen("frmGrid1") Then Formas.frmGrid1.Close()
+                     GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Formas.frmMain,
+                         {New DragEventArgs(New DataObject(DataFormats.Text, "http://127.0.0.1:1/enlace_caido.bc3"), 0, 0, 0, DragDropEffects.Link, DragDropEffects.Link)})
+                 End Sub)
+            Esperar(300)
+            EnUI(Sub() Assert.False(isOpen("frmGrid1")))
+            Assert.Contains("Se produjo un error durante la operación", Assert.Single(Mensajes))
+        Finally
+            CerrarTodo()
+        End Try
+    End Sub
+
     ' With guardarLive=NO the budget is edited on a copy; File > Save writes the change into the original.
     <Fact>
     Public Sub Guardar_en_modo_diferido_escribe_el_original()

@@ -170,13 +170,10 @@ Partial Public Class frmViewBase
                 CargarImagen(url_imagenes(pos - 1))
             Else
                 Dim ruta_local As String = lista_imagenes(pos - 1) & ".thumb.jpg"
-                'Si existe el archivo pequeño lo visualizamos e indicamos la ruta del grande
+                'Si existe el archivo pequeño lo visualizamos; la dirección del grande se conserva para abrirlo
                 Dim resultado As Boolean = DescargarArchivo(url & ".thumb.jpg", ruta_local)
 
                 If resultado Then
-                    'Guardamos la nueva ruta del archivo grande
-                    url_imagenes(pos - 1) = "file:///" & ruta_local
-
                     'Cargamos el archivo pequeño
                     CargarImagen(ruta_local)
 
@@ -213,13 +210,10 @@ Partial Public Class frmViewBase
 
             Else
                 Dim ruta_local As String = lista_imagenes(pos - 1) & ".thumb.jpg"
-                'Si existe el archivo pequeño lo visualizamos e indicamos la ruta del grande
+                'Si existe el archivo pequeño lo visualizamos; la dirección del grande se conserva para abrirlo
                 Dim resultado As Boolean = DescargarArchivo(url & ".thumb.jpg", ruta_local)
 
                 If resultado Then
-                    'Guardamos la nueva ruta del archivo grande
-                    url_imagenes(pos - 1) = "file:///" & ruta_local
-
                     'Cargamos el archivo pequeño
                     CargarImagen(ruta_local)
 
@@ -275,13 +269,10 @@ Partial Public Class frmViewBase
 
                     Else
                         Dim ruta_local As String = lista_imagenes(pos - 1) & ".thumb.jpg"
-                        'Si existe el archivo pequeño lo visualizamos e indicamos la ruta del grande
+                        'Si existe el archivo pequeño lo visualizamos; la dirección del grande se conserva para abrirlo
                         Dim resultado As Boolean = DescargarArchivo(url & ".thumb.jpg", ruta_local)
 
                         If resultado Then
-                            'Guardamos la nueva ruta del archivo grande
-                            url_imagenes(pos - 1) = "file:///" & ruta_local
-
                             'Cargamos el archivo pequeño
                             CargarImagen(ruta_local)
 

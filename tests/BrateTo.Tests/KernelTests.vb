@@ -38,6 +38,7 @@ Public Class KernelTests
     ' A function call carries its own argument, so it may end the expression or be all of it.
     <Fact>
     Public Sub Expresion_parametrica_que_termina_en_funcion()
+        modVarTypes.error_en_expresion = False ' as the callers do; this evaluation does not clear it
         Assert.Equal(3D, modExpressions.EvaluarExpresionParametricaDecimal("ABS(-3)", 0, "", Nothing))
         Assert.False(modVarTypes.error_en_expresion)
         Assert.Equal(5D, modExpressions.EvaluarExpresionParametricaDecimal("2+ABS(-3)", 0, "", Nothing))

@@ -1301,13 +1301,14 @@ Module modKernel
                 End With
             End If
 
-            ' The current base is closed before the new file is probed. Cancelling a conversion
-            ' reopens the previous path.
+            ' The current base is closed before the new file is probed. An unrecognised format or
+            ' a cancelled conversion reopens the previous path.
             db_pmt.Cerrar()
 
             Select Case versionPMT(db_fuente)
                 Case 0
                     MessageBox.Show("No se reconoce el formato de la base. Consulte con el servicio técnico.", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    db_pmt = New clsPMTv8(ruta, ruta)
                     Return
                 Case PMTv3
                     Dim r As DialogResult

@@ -72,8 +72,8 @@ Public Class BaseTests
                       End Sub)
     End Sub
 
-    ' A file that is no base is refused and the source base stays as it was; a missing file
-    ' changes nothing.
+    ' A file that is no base is refused and the source base stays as it was, open; a missing
+    ' file changes nothing.
     <Fact>
     Public Sub Cambiar_base_fuente_rechaza_lo_que_no_es_base()
         IniciarTrasLicencia("/z")
@@ -87,6 +87,8 @@ Public Class BaseTests
                                    Mensajes.Clear()
                                    CambiarBaseFuente(Path.Combine(dir, "texto.pm7"))
                                    Assert.Contains(Mensajes, Function(m) m.Contains("No se reconoce el formato"))
+                                   Assert.Equal(antes, db_pmt.rutaOriginal)
+                                   Assert.Equal(Data.ConnectionState.Open, db_pmt.cnn.State)
                                    Assert.NotEqual(Path.Combine(dir, "texto.pm7"), GetSetting("NORNEDOR", "CfgUser", "RBFv7", ""))
                                End Sub)
                       End Sub)

@@ -442,7 +442,7 @@ Module modKernel
                 Dim r As DialogResult = MessageBox.Show(msg, "NORNEDOR", MessageBoxButtons.OKCancel, MessageBoxIcon.Question)
                 If r = DialogResult.OK Then
                     db_pmt.Cerrar()
-                    Dim db_pmt_anterior As New clsPMTv8(destino, destino)
+                    Dim db_pmt_anterior As New clsPMTv8(ruta, ruta)
                     ruta = My.Application.Info.DirectoryPath & "\Bases\" & VER_PREOC & ".pm7"
                     db_pmt = New clsPMTv8(ruta, ruta)
                     SaveSetting("NORNEDOR", "CfgUser", "RBFv7", ruta)
@@ -1676,7 +1676,7 @@ Module modKernel
     ''' <summary>
     ''' Copies the "N" items of a base in the older Partidas format into the current source base
     ''' through xp_pmt. The scratch tables are emptied before and after, so earlier contents never
-    ''' leak in. Nothing is done when the old base has no row with code N.
+    ''' leak in. Nothing is done when the old base has no DP row under N.
     ''' </summary>
     Public Sub RecuperarNuevosConceptos_BaseAnterior(ByVal ruta_base_anterior As String)
         Try
@@ -1690,7 +1690,7 @@ Module modKernel
             cnn_ant.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0; Data Source=" & ruta_base_anterior
             cnn_ant.Open()
 
-            Dim sql As String = "SELECT * FROM Partidas WHERE [codigo]='N'"
+            Dim sql As String = "SELECT * FROM DP WHERE [partida]='N'"
             Dim cmd As New OleDb.OleDbCommand(sql, cnn_ant)
             Dim da As New OleDb.OleDbDataAdapter(cmd)
             Dim ds As New DataSet
@@ -1726,7 +1726,7 @@ Module modKernel
                     xp_pmt.RecuperarNuevoConcepto_BaseAnterior(ruta_base_anterior, codigo_nuevo)
                     nuevoConcepto = xp_pmt.Concepto(codigo_nuevo)
                     idx_nuevo = nuevoConcepto.GetDataLong("idx")
-                    db_pmt.CrearNuevaPartida(idx_capitulo, idx_nuevo, cont_nuevo_concepto)
+                    xp_pmt.CrearNuevaPartida(idx_capitulo, idx_nuevo, cont_nuevo_concepto)
                     cont_nuevo_concepto = cont_nuevo_concepto + 1
                 End If
             Next

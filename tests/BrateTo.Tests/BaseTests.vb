@@ -94,6 +94,67 @@ Public Class BaseTests
                       End Sub)
     End Sub
 
+    ' At the start of a new version, OK to the bundled base carries the items under chapter N of
+    ' the base in use over to it; at a first start after the older Partidas format (RutaBase),
+    ' the items under N of that base are carried over.
+    <Fact>
+    Public Sub Nueva_version_lleva_las_partidas_nuevas_a_la_base_incluida()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        Dim incluida As String = My.Application.Info.DirectoryPath & "\Bases\" & VER_PREOC & ".pm7"
+        Dim anterior As String = Path.Combine(dir, "anterior.pm7")
+        CrearArchivo(anterior, True, True)
+        Dim b As New clsPMTv8(anterior, anterior)
+        Dim idN As Long = b.CrearNuevoConcepto()
+        b.Concepto(idN).SetDataString("codigo", "N")
+        b.Concepto(idN).SetDataString("textocorto", "NUEVOS CONCEPTOS")
+        b.UpdateDataSet("Conceptos")
+        b.CrearNuevaPartida(idN, b.Concepto("N01").GetDataLong("idx"), 1)
+        b.UpdateDataSet("Descomposiciones")
+        b.Cerrar()
+        Dim v5 As String = Path.Combine(dir, "antigua.pmt")
+        b = New clsPMTv8(v5, v5)
+        b.Ejecutar("CREATE TABLE Partidas ([codigo] TEXT(30), [ud] TEXT(30), [textocorto] TEXT(150), [resumen] LONGTEXT, [textolargo] LONGTEXT, [esCap] LOGICAL, [CSC] LOGICAL, [precio] CURRENCY)")
+        b.Ejecutar("CREATE TABLE DP ([id] LONG, [partida] TEXT(30), [codigo] TEXT(30), [cantidadReal] CURRENCY)")
+        b.Ejecutar("INSERT INTO Partidas VALUES ('N', '', 'NUEVOS CONCEPTOS', '', '', 1, 0, 0)")
+        b.Ejecutar("INSERT INTO Partidas VALUES ('NE011', 'm2', 'Solado nuevo', '', '', 0, 0, 12)")
+        b.Ejecutar("INSERT INTO DP VALUES (1, 'N', 'NE011', 1)")
+        b.Cerrar()
+        Dim claves As String() = {"version", "RutaBase", "RutaBaseFuente", "confRecuperarNPA"}
+        Dim valores As String() = claves.Select(Function(k) GetSetting("NORNEDOR", "CfgUser", k, If(k = "version", "-", ""))).ToArray
+        ConBaseFuente(Sub()
+                          Try
+                              SaveSetting("NORNEDOR", "CfgUser", "RutaBaseFuente", "")
+                              SaveSetting("NORNEDOR", "CfgUser", "confRecuperarNPA", "SI")
+                              SaveSetting("NORNEDOR", "CfgUser", "version", "9.0.0")
+                              SaveSetting("NORNEDOR", "CfgUser", "RBFv7", anterior)
+                              CrearArchivo(incluida, True)
+                              EnUI(Sub()
+                                       LeerBaseFuente()
+                                       Assert.Equal(incluida, db_pmt.rutaOriginal)
+                                       Assert.True(db_pmt.ExisteConcepto("N01"))
+                                       db_pmt.Cerrar()
+                                   End Sub)
+                              File.Delete(modFileManager.RutaLocal(incluida))
+                              CrearArchivo(incluida, True)
+                              SaveSetting("NORNEDOR", "CfgUser", "version", "-")
+                              SaveSetting("NORNEDOR", "CfgUser", "RutaBase", v5)
+                              EnUI(Sub()
+                                       LeerBaseFuente()
+                                       Assert.Equal(incluida, db_pmt.rutaOriginal)
+                                       Assert.Equal(12D, db_pmt.Concepto("NE011").GetDataPrecio)
+                                       Assert.Equal(1, db_pmt.Concepto("N").Descomposicion.numeroHijos)
+                                   End Sub)
+                          Finally
+                              EnUI(Sub() db_pmt.Cerrar())
+                              File.Delete(modFileManager.RutaLocal(incluida))
+                              For i As Integer = 0 To claves.Length - 1
+                                  SaveSetting("NORNEDOR", "CfgUser", claves(i), valores(i))
+                              Next
+                          End Try
+                      End Sub)
+    End Sub
+
     ' Tools > "Importar base de precios en BC3" makes Bases\<name>.pm7 from the file and, on
     ' Yes, takes it as the source base and shows its chapters.
     <Fact>

@@ -1070,12 +1070,12 @@ Module modKernel
                 ' If the chosen file is already a backup ending in ".pmt.v3", the converted file
                 ' goes to the same base name with ".pm7". Otherwise "Obra.pmt" is kept as
                 ' "Obra.pmt.v3" and "Obra.pm7" is built from it.
-                If ruta_archivo.EndsWith(".pmt.v3") Then
-                    ruta_archivo = ruta_archivo.Replace(".pmt.v3", ".pm7")
+                If ruta_archivo.ToLower.EndsWith(".pmt.v3") Then
+                    ruta_archivo = Replace(ruta_archivo, ".pmt.v3", ".pm7", , , CompareMethod.Text)
                 Else
                     If ExisteArchivo(ruta_archivo & ".v3") Then EliminarArchivo(ruta_archivo & ".v3")
-                    Rename(ruta_archivo, ruta_archivo.Replace(".pmt", ".pmt.v3"))
-                    ruta_archivo = ruta_archivo.Replace(".pmt", ".pm7")
+                    Rename(ruta_archivo, Replace(ruta_archivo, ".pmt", ".pmt.v3", , , CompareMethod.Text))
+                    ruta_archivo = Replace(ruta_archivo, ".pmt", ".pm7", , , CompareMethod.Text)
                 End If
                 ' Any existing .pm7 with the target name is deleted before clsPMTv8 creates the
                 ' new one.
@@ -1088,12 +1088,12 @@ Module modKernel
                                 "A continuación se transformará al nuevo formato (pm7)," & vbCrLf & _
                                 "guardando una copia con extensión .v5", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 ' Same scheme as v3 with ".v5" as the backup suffix.
-                If ruta_archivo.EndsWith(".pmt.v5") Then
-                    ruta_archivo = ruta_archivo.Replace(".pmt.v5", ".pm7")
+                If ruta_archivo.ToLower.EndsWith(".pmt.v5") Then
+                    ruta_archivo = Replace(ruta_archivo, ".pmt.v5", ".pm7", , , CompareMethod.Text)
                 Else
                     If ExisteArchivo(ruta_archivo & ".v5") Then EliminarArchivo(ruta_archivo & ".v5")
-                    Rename(ruta_archivo, ruta_archivo.Replace(".pmt", ".pmt.v5"))
-                    ruta_archivo = ruta_archivo.Replace(".pmt", ".pm7")
+                    Rename(ruta_archivo, Replace(ruta_archivo, ".pmt", ".pmt.v5", , , CompareMethod.Text))
+                    ruta_archivo = Replace(ruta_archivo, ".pmt", ".pm7", , , CompareMethod.Text)
                 End If
                 If ExisteArchivo(ruta_archivo) Then EliminarArchivo(ruta_archivo)
                 pmt = New clsPMTv8(ruta_archivo, ruta_archivo)
@@ -1106,18 +1106,19 @@ Module modKernel
                     MessageBox.Show("El proyecto pertenece a una versión anterior de NORNEDOR." & vbCrLf & _
                                     "A continuación se transformará al nuevo formato (pm7)," & vbCrLf & _
                                     "guardando una copia con extensión .v6", "NORNEDOR", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    If ruta_archivo.EndsWith(".pmt.v6") Then
-                        If ExisteArchivo(ruta_archivo.Replace(".pmt.v6", ".pm7")) Then EliminarArchivo(ruta_archivo.Replace(".pmt.v6", ".pm7"))
-                        Rename(ruta_archivo, ruta_archivo.Replace(".pmt.v6", ".pm7"))
+                    If ruta_archivo.ToLower.EndsWith(".pmt.v6") Then
+                        If ExisteArchivo(Replace(ruta_archivo, ".pmt.v6", ".pm7", , , CompareMethod.Text)) Then EliminarArchivo(Replace(ruta_archivo, ".pmt.v6", ".pm7", , , CompareMethod.Text))
+                        Rename(ruta_archivo, Replace(ruta_archivo, ".pmt.v6", ".pm7", , , CompareMethod.Text))
+                        ruta_archivo = Replace(ruta_archivo, ".pmt.v6", ".pm7", , , CompareMethod.Text)
                     Else
                         ' For a v6 ".pmt" a copy is kept as ".pmt.v6", and the original file
                         ' itself is renamed to ".pm7" rather than rebuilt.
                         If ExisteArchivo(ruta_archivo & ".v6") Then EliminarArchivo(ruta_archivo & ".v6")
                         CopiarArchivo(ruta_archivo, ruta_archivo & ".v6")
-                        If ExisteArchivo(ruta_archivo.Replace(".pmt", ".pm7")) Then EliminarArchivo(ruta_archivo.Replace(".pmt", ".pm7"))
-                        Rename(ruta_archivo, ruta_archivo.Replace(".pmt", ".pm7"))
+                        If ExisteArchivo(Replace(ruta_archivo, ".pmt", ".pm7", , , CompareMethod.Text)) Then EliminarArchivo(Replace(ruta_archivo, ".pmt", ".pm7", , , CompareMethod.Text))
+                        Rename(ruta_archivo, Replace(ruta_archivo, ".pmt", ".pm7", , , CompareMethod.Text))
                     End If
-                    ruta_archivo = ruta_archivo.Replace(".pmt", ".pm7")
+                    ruta_archivo = Replace(ruta_archivo, ".pmt", ".pm7", , , CompareMethod.Text)
                     pmt = New clsPMTv8(ruta_archivo, ruta_archivo)
                     pmt.Cerrar()
                 End If
@@ -1318,8 +1319,8 @@ Module modKernel
                                     "podrá cambiar entre una y otra base de forma inmediata.", "NORNEDOR", MessageBoxButtons.OKCancel, MessageBoxIcon.Question)
                     If r = DialogResult.OK Then
                         If ExisteArchivo(db_fuente & ".v3") Then EliminarArchivo(db_fuente & ".v3")
-                        Rename(db_fuente, db_fuente.Replace(".pmt", ".pmt.v3"))
-                        db_pmt = New clsPMTv8(db_fuente.Replace(".pmt", ".pm7"), db_fuente.Replace(".pmt", ".pm7"))
+                        Rename(db_fuente, Replace(db_fuente, ".pmt", ".pmt.v3", , , CompareMethod.Text))
+                        db_pmt = New clsPMTv8(Replace(db_fuente, ".pmt", ".pm7", , , CompareMethod.Text), Replace(db_fuente, ".pmt", ".pm7", , , CompareMethod.Text))
                         db_pmt.SetBasePrecios(True)
                         db_pmt.ConvertirPMTv3()
                     Else
@@ -1334,8 +1335,8 @@ Module modKernel
                                     "podrá cambiar entre una y otra base de forma inmediata.", "NORNEDOR", MessageBoxButtons.OKCancel, MessageBoxIcon.Question)
                     If r = DialogResult.OK Then
                         If ExisteArchivo(db_fuente & ".v5") Then EliminarArchivo(db_fuente & ".v5")
-                        Rename(db_fuente, db_fuente.Replace(".pmt", ".pmt.v5"))
-                        db_pmt = New clsPMTv8(db_fuente.Replace(".pmt", ".pm7"), db_fuente.Replace(".pmt", ".pm7"))
+                        Rename(db_fuente, Replace(db_fuente, ".pmt", ".pmt.v5", , , CompareMethod.Text))
+                        db_pmt = New clsPMTv8(Replace(db_fuente, ".pmt", ".pm7", , , CompareMethod.Text), Replace(db_fuente, ".pmt", ".pm7", , , CompareMethod.Text))
                         db_pmt.SetBasePrecios(True)
                         db_pmt.ConvertirPMTv5()
                     Else
@@ -1352,8 +1353,8 @@ Module modKernel
                     If r = DialogResult.OK Then
                         If ExisteArchivo(db_fuente & ".v6") Then EliminarArchivo(db_fuente & ".v6")
                         CopiarArchivo(db_fuente, db_fuente & ".v6")
-                        Rename(db_fuente, db_fuente.Replace(".pmt", ".pm7"))
-                        db_pmt = New clsPMTv8(db_fuente.Replace(".pmt", ".pm7"), db_fuente.Replace(".pmt", ".pm7"))
+                        Rename(db_fuente, Replace(db_fuente, ".pmt", ".pm7", , , CompareMethod.Text))
+                        db_pmt = New clsPMTv8(Replace(db_fuente, ".pmt", ".pm7", , , CompareMethod.Text), Replace(db_fuente, ".pmt", ".pm7", , , CompareMethod.Text))
                         db_pmt.SetBasePrecios(True)
                         ' v6 bases keep their schema and only have their percentages corrected,
                         ' while v3 and v5 are rebuilt.

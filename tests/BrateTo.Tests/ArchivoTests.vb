@@ -344,6 +344,32 @@ Public Class ArchivoTests
         End Try
     End Sub
 
+    ' A v6 budget named in upper case (OBRA.PMT) is converted to OBRA.pm7 keeping the copy
+    ' OBRA.PMT.v6, and opening that copy later gives OBRA.pm7 again.
+    <Fact>
+    Public Sub Abrir_version_6_en_mayusculas_y_su_copia()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        Dim pmt6 As String = dir & "/OBRA.PMT"
+        BaseTests.CrearArchivo(pmt6, False)
+        Dim p As New clsPMTv8(pmt6, pmt6)
+        p.Ejecutar("DROP TABLE Entidades")
+        p.Cerrar()
+        Try
+            For Each ruta As String In {pmt6, pmt6 & ".v6"}
+                EnUI(Sub() AbrirPresupuesto(ruta))
+                Esperar(300)
+                EnUI(Sub()
+                         Assert.Equal(dir & "/OBRA.pm7", pmt.rutaOriginal)
+                         Assert.True(pmt.ExisteConcepto("E02"))
+                         Formas.frmGrid1.Close()
+                     End Sub)
+            Next
+        Finally
+            CerrarTodo()
+        End Try
+    End Sub
+
     ' File > Rename closes the budget (saving the text typed just before, releasing its .cap) and reopens
     ' it under the new name.
     <Fact>

@@ -94,6 +94,26 @@ Public Class BaseTests
                       End Sub)
     End Sub
 
+    ' A v6 base named in upper case (BASE.PMT) is converted on OK to BASE.pm7 and taken as
+    ' the source base.
+    <Fact>
+    Public Sub Cambiar_base_fuente_convierte_una_base_v6_en_mayusculas()
+        IniciarTrasLicencia("/z")
+        Dim dir As String = CarpetaTemporal()
+        Dim base6 As String = dir & "/BASE.PMT"
+        CrearArchivo(base6, True)
+        Dim p As New clsPMTv8(base6, base6)
+        p.Ejecutar("DROP TABLE Entidades")
+        p.Cerrar()
+        ConBaseFuente(Sub()
+                          EnUI(Sub()
+                                   CambiarBaseFuente(base6)
+                                   Assert.Equal(dir & "/BASE.pm7", db_pmt.rutaOriginal)
+                                   Assert.True(db_pmt.ExisteConcepto("E02"))
+                               End Sub)
+                      End Sub)
+    End Sub
+
     ' At the start of a new version, OK to the bundled base carries the items under chapter N of
     ' the base in use over to it; at a first start after the older Partidas format (RutaBase),
     ' the items under N of that base are carried over.
